@@ -1,0 +1,50 @@
+Partial Class FormConfig
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label138 As Label
+    Friend WithEvents Panel189 As Panel
+    Friend WithEvents Panel190 As Panel
+    Friend WithEvents cboPasteAnnoRectBorderColor As ComboBox
+    Friend WithEvents panelPasteAnnoRectBorderColor As Panel
+    Friend WithEvents Label139 As Label
+    Friend WithEvents chkPasteAnnoRectBorder As CheckBox
+    Friend WithEvents GroupBoxPasteAnnoRect2 As GroupBox
+    Friend WithEvents Panel185 As Panel
+    Friend WithEvents Panel186 As Panel
+    Friend WithEvents chkPasteAnnoRectFillTransparent As CheckBox
+    Friend WithEvents Panel192 As Panel
+    Friend WithEvents Panel193 As Panel
+    Friend WithEvents cboPasteAnnoRectFillColor As ComboBox
+    Friend WithEvents panelPasteAnnoRectFillColor As Panel
+    Friend WithEvents Label140 As Label
+    Friend WithEvents chkPasteAnnoRectFill As CheckBox
+    Friend WithEvents Panel179 As Panel
+    Friend WithEvents Panel180 As Panel
+    Friend WithEvents txtPasteAnnoRectHeight As TextBox
+    Friend WithEvents Label131 As Label
+    Friend WithEvents Panel184 As Panel
+    Friend WithEvents txtPasteAnnoRectWidth As TextBox
+    Friend WithEvents Label136 As Label
+    Friend WithEvents Panel174 As Panel
+    Friend WithEvents chkPasteAnnoRectInside As CheckBox
+    Friend WithEvents chkPasteAnnoRectHold As CheckBox
+    Friend WithEvents Panel175 As Panel
+    Friend WithEvents cboPasteAnnoRectBasePoint As ComboBox
+    Friend WithEvents Label128 As Label
+    Friend WithEvents Panel176 As Panel
+    Friend WithEvents Panel177 As Panel
+    Friend WithEvents txtPasteAnnoRectY As TextBox
+    Friend WithEvents Label129 As Label
+    Friend WithEvents Panel178 As Panel
+    Friend WithEvents txtPasteAnnoRectX As TextBox
+    Friend WithEvents Label130 As Label
+    Friend WithEvents Panel181 As Panel
+    Friend WithEvents txtPasteAnnoRectPage As TextBox
+    Friend WithEvents Label132 As Label
+    Friend WithEvents Panel182 As Panel
+    Friend WithEvents Panel183 As Panel
+    Friend WithEvents cboPasteAnnoRectOpenReference As ComboBox
+    Friend WithEvents Label133 As Label
+    Friend WithEvents Label134 As Label
+    Friend WithEvents txtPasteAnnoRectBorderWidth As TextBox
+End Class

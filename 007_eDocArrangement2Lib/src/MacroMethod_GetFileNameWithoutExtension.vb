@@ -1,0 +1,53 @@
+Imports System.IO
+
+''' <summary>
+''' Returns the last part of a path with its final extension removed. The file does not have to
+''' exist.
+''' </summary>
+Public Class MacroMethod_GetFileNameWithoutExtension
+
+    Inherits BaseMacroMethodClass
+
+    '-----------------------------------------------------------------------
+    ' メンバー変数群
+    '-----------------------------------------------------------------------
+
+    ''' <summary>
+    ''' マクロクラスです。
+    ''' </summary>
+    Private mMacroClass As BasicMacroClass
+
+    '-----------------------------------------------------------------------
+    ' 関数名 : New
+    ' 機能 : コンストラクタ
+    ' 引数 : aMacroClass     I - マクロクラスのインスタンス
+    ' 返り値 : なし
+    ' 機能説明 : 
+    ' 備考 :
+    '-----------------------------------------------------------------------
+    Public Sub New(ByVal aMacroClass As BasicMacroClass, ByVal aMacroName As String)
+        MyBase.New(aMacroName)
+        mMacroClass = aMacroClass
+    End Sub
+
+    '-----------------------------------------------------------------------
+    ' 関数名 : Method
+    ' 機能 : マクロメソッドの実装を行う。
+    ' 引数 : aArg I - マクロの引数
+    ' 返り値 : マクロの実行結果
+    ' 機能説明 : 
+    ' 備考 : 
+    '-----------------------------------------------------------------------
+    Public Overrides Function Method(ByVal aArg As List(Of String)) As String
+        ' 引数のチェック
+        If aArg.Count <> 1 Then
+            Throw New AppException(
+                String.Format("{0}マクロの引数は1個指定してください。", mMacroName))
+        End If
+
+        ' "C:\docs\a.tar.gz" gives "a.tar", because only the last extension is removed. A name
+        ' without a dot is returned unchanged.
+        Return Path.GetFileNameWithoutExtension(aArg(0))
+    End Function
+
+End Class
