@@ -331,7 +331,7 @@ Module ModuleMain
 
             'DBファイルパス作成 
             mDbFilePath = System.IO.Path.Combine(
-                    AppCommonClass.CreateTempFolder(AppCommonClass.TempFolderName.User),
+                    AppCommonClass.CreateTempFolder(AppCommonClass.TempFolderName.FileList),
                     String.Concat(System.IO.Path.GetFileNameWithoutExtension(gIni.IniFileName), "_FileList.db"))
 
             mFileList = New AppFileListClass(mDbFilePath)
@@ -346,9 +346,9 @@ Module ModuleMain
             Try
                 ' 引数のファイル名のファイルのフルファイル名を InputFileList テーブルに書き込む
                 Try
-                    ' Nothing converts to the enum's zero value, so without -r only BaseCommandImp
+                    ' Nothing converts to the enum's zero value, so without -r only TargetFile
                     ' is set.
-                    Dim search_option As SearchOption = SearchOption.BaseCommandImp Or (If(Options.ContainsKey("r"), SearchOption.Recursively, Nothing))
+                    Dim search_option As Library.IO.SearchOption = Library.IO.SearchOption.TargetFile Or (If(Options.ContainsKey("r"), Library.IO.SearchOption.AllFolders, Nothing))
                     Dim files_info As IEnumerable(Of FileInfo) = EnumerateGlobFileInfos(fileNames, search_option, Nothing)
                     ' EnumerateNormalizeUniqueFullPath is applied only when
                     ' FileNameContainsDotToken is true for the given names.
@@ -391,7 +391,7 @@ Module ModuleMain
 
             Try
                 Try
-                    WorkFolder = AppCommonClass.CreateTempFolder(AppCommonClass.TempFolderName.Work)
+                    WorkFolder = AppCommonClass.CreateTempFolder(AppCommonClass.TempFolderName.DocuWorksWorkFolder)
                 Catch ex As Exception
                     Console.WriteLine("予期せぬエラー " & ex.Message)
                 End Try
@@ -409,7 +409,7 @@ Module ModuleMain
                 End Try
 
                 'Cancel初期化
-                AppCommonClass.ManagingCancel.InitializeResidentThread(AppCommonClass.ManagingCancel.ApplicationType._Command)
+                AppCommonClass.ManagingCancel.InitializeResidentThread(AppCommonClass.ManagingCancel.ApplicationType.Command)
                 ' The first delegate sets FileLoopCancel and the second sets Cancel. Both do
                 ' nothing unless an AppExecClass is currently running.
                 AppCommonClass.ManagingCancel.RegisterCancelMethod(

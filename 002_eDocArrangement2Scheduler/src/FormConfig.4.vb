@@ -115,7 +115,7 @@ Partial Public Class FormConfig
             '設定ファイルのTreeView状態を読み込む
             Dim aTreeViewSaveLoad As New TreeViewSaveLoadForTreeDBClass(Me.TreeView1, Nothing)
             aTreeViewSaveLoad.TreeData = mSetting
-            aTreeViewSaveLoad.Load(Nothing, TreeViewSaveLoadForTreeDBClass.eCreateMode.AllNode, False)
+            aTreeViewSaveLoad.Load(Nothing, TreeViewSaveLoadForTreeDBClass.eCreateMode.Add, False)
 
             ' Empty settings get a Home root, so the lookup of "Home" below finds a node.
             If Me.TreeView1.Nodes.Count = 0 Then
@@ -250,10 +250,10 @@ Partial Public Class FormConfig
                         ' In the copy, the target process selection is blanked only if both
                         ' ScheduleType and cmbTargetProc exist as key data. Otherwise the copy
                         ' keeps the values it was given.
-                        If aNewThread.Exists("ScheduleType") AndAlso aNewThread.DataType("ScheduleType") = TreeDBClass.eDataType.KeyData Then
+                        If aNewThread.Exists("ScheduleType") AndAlso aNewThread.DataType("ScheduleType") = TreeDBClass.eDataType.StringData Then
                             Dim aScheduleType As TreeDBClass
                             aScheduleType = aNewThread.Thread("ScheduleType")
-                            If aScheduleType.Exists("cmbTargetProc") AndAlso aScheduleType.DataType("cmbTargetProc") = TreeDBClass.eDataType.KeyData Then
+                            If aScheduleType.Exists("cmbTargetProc") AndAlso aScheduleType.DataType("cmbTargetProc") = TreeDBClass.eDataType.StringData Then
                                 aScheduleType.Thread("cmbTargetProc").AddData("", "SelectedValue")
                             End If
 
@@ -261,7 +261,7 @@ Partial Public Class FormConfig
 
                         aTreeViewSaveLoad = New TreeViewSaveLoadForTreeDBClass(Me.TreeView1, Nothing)
                         aTreeViewSaveLoad.TreeData = aNewThread
-                        aTreeViewSaveLoad.Load(aAfterNode, TreeViewSaveLoadForTreeDBClass.eCreateMode.SelectNodeAndAfterNodes, True)
+                        aTreeViewSaveLoad.Load(aAfterNode, TreeViewSaveLoadForTreeDBClass.eCreateMode.InsertAfter, True)
                         ' The copy has the same display text as its source, so it and all of its
                         ' children are renamed to unique text.
                         Call RenameNodeText(mTreeCtrl.GetNode(aNewThread.GetPathOfKey()))

@@ -51,7 +51,7 @@ Partial Public Class FormConfig
         ElseIf position = 1 Then
             tmpView.Load(targetNode, TreeViewSaveLoadForTreeDBClass.eCreateMode.Add, True, "")
         ElseIf mContextMenu.TreeNode.GetNodeCount(False) = 0 Then
-            tmpView.Load(targetNode, TreeViewSaveLoadForTreeDBClass.eCreateMode.NodeChildAdd, True, "")
+            tmpView.Load(targetNode, TreeViewSaveLoadForTreeDBClass.eCreateMode.Add, True, "")
         Else
             tmpView.Load(targetNode, TreeViewSaveLoadForTreeDBClass.eCreateMode.Add, True, "")
         End If
@@ -275,7 +275,7 @@ Partial Public Class FormConfig
         Dim cmbox As New ComboBoxClass(cboScheduleLogCharSet)
         cmbox.AddItem("SJIS")
         cmbox.AddItem("UTF-8")
-        cmbox.BindData("SJIS", ComboBoxClass.SelectType.Text)
+        cmbox.BindData("SJIS", ComboBoxClass.SelectType.text)
 
         Dim SourceList = New ArrayList
         With SourceList
@@ -302,7 +302,7 @@ Partial Public Class FormConfig
     Private Sub SetProcList(ByVal aThread As TreeDBClass, ByVal aItem As ArrayList)
         With aThread
             For Each aKey As String In .Keys
-                If .DataType(aKey) = TreeDBClass.eDataType.Path Then
+                If .DataType(aKey) = TreeDBClass.eDataType.Thread Then
                     Dim aP As TreeDBClass = .Thread(aKey)
                     If aP.Exists("Tag") AndAlso aP.DataValue("Tag") = "BatchType" Then
                         Dim bIns As Boolean = True
@@ -364,7 +364,7 @@ Partial Public Class FormConfig
             If mSetting.ExistsOfPath(chkCommonReplaceYenPath) Then
                 Dim aCheckd As TreeDBClass = mSetting.ThreadOfPath(chkCommonReplaceYenPath)
                 If aCheckd.Exists("Checked") Then
-                    If aCheckd.DataType("Checked") = TreeDBClass.eDataType.Value AndAlso aCheckd.DataValue("Checked") = "True" Then
+                    If aCheckd.DataType("Checked") = TreeDBClass.eDataType.StringData AndAlso aCheckd.DataValue("Checked") = "True" Then
                         bChkChecked = True
                     End If
                 End If
@@ -419,7 +419,7 @@ Partial Public Class FormConfig
     Private Sub ReplaceUnicodeYenToBackSlash(ByVal aData As TreeDBClass)
         With aData
             For Each aKey As String In .Keys
-                If .DataType(aKey) = TreeDBClass.eDataType.Value Then
+                If .DataType(aKey) = TreeDBClass.eDataType.StringData Then
                     If aKey = "Type" AndAlso .DataValue(aKey) = "TextBox" Then
                         ' This runs when the loop reaches the "Type" key and rewrites the sibling
                         ' "Text" value. Every TextBox node is therefore converted exactly once,
@@ -437,7 +437,7 @@ Partial Public Class FormConfig
                     If (aKey = "File" OrElse aKey = "FolderRegexp") AndAlso (.Parent IsNot Nothing AndAlso .Parent.Parent IsNot Nothing AndAlso .Parent.Parent.Parent IsNot Nothing AndAlso .Parent.Parent.Parent.Name = "livWatchFolder") Then
                         .DataValue(aKey) = GetStringWithBackSlash(.DataValue(aKey))
                     End If
-                ElseIf .DataType(aKey) = TreeDBClass.eDataType.Path Then
+                ElseIf .DataType(aKey) = TreeDBClass.eDataType.Thread Then
                     .Thread(aKey).Accept(AddressOf ReplaceUnicodeYenToBackSlash)
                 End If
             Next
@@ -453,14 +453,14 @@ Partial Public Class FormConfig
     Private Sub AdjustTargetProcComboBox(ByVal thread As TreeDBClass)
         If mReTargetProcComboBox.IsMatch(thread.CurrentPath) Then
             If thread.Exists("SelectedValue") AndAlso
-                    thread.DataType("SelectedValue") = TreeDBClass.eDataType.Value AndAlso thread.DataValue("SelectedValue") <> "" AndAlso
+                    thread.DataType("SelectedValue") = TreeDBClass.eDataType.StringData AndAlso thread.DataValue("SelectedValue") <> "" AndAlso
                     thread.Exists("SelectedIndex") AndAlso
-                    thread.DataType("SelectedIndex") = TreeDBClass.eDataType.Value AndAlso thread.DataValue("SelectedIndex") = "-1" Then
+                    thread.DataType("SelectedIndex") = TreeDBClass.eDataType.StringData AndAlso thread.DataValue("SelectedIndex") = "-1" Then
                 thread.RemoveData("SelectedIndex")
             End If
         Else
             For Each key As String In thread.Keys
-                If thread.DataType(key) = TreeDBClass.eDataType.Path Then
+                If thread.DataType(key) = TreeDBClass.eDataType.Thread Then
                     thread.Thread(key).Accept(AddressOf AdjustTargetProcComboBox)
                 End If
             Next

@@ -15,7 +15,7 @@ Partial Public Class FormConfig
             }
 
                 ' スケジュールに小メッセージクラスを追加する。
-                Dim folderMessage As New ListViewMessage(livWatchFolder, "", ListViewMessage.eListSequence.Add, -1)
+                Dim folderMessage As New ListViewMessage(livWatchFolder, "", ListViewMessage.eListSequence.Tail, -1)
                 ' The sub-item names File, UnderFolder and FolderRegexp must match the keys that
                 ' livWatchFolder_SelectedIndexChanged and AllNodeCall read back.
                 folderMessage.NameOfMessage = "Folder"
@@ -400,7 +400,7 @@ Partial Public Class FormConfig
         Dim tvsl2 As New TreeViewSaveLoadForTreeDBClass(TreeView1, Nothing)
         If Not mSettingTool Is Nothing Then
             tvsl2.TreeData = mSettingTool
-            tvsl2.Load(Nothing, TreeViewSaveLoadForTreeDBClass.eCreateMode.Overwrite, False, "ToolHome")
+            tvsl2.Load(Nothing, TreeViewSaveLoadForTreeDBClass.eCreateMode.Add, False, "ToolHome")
         End If
         ' メイン設定があればメイン設定にある構成を読み込む。
         If TreeView1.Nodes!ToolHome Is Nothing Then
@@ -488,7 +488,7 @@ Partial Public Class FormConfig
         Dim xAllNodeCall As New TreeDBClass.DelegateVisit(AddressOf AllNodeCall)
         With aData
             For Each xKeys In .Keys
-                If .DataType(xKeys) = TreeDBClass.eDataType.Value Then
+                If .DataType(xKeys) = TreeDBClass.eDataType.StringData Then
                     ' 検索対象かどうかチェックする
                     If xKeys = "Type" AndAlso .DataValue(xKeys) = "TextBox" Then
                         '                        スケジュール名のときパスからスケジュール名をとってくる

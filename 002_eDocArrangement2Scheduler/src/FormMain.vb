@@ -55,7 +55,7 @@ Public Class FormMain
             With mMsg
                 .Form = Me
 
-                Dim mlst As New ListViewMessage(Me, Me.livLogList, "Info", ListViewMessage.eListSequence.eNewFirst, 100)
+                Dim mlst As New ListViewMessage(Me, Me.livLogList, "Info", ListViewMessage.eListSequence.Front, 100)
                 mlst.SetSubItemMessage("Status", "正常")
                 mlst.SetSubItemDateFormat("Date", "yyyy/MM/dd")
                 mlst.SetSubItemDateFormat("Time", "HH:mm:ss")
@@ -64,7 +64,7 @@ Public Class FormMain
                 ' either breaks StartDispControl.
                 .RegisterObject("正常", Me.livLogList.Name, mlst)
 
-                mlst = New ListViewMessage(Me.livLogList, "Err", ListViewMessage.eListSequence.eNewFirst, 100)
+                mlst = New ListViewMessage(Me.livLogList, "Err", ListViewMessage.eListSequence.Front, 100)
                 mlst.SetSubItemMessage("Status", "エラー")
                 mlst.SetSubItemDateFormat("Date", "yyyy/MM/dd")
                 mlst.SetSubItemDateFormat("Time", "HH:mm:ss")
@@ -100,7 +100,7 @@ Public Class FormMain
 
             ' This lock file sits in the all-users temp folder, which is how another user's
             ' scheduler or settings screen is detected.
-            mLockWatching = New LockDbClass(Path.Combine(CreateTempFolderInAllusers(TempFolderName.CancelDb), "watching.db"))
+            mLockWatching = New LockDbClass(Path.Combine(CreateTempFolderInAllusers(TempFolderName.CommonData), "watching.db"))
 
             Dim _mCancelDb As New TreeDBClass(GetCancelStateDatabaseFileName(), 65536)
 
@@ -268,7 +268,7 @@ Public Class FormMain
             workConfig = gConfigSchedule.Thread("Home")
             With workConfig
                 For Each key As String In workConfig.Keys
-                    If .DataType(key) = TreeDBClass.eDataType.eThread Then
+                    If .DataType(key) = TreeDBClass.eDataType.Thread Then
                         Dim work As TreeDBClass
                         work = .Thread(key)
                         If work.DataValue("ThreadType") = "Node" Then
@@ -677,7 +677,7 @@ Public Class FormMain
             Dim mRunScheduler As TreeDBClass = gConfigSchedule.Thread("Home")
             With mRunScheduler
                 For Each key As String In mRunScheduler.Keys
-                    If .DataType(key) = TreeDBClass.eDataType.eThread Then
+                    If .DataType(key) = TreeDBClass.eDataType.Thread Then
                         Dim work As TreeDBClass = .Thread(key)
                         If work.Exists("Tag") Then
                             If work.DataValue("Tag") = "ScheduleType" Then
@@ -687,7 +687,7 @@ Public Class FormMain
                                                      ":" & workConfig.Thread("txtIntervalMinute").DataValue("Text") &
                                                      ":" & workConfig.Thread("txtIntervalSecond").DataValue("Text")
                                     ' エントリー
-                                    Dim mData As DataClass = gSchedule.EntryJob(key, ScheduleClass.enumTimerType.TypeInteval,
+                                    Dim mData As DataClass = gSchedule.EntryJob(key, ScheduleClass.enumTimerType.Interval,
                                                                                 CStr(gSchedule.ChangeSecond(intervalString)))
                                     Dim outList As TreeDBClass
                                     outList = workConfig.Thread("lstOutInterval")
@@ -707,7 +707,7 @@ Public Class FormMain
                                             For Each key2 As String In .Keys
                                                 ' Each listed time gets a seconds part appended, so
                                                 ' a stored 09:15 becomes 09:15:00.
-                                                gSchedule.EntryJob(key, ScheduleClass.enumTimerType.TypeTime, .DataValue(key2) & ":00")
+                                                gSchedule.EntryJob(key, ScheduleClass.enumTimerType.FixedTime, .DataValue(key2) & ":00")
                                             Next
                                         End With
                                     End If
@@ -813,7 +813,7 @@ Public Class FormMain
     Private Function GetBatchKey(ByVal vName As String) As String
         With gConfig.Thread("Home").Thread("BatchList")
             For Each key As String In .Keys
-                If .DataType(key) = TreeDBClass.eDataType.eThread Then
+                If .DataType(key) = TreeDBClass.eDataType.Thread Then
                     Dim work As TreeDBClass
                     work = .Thread(key)
                     If work.DataValue("ThreadType") = "Node" Then
@@ -831,7 +831,7 @@ Public Class FormMain
         Try
             Me.mMsg.MessageOut("", "StartProc", "")
 
-            Dim mTempFolder As String = CreateTempFolder(TempFolderName.FileDragDropData)
+            Dim mTempFolder As String = CreateTempFolder(TempFolderName.FileList)
             ' The temporary list database is named after the ini file, so foo.ini gives
             ' foo_FileList.db.
             Me.mDbFilePath = Path.Combine(mTempFolder, Path.GetFileNameWithoutExtension(gIni.IniFileName) & "_FileList.db")

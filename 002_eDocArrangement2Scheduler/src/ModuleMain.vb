@@ -36,7 +36,7 @@ Module ModuleMain
                     Exit Sub
                 End If
 
-                If Not eDocArrangement2Lib.AppCommonClass.CheckProductIDWithInputForm(New eDocArrangement2Lib.AppCommonClass.ShowFormProductID(AddressOf ShowProductID), eDocArrangement2Lib.ModuleMain.gConfigInfo) Then
+                If Not eDocArrangement2Lib.AppCommonClass.CheckProductIDWithInputForm(New eDocArrangement2Lib.AppCommonClass.ShowFormProductID(AddressOf ShowProductID), eDocArrangement2Lib.ModuleMain.gConfigCommon) Then
                     Exit Sub
                 End If
 
@@ -66,7 +66,7 @@ Module ModuleMain
                 ' on to open the main window.
                 Try
                     Try
-                        BelvoRo.DocuWorks.WorkFolder = eDocArrangement2Lib.AppCommonClass.CreateTempFolder(eDocArrangement2Lib.AppCommonClass.TempFolderName.DocuWorksWork)
+                        BelvoRo.DocuWorks.WorkFolder = eDocArrangement2Lib.AppCommonClass.CreateTempFolder(eDocArrangement2Lib.AppCommonClass.TempFolderName.DocuWorksWorkFolder)
                     Catch ex As Exception
                         ErrorMessage(ex)
                     End Try
@@ -120,7 +120,7 @@ Module ModuleMain
     Public Function GetScheduleKey(ByVal vName As String) As String
         With eDocArrangement2Lib.ModuleMain.gConfigSchedule.Thread("Home")
             For Each key As String In .Keys
-                If .DataType(key) = eDocArrangement2Lib.TreeDBClass.eDataType.Link Then
+                If .DataType(key) = eDocArrangement2Lib.TreeDBClass.eDataType.Thread Then
                     With .Thread(key)
                         If .DataValue("Tag") = "ScheduleType" AndAlso vName = .DataValue("Text") Then
                             Return key

@@ -58,7 +58,7 @@ Public Class FormAnnoImport
         clsPoint.AddItem("左下")
         clsPoint.AddItem("右下")
 
-        clsPoint.BindData("左上", ComboBoxClass.SelectType.Text)
+        clsPoint.BindData("左上", ComboBoxClass.SelectType.text)
 
     End Sub
 

@@ -4,7 +4,7 @@ Public Class FormBatchSelector
     Inherits System.Windows.Forms.Form
     Private mTree As eDocArrangement2Lib.TreeViewSaveLoadForTreeDBClass
     Private WithEvents mCtrl As eDocArrangement2Lib.CtrlSaveLoadForTreeDBClass
-    Private mBatchList As New eDocArrangement2Lib.DataClass
+    Private mBatchList As New BelvoRo.Data.DataClass
     Private mRunStatus As Boolean = False
 
     Private Sub FormBatchSelector_Load(sender As Object, e As EventArgs) Handles Me.Load
@@ -63,7 +63,7 @@ Public Class FormBatchSelector
     Private Sub DispBatchListSub(ByVal aThread As TreeDBClass, ByVal aTreeNode As TreeNode, ByVal aBatchList As DataClass)
         With aThread
             For Each tKey In .Keys
-                If .DataType(tKey) = TreeDBClass.eDataType.eThread Then
+                If .DataType(tKey) = TreeDBClass.eDataType.Thread Then
                     With .Thread(tKey)
                         ' A thread tagged BatchType is a batch; one tagged FolderType is a folder
                         ' that gets both a tree node and a data thread of the same name.

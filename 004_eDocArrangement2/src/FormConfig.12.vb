@@ -18,9 +18,9 @@ Partial Public Class FormConfig
         objComboBoxClass = New eDocArrangement2Lib.ComboBoxClass(cboConvertXdwTargetFile)
         objComboBoxClass.AddItem("GroupFiles", "グループ内ファイル")
         objComboBoxClass.AddItem("FileName", "ファイルを指定する")
-        ' SelectType.Value makes BindData pick by key, so this default must be one of the keys
+        ' SelectType.selectedValue makes BindData pick by key, so this default must be one of the keys
         ' added just above. Change the two together.
-        objComboBoxClass.BindData("FileName", eDocArrangement2Lib.ComboBoxClass.SelectType.Value)
+        objComboBoxClass.BindData("FileName", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
         '変換先フィル名
         txtConvertXdwTargetFile.Text = "{%GET(FullPathFileName)}"
         '変換後フォルダ名
@@ -52,7 +52,7 @@ Partial Public Class FormConfig
 
         ' The JPEG and MRC groups share one combo box, so any of the seven keys may be the
         ' default.
-        objComboBoxClass.BindData("NORMAL", eDocArrangement2Lib.ComboBoxClass.SelectType.Value)
+        objComboBoxClass.BindData("NORMAL", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
 
         '定型サイズ指定
         objComboBoxClass = New eDocArrangement2Lib.ComboBoxClass(cboConvertXdwSizePattern)
@@ -62,7 +62,7 @@ Partial Public Class FormConfig
         objComboBoxClass.AddItem("NearSizeFit", "最も近い定型サイズにする (ページにフィット)")
         objComboBoxClass.AddItem("DefinitionSize", "指定のサイズにする (ページにフィット)")
         ' Must be one of the five size-rule keys above, matched exactly, case included.
-        objComboBoxClass.BindData("FITDEF", eDocArrangement2Lib.ComboBoxClass.SelectType.Value)
+        objComboBoxClass.BindData("FITDEF", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
 
         '定型サイズ
         objComboBoxClass = New eDocArrangement2Lib.ComboBoxClass(cboConvertXdwSizeSelect)
@@ -81,13 +81,13 @@ Partial Public Class FormConfig
         objComboBoxClass.AddItem("A5縦", "A5縦")
         objComboBoxClass.AddItem("B4縦", "B4縦")
         objComboBoxClass.AddItem("B5縦", "B5縦")
-        objComboBoxClass.BindData("A4", eDocArrangement2Lib.ComboBoxClass.SelectType.Value)
+        objComboBoxClass.BindData("A4", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
 
         '上書き
         objComboBoxClass = New eDocArrangement2Lib.ComboBoxClass(cboConvertXdwOverlap)
         objComboBoxClass.AddItem("AddSeqNo", "ファイル名に連番を付与する")
         objComboBoxClass.AddItem("OverWrite", "上書きする")
-        objComboBoxClass.BindData("AddSeqNo", eDocArrangement2Lib.ComboBoxClass.SelectType.Value)
+        objComboBoxClass.BindData("AddSeqNo", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
         'XDW変換後ファイル名の有効無効
         Call chkConvertXdwRename_CheckedChanged(chkConvertXdwRename, Nothing)
         'サイズ(異なるイメージの時に後続ファイルをリサイズする) の有効無効

@@ -159,7 +159,7 @@ Partial Public Class FormConfig
 
             ' The connection is opened per click and closed in Finally, so no handle to the file
             ' is kept between actions.
-            db = New SQLiteClass(ParseMacro(txtDatabaseUserDbPath.Text), SQLiteClass.enumClose.eClose)
+            db = New SQLiteClass(ParseMacro(txtDatabaseUserDbPath.Text))
 
             ' The statement is classified by trying table, then view, then index, and the first
             ' pattern that yields a name wins. Anything else, including forms such as "create
@@ -218,7 +218,7 @@ Partial Public Class FormConfig
             ' This appends one row to the list rather than reloading it. The row's text is objname
             ' and the subitems are keyed "Type" and "Sql", the same names
             ' InitializeControlOnDatabaseType gives the columns.
-            Dim lmsg As New ListViewMessage(livDatabaseDbTableSql, "", ListViewMessage.eListSequence.Add, -1)
+            Dim lmsg As New ListViewMessage(livDatabaseDbTableSql, "", ListViewMessage.eListSequence.Tail, -1)
             lmsg.NameOfMessage = "Name"
             msg.RegisterObject("DBテーブルリスト", livDatabaseDbTableSql.Name, lmsg)
             Dim lmsg1 As ListViewMessage = msg.GetObject("DBテーブルリスト", livDatabaseDbTableSql.Name)
@@ -256,7 +256,7 @@ Partial Public Class FormConfig
             handler.MessageControl = New MessageControlClass
 
             Dim appexe As New AppExecClass
-            db = New SQLiteClass(ParseMacro(txtDatabaseUserDbPath.Text), SQLiteClass.enumClose.eClose)
+            db = New SQLiteClass(ParseMacro(txtDatabaseUserDbPath.Text))
             Dim sqlcre As New SqlCreateClass(New SqlModuleSQLite, db)
 
             ' The list is cleared before reading, so the handler rebuilds every row from
@@ -268,7 +268,7 @@ Partial Public Class FormConfig
             With sqlcre
                 ' The condition on the sql column keeps entries with an empty definition out of
                 ' the list, so every listed row carries SQL that can be shown and reused.
-                .Block("and", "条件", "").AddOperator("sql", "!=", "", SqlCreateClass.enumDataType.eString, "")
+                .Block("and", "条件", "").AddOperator("sql", "!=", "", SqlCreateClass.enumDataType.T_STRING, "")
                 .Where = .Block("条件", "SqlBlockClassNullString", "").CreateWhere
             End With
             db.Read(sqlcre.CreateSelect,
@@ -291,7 +291,7 @@ Partial Public Class FormConfig
             Dim vSql As String = ""
 
             Dim appexe As New AppExecClass
-            db = New SQLiteClass(ParseMacro(txtDatabaseUserDbPath.Text), SQLiteClass.enumClose.eClose)
+            db = New SQLiteClass(ParseMacro(txtDatabaseUserDbPath.Text))
 
             'リストから行を取得
             With livDatabaseDbTableSql

@@ -187,7 +187,7 @@ Partial Public Class FormConfig
             For Each Name As String In Names
                 .AddItem(Name)
             Next
-            .BindData(Nothing, ComboBoxClass.SelectType.Value)
+            .BindData(Nothing, ComboBoxClass.SelectType.selectedValue)
         End With
         'ループ処理
         Dim List1 As New ArrayList
@@ -226,7 +226,7 @@ Partial Public Class FormConfig
             .AddItem(1, "ShiftJIS")
             .AddItem(2, "UTF-8")
             .AddItem(0, "自動判定")
-            .BindData(1, ComboBoxClass.SelectType.Value)
+            .BindData(1, ComboBoxClass.SelectType.selectedValue)
         End With
         '拡張コマンド区切り文字
         chkDecodeQrSplitMark.Checked = False

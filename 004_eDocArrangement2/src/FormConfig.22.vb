@@ -140,7 +140,7 @@ Partial Public Class FormConfig
                 vListMessage = New eDocArrangement2Lib.ListViewMessage( _
                                 livFolderDataList, _
                                 "", _
-                                eDocArrangement2Lib.ListViewMessage.eListSequence.PkeyAdd, _
+                                eDocArrangement2Lib.ListViewMessage.eListSequence.Tail, _
                                 -1)
                 ' "Name" is the same string given to the first column's Name in
                 ' InitializeControlOnFolderType.

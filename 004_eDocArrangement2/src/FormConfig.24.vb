@@ -86,7 +86,7 @@ Partial Public Class FormConfig
         lCombo.AddItem("SJIS")
         lCombo.AddItem("UTF-8")
         ' SJIS is the default character set until saved settings are loaded.
-        lCombo.BindData("SJIS", ComboBoxClass.SelectType.Value)
+        lCombo.BindData("SJIS", ComboBoxClass.SelectType.selectedValue)
 
         lList = New ArrayList
         With lList
@@ -217,7 +217,7 @@ Partial Public Class FormConfig
                 ' The entry is registered against this list view and keyed by the name typed
                 ' in.
                 .RegisterObject("GlobalData", livGlobalDataList.Name, _
-                                New ListViewMessage(livGlobalDataList, "", ListViewMessage.eListSequence.Bottom, -1) With {.NameOfMessage = "Name"})
+                                New ListViewMessage(livGlobalDataList, "", ListViewMessage.eListSequence.Tail, -1) With {.NameOfMessage = "Name"})
                 With CType(.GetObject("GlobalData", livGlobalDataList.Name), ListViewMessage)
                     If chkGlobalDataMultiLine.Checked Then
                         .SetSubItemMessage("MultiLine", "複数行")

@@ -31,7 +31,7 @@ Partial Class FormConfig
 
         ' "0" matches the key of the first item above. If the keys change, this value must change
         ' with them.
-        obj.BindData("0", ComboBoxClass.SelectType.SelectOnly)
+        obj.BindData("0", ComboBoxClass.SelectType.selectedValue)
 
         Me.txtIfCondition.Text = ""
         ' Changing Checked to True raises rdoIfError_CheckedChanged, which shows the count panel.

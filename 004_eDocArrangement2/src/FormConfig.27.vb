@@ -27,12 +27,12 @@ Partial Public Class FormConfig
         objCboImagingXdwColorForAppXdw.AddItem(CStr(1), "カラー")
         objCboImagingXdwColorForAppXdw.AddItem(CStr(0), "白黒")
         objCboImagingXdwColorForAppXdw.AddItem(CStr(2), "白黒高画質")
-        objCboImagingXdwColorForAppXdw.BindData(CStr(1), ComboBoxClass.SelectType.Key)
+        objCboImagingXdwColorForAppXdw.BindData(CStr(1), ComboBoxClass.SelectType.selectedValue)
 
         Dim objCboImagingXdwDpiTypeForAppXdw As New ComboBoxClass(cboImagingXdwDpiTypeForAppXdw)
         objCboImagingXdwDpiTypeForAppXdw.AddItem("指定する", "指定する")
         objCboImagingXdwDpiTypeForAppXdw.AddItem("元の解像度", "元の解像度")
-        objCboImagingXdwDpiTypeForAppXdw.BindData("指定する", ComboBoxClass.SelectType.Key)
+        objCboImagingXdwDpiTypeForAppXdw.BindData("指定する", ComboBoxClass.SelectType.selectedValue)
 
         ' The value is filled even when the box is disabled, so a resolution is already there if
         ' the user switches to specifying one.
@@ -42,14 +42,14 @@ Partial Public Class FormConfig
         objCboImagingXdwColorForImageXdw.AddItem(CStr(1), "カラー")
         objCboImagingXdwColorForImageXdw.AddItem(CStr(0), "白黒")
         objCboImagingXdwColorForImageXdw.AddItem(CStr(2), "白黒高画質")
-        objCboImagingXdwColorForImageXdw.BindData(CStr(1), ComboBoxClass.SelectType.Key)
+        objCboImagingXdwColorForImageXdw.BindData(CStr(1), ComboBoxClass.SelectType.selectedValue)
 
         Dim objCboImagingXdwDpiTypeForImageXdw As New ComboBoxClass(cboImagingXdwDpiTypeForImageXdw)
         objCboImagingXdwDpiTypeForImageXdw.AddItem("指定する", "指定する")
         objCboImagingXdwDpiTypeForImageXdw.AddItem("元の解像度", "元の解像度")
         ' Unlike the application list above, image-based documents default to the original
         ' resolution, so these defaults differ on purpose.
-        objCboImagingXdwDpiTypeForImageXdw.BindData("元の解像度", ComboBoxClass.SelectType.Key)
+        objCboImagingXdwDpiTypeForImageXdw.BindData("元の解像度", ComboBoxClass.SelectType.selectedValue)
 
         txtImagingXdwDpiForImageXdw.Text = "300"
 

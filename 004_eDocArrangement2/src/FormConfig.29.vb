@@ -24,7 +24,7 @@ Partial Class FormConfig
         cbm.AddItem("until", "以下の条件になるまで繰り返す")
         cbm.AddItem("count", "以下の回数繰り返す")
         ' "count" is the value key of the third entry above, not its display text.
-        cbm.BindData("count", eDocArrangement2Lib.ComboBoxClass.SelectType.Value)
+        cbm.BindData("count", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
 
         ' These resets leave every field empty and stop-on-error unchecked, whatever the previous
         ' node held.

@@ -134,7 +134,7 @@ Partial Public Class FormConfig
         With New eDocArrangement2Lib.ComboBoxClass(Me.cboBatchLogCharSet)
             .AddItem("SJIS")
             .AddItem("UTF-8")
-            .BindData("SJIS", eDocArrangement2Lib.ComboBoxClass.SelectType.Text)
+            .BindData("SJIS", eDocArrangement2Lib.ComboBoxClass.SelectType.text)
         End With
 
         Dim arrLogAppendType As ArrayList = New ArrayList

@@ -175,12 +175,12 @@ Partial Public Class FormConfig
         ' In Visual Basic a Nothing string compares equal to "", so an unset name also falls back
         ' to the main file list.
         If Me.mAddProcRefName = "" Then
-            comboTarget.BindData("MainFileList", eDocArrangement2Lib.ComboBoxClass.SelectType.ByKey)
+            comboTarget.BindData("MainFileList", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
         Else
             ' When an entry name is set, the pattern's capture group takes the text between the
             ' first "(" and the last ")", because ".+" is greedy. That text is matched against the
             ' display text, not the key.
-            comboTarget.BindData(eDocArrangement2Lib.CommonLibClass.GetStringWithRegEx(Me.mAddProcRefName, "\((.+)\)", RegexOptions.None), eDocArrangement2Lib.ComboBoxClass.SelectType.ByDisp)
+            comboTarget.BindData(eDocArrangement2Lib.CommonLibClass.GetStringWithRegEx(Me.mAddProcRefName, "\((.+)\)", RegexOptions.None), eDocArrangement2Lib.ComboBoxClass.SelectType.text)
         End If
 
         comboTarget = Nothing
@@ -190,7 +190,7 @@ Partial Public Class FormConfig
         comboGroup.AddItem("File", "なし(ファイル)")
         comboGroup.AddItem("Folder", "フォルダ")
         comboGroup.AddItem("RegExp", "フルパスの一部(正規表現)")
-        comboGroup.BindData("File", eDocArrangement2Lib.ComboBoxClass.SelectType.ByKey)
+        comboGroup.BindData("File", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
 
         ' Only the text is reset here. Whether the field is visible is left to the grouping
         ' combo's selection handler.
@@ -202,7 +202,7 @@ Partial Public Class FormConfig
         comboGroupOrder.AddItem("NaturalAscending", "昇順 (自然順)")
         comboGroupOrder.AddItem("Descending", "降順")
         comboGroupOrder.AddItem("NaturalDescending", "降順 (自然順)")
-        comboGroupOrder.BindData("Ascending", eDocArrangement2Lib.ComboBoxClass.SelectType.ByKey)
+        comboGroupOrder.BindData("Ascending", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
 
         Dim comboSortTarget As New eDocArrangement2Lib.ComboBoxClass(Me.cboLoopFileSortTarget)
         comboSortTarget.AddItem("File", "ファイル")
@@ -210,14 +210,14 @@ Partial Public Class FormConfig
         comboSortTarget.AddItem("RegExp", "フルパスの一部(正規表現)")
         comboSortTarget.AddItem("UpdateDate", "更新日")
         comboSortTarget.AddItem("CreateDate", "作成日")
-        comboSortTarget.BindData("File", eDocArrangement2Lib.ComboBoxClass.SelectType.ByKey)
+        comboSortTarget.BindData("File", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
 
         Dim comboSortOrder As New eDocArrangement2Lib.ComboBoxClass(Me.cboLoopFileSortOrder)
         comboSortOrder.AddItem("Ascending", "昇順")
         comboSortOrder.AddItem("NaturalAscending", "昇順 (自然順)")
         comboSortOrder.AddItem("Descending", "降順")
         comboSortOrder.AddItem("NaturalDescending", "降順 (自然順)")
-        comboSortOrder.BindData("Ascending", eDocArrangement2Lib.ComboBoxClass.SelectType.ByKey)
+        comboSortOrder.BindData("Ascending", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
 
         '各Controlを初期化
         Me.chkLoopFileSort.Checked = False

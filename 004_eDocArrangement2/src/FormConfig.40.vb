@@ -167,7 +167,7 @@ Partial Public Class FormConfig
                             Dim mMsg As MessageControlClass = New MessageControlClass()
                             mMsg.Form = Me
 
-                            Dim list As ListViewMessage = New ListViewMessage(livOcrAreaRectsList, String.Empty, ListViewMessage.eListSequence.Random, -1)
+                            Dim list As ListViewMessage = New ListViewMessage(livOcrAreaRectsList, String.Empty, ListViewMessage.eListSequence.Tail, -1)
                             list.NameOfMessage = "Name"
 
                             mMsg.RegisterObject("部分OCR矩形リスト", livOcrAreaRectsList.Name, list)
@@ -250,7 +250,7 @@ Partial Public Class FormConfig
             Dim listMsg As MessageControlClass = New MessageControlClass()
             listMsg.Form = Me
 
-            Dim list As ListViewMessage = New ListViewMessage(livOcrAreaRectsList, String.Empty, ListViewMessage.eListSequence.Random, -1)
+            Dim list As ListViewMessage = New ListViewMessage(livOcrAreaRectsList, String.Empty, ListViewMessage.eListSequence.Tail, -1)
             list.NameOfMessage = "Name"
 
             listMsg.RegisterObject("部分OCR矩形リスト", livOcrAreaRectsList.Name, list)
@@ -276,6 +276,85 @@ Partial Public Class FormConfig
         Catch ex As Exception
             ErrorMessage(ex)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' OCR読み取りの初期値。コンボボックスのキーはDocuWorksのOCRオプションの値
+    ''' </summary>
+    Private Sub InitializeControlOnOcrType(ByVal vNode As TreeNode)
+        '開き方
+        With New ComboBoxClass(cboOcrOpenReference)
+            .AddItem("{%DW_GET(OpenName)}")
+            Dim names As New ArrayList
+            mTreeCtrl.FindTagAllEnumerateNames("OpenXdwType", vNode.Parent, names)
+            For Each name As String In names
+                .AddItem(name)
+            Next
+            .BindData()
+        End With
+        'ページ
+        Dim loops As New ArrayList
+        mTreeCtrl.FindTagEnumerateNames("LoopXdwPageType", vNode.Parent, loops)
+        txtOcrPage.Text = If(loops.Count > 0, "{%DW_GET(PageLoopCount)}", "1")
+
+        '文字検出方法
+        rdoOcrTag.Checked = True
+        rdoOcrTag_CheckedChanged(Nothing, Nothing)
+        txtOcrStartTag.Text = ""
+        txtOcrEndTag.Text = ""
+        txtOcrRegexp.Text = ""
+        chkOcrGlobalMatch.Checked = False
+        chkOcrTextExtraction.Checked = False
+        chkOcrTextExtraction_CheckedChanged(Nothing, Nothing)
+        chkOcrSplitMark.Checked = False
+        chkOcrSplitMark_CheckedChanged(Nothing, Nothing)
+        txtOcrSplitData.Text = ""
+
+        'OCRオプション
+        BindOcrOption(cboOcrNoiseReduction, "1", {"0", "なし", "1", "標準", "2", "弱", "3", "強"})
+        BindOcrOption(cboOcrAutoDeskew, "1", {"0", "しない", "1", "する"})
+        BindOcrOption(cboOcrForm, "0", {"0", "自動", "1", "表", "2", "文章"})
+        BindOcrOption(cboOcrColumn, "0", {"0", "自動", "1", "横書き1段", "2", "横書き複数段", "3", "縦書き1段", "4", "縦書き複数段"})
+        BindOcrOption(cboOcrEngineLevel, "2", {"1", "速度優先", "2", "標準", "3", "精度優先"})
+        BindOcrOption(cboOcrInsertSpaceCharacter, "0", {"0", "しない", "1", "する"})
+        BindOcrOption(cboOcrHalfSizeChar, "0", {"0", "しない", "1", "英数字・空白を半角にする"})
+        BindOcrOption(cboOcrPriorityV9, "0", {"0", "なし", "1", "速度優先", "2", "認識精度優先"})
+        BindOcrOption(cboOcrPriorityV7, "0", {"0", "なし", "1", "速度優先", "2", "認識精度優先"})
+        BindOcrOption(cboOcrLanguageV7, "-1", {"-1", "自動", "0", "日本語", "1", "英語"})
+        BindOcrOption(cboOcrLanguageMixedRateV7, "1", {"1", "日本語が多い", "2", "英語が多い"})
+        chkOcrLanguagesV9Japanese.Checked = True
+        chkOcrLanguagesV9English.Checked = True
+        For Each chk As CheckBox In {chkOcrLanguagesV9SimplifiedChinese, chkOcrLanguagesV9TraditionalChinese, chkOcrLanguagesV9Thai, chkOcrLanguagesV9Korean,
+                                     chkOcrLanguagesV9Vietnamese, chkOcrLanguagesV9Indonesian, chkOcrLanguagesV9Malay, chkOcrLanguagesV9Tagalog}
+            chk.Checked = False
+        Next
+
+        '部分OCR（先頭列Xは行の表示、残りはサブアイテム名で引く）
+        With livOcrAreaRectsList
+            .Clear()
+            For Each col As String() In {New String() {"X", "X"}, New String() {"Y", "Y"}, New String() {"Width", "幅"}, New String() {"Height", "高さ"}}
+                With .Columns.Add(col(1))
+                    .Name = col(0)
+                    .Width = 60
+                End With
+            Next
+        End With
+        txtOcrAreaRectsX.Text = "0"
+        txtOcrAreaRectsY.Text = "0"
+        txtOcrAreaRectsWidth.Text = "0"
+        txtOcrAreaRectsHeight.Text = "0"
+    End Sub
+
+    ''' <summary>
+    ''' キーと表示を交互に並べた配列でコンボボックスを作り、aDefaultのキーを選ぶ
+    ''' </summary>
+    Private Sub BindOcrOption(ByVal aComboBox As ComboBox, ByVal aDefault As String, ByVal aKeyAndText As String())
+        With New ComboBoxClass(aComboBox)
+            For i As Integer = 0 To aKeyAndText.Length - 1 Step 2
+                .AddItem(aKeyAndText(i), aKeyAndText(i + 1))
+            Next
+            .BindData(aDefault, ComboBoxClass.SelectType.selectedValue)
+        End With
     End Sub
 
 End Class

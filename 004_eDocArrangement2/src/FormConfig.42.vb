@@ -63,7 +63,7 @@ Partial Class FormConfig
             .AddItem(0, "ページ最大サイズ")
             ' This 0 is the number given to ページ最大サイズ, which is the eleventh entry, so in this list
             ' a size's number and its position differ.
-            .BindData(0, eDocArrangement2Lib.ComboBoxClass.SelectType.Value)
+            .BindData(0, eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
         End With
 
         With New eDocArrangement2Lib.ComboBoxClass(cboOpenXdwOpenBinderColor)
@@ -85,7 +85,7 @@ Partial Class FormConfig
             .AddItem(15, "白")
             ' This 2 is the number of 青, which is also its position, because colour numbers run 0
             ' to 15 in list order.
-            .BindData(2, eDocArrangement2Lib.ComboBoxClass.SelectType.Value)
+            .BindData(2, eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
         End With
     End Sub
 

@@ -56,7 +56,7 @@ Partial Public Class FormConfig
         For Each vStr As String In vAnnoImageOpenNames
             vcbo.AddItem(vStr)
         Next
-        vcbo.BindData(Nothing, ComboBoxClass.SelectType.Text)
+        vcbo.BindData(Nothing, ComboBoxClass.SelectType.text)
         vcbo = Nothing
 
         vPageLoopList = New ArrayList()
@@ -79,7 +79,7 @@ Partial Public Class FormConfig
         vcbo2.AddItem("指定しない")
         vcbo2.AddItem("ページのdpiにあわせる")
         vcbo2.AddItem("指定する")
-        vcbo2.BindData("指定しない", ComboBoxClass.SelectType.Text)
+        vcbo2.BindData("指定しない", ComboBoxClass.SelectType.text)
         ' The default is filled in even though the box stays disabled until "指定する" is chosen.
         Me.txtPasteAnnoImageDpi.Text = "300"
 
@@ -88,7 +88,7 @@ Partial Public Class FormConfig
         vcbo3.AddItem("右上")
         vcbo3.AddItem("左下")
         vcbo3.AddItem("右下")
-        vcbo3.BindData("左上", ComboBoxClass.SelectType.Text)
+        vcbo3.BindData("左上", ComboBoxClass.SelectType.text)
 
         chkPasteAnnoImageHold.Checked = False
         chkPasteAnnoImageInside.Checked = True

@@ -62,7 +62,7 @@ Partial Public Class FormConfig
             For Each vOpenName As String In vOpenNames
                 .AddItem(vOpenName)
             Next
-            .BindData(Nothing, ComboBoxClass.SelectType.Value)
+            .BindData(Nothing, ComboBoxClass.SelectType.selectedValue)
         End With
 
         '現在のページを表現している文字列取得して、txtPasteAnnoQrPageのデフォルト値設定
@@ -87,7 +87,7 @@ Partial Public Class FormConfig
             .AddItem("右下")
             ' The default is chosen by value, so it must match one of the four corner strings
             ' added above exactly.
-            .BindData("左上", ComboBoxClass.SelectType.Value)
+            .BindData("左上", ComboBoxClass.SelectType.selectedValue)
         End With
         chkPasteAnnoQrHold.Checked = False
         chkPasteAnnoQrInside.Checked = True
@@ -100,7 +100,7 @@ Partial Public Class FormConfig
             .AddItem("M", "M(15%)")
             .AddItem("Q", "Q(25%)")
             .AddItem("H", "H(30%)")
-            .BindData("M", ComboBoxClass.SelectType.Value)
+            .BindData("M", ComboBoxClass.SelectType.selectedValue)
         End With
         txtPasteAnnoQrMargin.Text = "3"
         txtPasteAnnoQrDpi.Text = "96"

@@ -25,7 +25,7 @@ Partial Public Class FormConfig
             For Each mName As String In mOpenXdwTypeList
                 .AddItem(mName)
             Next
-            .BindData(Nothing, ComboBoxClass.SelectType.Auto_Check)
+            .BindData(Nothing, ComboBoxClass.SelectType.selectedValue)
         End With
 
         'ページ番号
@@ -50,7 +50,7 @@ Partial Public Class FormConfig
             .AddItem("左下")
             .AddItem("右下")
 
-            .BindData("左上", ComboBoxClass.SelectType.Auto_Check)
+            .BindData("左上", ComboBoxClass.SelectType.selectedValue)
         End With
 
         '左上指定なので初期値はチェックをはずしておく
@@ -95,7 +95,7 @@ Partial Public Class FormConfig
             ' Custom colours are added before BindData, so the default is picked from the full
             ' list.
             SetColorComboBoxCustom(mBorderColorCombo, vCurrnetPath, "\PasteAnnoRectType\cboPasteAnnoRectBorderColor")
-            .BindData(CStr(0), ComboBoxClass.SelectType.Auto_Check)
+            .BindData(CStr(0), ComboBoxClass.SelectType.selectedValue)
         End With
         '枠線の色変更イベント発生
         cboPasteAnnoRectBorderColor_SelectedIndexChanged(cboPasteAnnoRectBorderColor, Nothing)
@@ -129,7 +129,7 @@ Partial Public Class FormConfig
             .AddItem(CStr(16777215), "白")
 
             SetColorComboBoxCustom(mFillColorCombo, vCurrnetPath, "\PasteAnnoRectType\cboPasteAnnoRectFillColor")
-            .BindData(CStr(16777215), ComboBoxClass.SelectType.Auto_Check)
+            .BindData(CStr(16777215), ComboBoxClass.SelectType.selectedValue)
 
         End With
         '塗りつぶしの色変更イベント発生

@@ -41,7 +41,7 @@ Partial Public Class FormConfig
         For Each vOpenName As String In vOpenNames
             Call vOpenNamesComboCtrl.AddItem(vOpenName)
         Next
-        Call vOpenNamesComboCtrl.BindData(Nothing, ComboBoxClass.SelectType.None)
+        Call vOpenNamesComboCtrl.BindData(Nothing, ComboBoxClass.SelectType.selectedValue)
         vOpenNamesComboCtrl = Nothing
 
         '次ページコメントの表示

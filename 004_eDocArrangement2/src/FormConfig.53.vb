@@ -44,7 +44,7 @@ Partial Public Class FormConfig
                 'フォントを取得
                 livPasteAnnoTextFont.Items.Clear()
                 Dim messageControl As New MessageControlClass With {.Form = Me}
-                Dim listviewMessage As New ListViewMessage(livPasteAnnoTextFont, "", ListViewMessage.eListSequence.Vertical, -1)
+                Dim listviewMessage As New ListViewMessage(livPasteAnnoTextFont, "", ListViewMessage.eListSequence.Tail, -1)
                 listviewMessage.NameOfMessage = "Name"
                 messageControl.RegisterObject("FontProperty", livPasteAnnoTextFont.Name, listviewMessage)
                 ' The row names written here must match the keys read back by this handler and the

@@ -115,7 +115,7 @@ Partial Public Class FormConfig
                     .Form = Me
                 }
                 '一覧取込
-                Dim vList As New ListViewMessage(.livReadTextSkipList, "", ListViewMessage.eListSequence.Last, -1) With {
+                Dim vList As New ListViewMessage(.livReadTextSkipList, "", ListViewMessage.eListSequence.Tail, -1) With {
                     .NameOfMessage = "Name"
                 }
                 vMsg.RegisterObject("読み飛ばし条件", .livReadTextSkipList.Name, vList)
@@ -301,7 +301,7 @@ Partial Public Class FormConfig
         Dim vComboBoxClass As New ComboBoxClass(Me.cboReadTextSkipBehavior)
         vComboBoxClass.AddItem("Skip", "読み飛ばす")
         vComboBoxClass.AddItem("Read", "読み込む")
-        vComboBoxClass.BindData("Skip", ComboBoxClass.SelectType.Value)
+        vComboBoxClass.BindData("Skip", ComboBoxClass.SelectType.selectedValue)
 
         Dim List4 As New ArrayList
         List4.Add(New KeyValuePair(Of String, String)("SJIS", "SJIS"))

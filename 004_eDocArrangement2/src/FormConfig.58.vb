@@ -39,7 +39,6 @@ Partial Public Class FormConfig
     Friend WithEvents Label16 As Label
     Friend WithEvents SearchFilePanel1 As Panel
 
-    Private Property mMsg As eDocArrangement2Lib.MessageControlClass
 
     Private Sub btnSearchFileDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearchFileDel.Click
         Try
@@ -69,7 +68,7 @@ Partial Public Class FormConfig
 
             Dim msgControl As New eDocArrangement2Lib.MessageControlClass()
             msgControl.Form = Me
-            Dim newMessage As New ListViewMessage(livSearchFileFolderList, "", ListViewMessage.eListSequence.Ascending, -1)
+            Dim newMessage As New ListViewMessage(livSearchFileFolderList, "", ListViewMessage.eListSequence.Tail, -1)
             newMessage.NameOfMessage = "Folder"
             msgControl.RegisterObject("ファイル検索", livSearchFileFolderList.Name, newMessage)
 

@@ -106,7 +106,7 @@ Partial Public Class FormConfig
         uComboBox.AddItem("末尾")
         ' Selection here is by text, so this string must equal one of the texts added above.
         ' Otherwise nothing matches. The default position is the end.
-        uComboBox.BindData("末尾", ComboBoxClass.SelectType.Text)
+        uComboBox.BindData("末尾", ComboBoxClass.SelectType.text)
     End Sub
     ''' <summary>
     ''' PanelCloseXdw and SplitContainer1 are not created here and must already exist before this

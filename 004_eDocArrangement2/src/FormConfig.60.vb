@@ -45,7 +45,6 @@ Partial Public Class FormConfig
     Friend WithEvents SeqNumLabel85 As Label
     Friend WithEvents SeqNumPanel100 As Panel
     Friend WithEvents SeqNumLabel100 As Label
-    Private Property mMsg As MessageControlClass
 
     Private Sub InitializeControlOnSequentialNumberType(vNode As TreeNode)
 
@@ -86,7 +85,7 @@ Partial Public Class FormConfig
             .AddItem("11", "11月")
             .AddItem("12", "12月")
 
-            .BindData("1", ComboBoxClass.SelectType.Value)
+            .BindData("1", ComboBoxClass.SelectType.selectedValue)
         End With
 
         txtSeqNumber.Text = "1"
@@ -218,7 +217,7 @@ Partial Public Class FormConfig
                 ' The rows are kept ascending, and the third MessageOut argument joins unit and
                 ' timing. For example, a monthly reset on day 15 gives the unit caption, "_" and
                 ' "15".
-                .RegisterObject("リセット", livSeqNumberReset.Name, New ListViewMessage(livSeqNumberReset, "", ListViewMessage.eListSequence.ascending, -1) With {.NameOfMessage = "Unit"})
+                .RegisterObject("リセット", livSeqNumberReset.Name, New ListViewMessage(livSeqNumberReset, "", ListViewMessage.eListSequence.Tail, -1) With {.NameOfMessage = "Unit"})
                 With CType(.GetObject("リセット", livSeqNumberReset.Name), ListViewMessage)
                     If rdoSeqNumberResetYear.Checked = True Then
                         .SetSubItemMessage("Timing", cboSeqNumberResetYearInMonth.Text)

@@ -149,7 +149,7 @@ Partial Public Class FormConfig
             ' Reload from the database list node so the sequential-number node removed above is
             ' rebuilt from the new data. The old node reference is stale and must be looked up
             ' again afterwards.
-            tvsave.Load(n, TreeViewSaveLoadForTreeDBClass.eCreateMode.ReloadThis, True)
+            tvsave.Load(n, TreeViewSaveLoadForTreeDBClass.eCreateMode.Insert, True)
 
             '連番設定を選択
             TreeView1.SelectedNode = mTreeCtrl.GetNodeFromPath(mSequentialNumberListFullPathKey)

@@ -4,7 +4,6 @@ Imports BelvoRo.Data
 Partial Public Class FormConfig
     Inherits System.Windows.Forms.Form
 
-    Private Property mMsg As MessageControlClass
 
     ''' <summary>
     ''' Builds the replace-list panel and places it in SplitContainer1.Panel2.

@@ -364,7 +364,7 @@ Partial Class FormConfig
             .AddItem("EUC")
             .AddItem("JIS")
             ' SJIS is the default encoding, so a new open step starts with no BOM.
-            .BindData("SJIS", eDocArrangement2Lib.ComboBoxClass.SelectType.Value)
+            .BindData("SJIS", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
         End With
 
         Dim vCmb2 As New eDocArrangement2Lib.ComboBoxClass(Me.cboWriteTextNewLine)
@@ -374,7 +374,7 @@ Partial Class FormConfig
             .AddItem("CR")
             .AddItem("LF")
             ' The first item, meaning no line ending, is the default.
-            .BindData("なし", eDocArrangement2Lib.ComboBoxClass.SelectType.Value)
+            .BindData("なし", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
         End With
 
         ' Both buttons are set explicitly so the default is overwrite whatever state the previous

@@ -64,7 +64,7 @@ Partial Public Class FormConfig
                         ' are all numeric, so they get the comparison operators in
                         ' cboXdwGetAnnotationAttribute_SelectedIndexChanged.
                         AddBaseAttribute(aCombo)
-                        .BindData("Text", eDocArrangement2Lib.ComboBoxClass.SelectType.ST_VALUE)
+                        .BindData("Text", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
                     End With
 
                 Case "LINK"
@@ -74,7 +74,7 @@ Partial Public Class FormConfig
                         .AddItem("Caption", "リンクボタンのタイトル")
                         .AddItem("ForeColor", "文字色")
                         AddBaseAttribute(aCombo)
-                        .BindData("Caption", eDocArrangement2Lib.ComboBoxClass.SelectType.ST_VALUE)
+                        .BindData("Caption", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
                     End With
 
                 Case "STAMP"
@@ -85,7 +85,7 @@ Partial Public Class FormConfig
                         .AddItem("BottomField", "下欄のテキスト")
                         .AddItem("BorderColor", "線の色")
                         AddBaseAttribute(aCombo)
-                        .BindData("TopField", eDocArrangement2Lib.ComboBoxClass.SelectType.ST_VALUE)
+                        .BindData("TopField", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
                     End With
 
                 Case "FUSEN" '付箋アノテーション
@@ -98,7 +98,7 @@ Partial Public Class FormConfig
                         ' is not listed in either operator case, so choosing it leaves the
                         ' operator list as it was.
                         .AddItem("TextOnFusen", "付箋上のテキスト")
-                        .BindData("FillColorFusen", eDocArrangement2Lib.ComboBoxClass.SelectType.ST_VALUE)
+                        .BindData("FillColorFusen", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
                     End With
 
 
@@ -108,7 +108,7 @@ Partial Public Class FormConfig
                     With aCombo
                         .AddItem("BorderColor", "線の色")
                         AddBaseAttribute(aCombo)
-                        .BindData("BorderColor", eDocArrangement2Lib.ComboBoxClass.SelectType.ST_VALUE)
+                        .BindData("BorderColor", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
                     End With
 
 
@@ -119,7 +119,7 @@ Partial Public Class FormConfig
                         .AddItem("BorderColor", "線の色")
                         .AddItem("FillColor", "塗りつぶしの色")
                         AddBaseAttribute(aCombo)
-                        .BindData("BorderColor", eDocArrangement2Lib.ComboBoxClass.SelectType.ST_VALUE)
+                        .BindData("BorderColor", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
                     End With
 
                 Case "ARC"   '楕円アノテーション
@@ -129,7 +129,7 @@ Partial Public Class FormConfig
                         .AddItem("BorderColor", "線の色")
                         .AddItem("FillColor", "塗りつぶしの色")
                         AddBaseAttribute(aCombo)
-                        .BindData("BorderColor", eDocArrangement2Lib.ComboBoxClass.SelectType.ST_VALUE)
+                        .BindData("BorderColor", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
                     End With
 
                 Case "MARKER" 'マーカーアノテーション
@@ -138,7 +138,7 @@ Partial Public Class FormConfig
                     With aCombo
                         .AddItem("BorderColor", "線の色")
                         AddBaseAttribute(aCombo)
-                        .BindData("BorderColor", eDocArrangement2Lib.ComboBoxClass.SelectType.ST_VALUE)
+                        .BindData("BorderColor", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
                     End With
                 Case "OLE", "BITMAP", "POLYGON", "TITLE", "CUSTOM", "GROUP", "ALL" 'OLE、ビットマップ、ポリゴン、タイトルアノテーション,カスタムアノテーション、グループ、すべて
                     Me.chkXdwGetAnnotationSignEnabled.Enabled = True
@@ -152,7 +152,7 @@ Partial Public Class FormConfig
                         End If
                         ' The default "HorPos" comes from AddBaseAttribute, so that call must stay
                         ' ahead of BindData here.
-                        .BindData("HorPos", eDocArrangement2Lib.ComboBoxClass.SelectType.ST_VALUE)
+                        .BindData("HorPos", eDocArrangement2Lib.ComboBoxClass.SelectType.selectedValue)
                     End With
                 Case Else
                     ' Clearing Checked raises chkXdwGetAnnotationSignEnabled_CheckedChanged, which
@@ -239,7 +239,7 @@ Partial Public Class FormConfig
             mMessageControl.Form = Me
 
 
-            Dim mListViewMessage As New eDocArrangement2Lib.ListViewMessage(Me.livXdwGetAnnotationList, "", eDocArrangement2Lib.ListViewMessage.eListSequence.Ascending, -1)
+            Dim mListViewMessage As New eDocArrangement2Lib.ListViewMessage(Me.livXdwGetAnnotationList, "", eDocArrangement2Lib.ListViewMessage.eListSequence.Tail, -1)
             mListViewMessage.NameOfMessage = "Name"
             mMessageControl.RegisterObject("アノテーション取得条件", Me.livXdwGetAnnotationList.Name, mListViewMessage)
 

@@ -95,7 +95,7 @@ Partial Class FormConfig
             Dim objMessage As New MessageControlClass() With {
                 .Form = Me
             }
-            Dim objList As New ListViewMessage(Me.livCommandEnvVar, "", ListViewMessage.eListSequence.add, -1)
+            Dim objList As New ListViewMessage(Me.livCommandEnvVar, "", ListViewMessage.eListSequence.Tail, -1)
             ' "Name" is the same string as the first column's key set in
             ' InitializeControlOnCommandType.
             objList.NameOfMessage = "Name"

@@ -676,7 +676,7 @@ Partial Public Class FormConfig
                             ' Without this Clear, the Load below would add the reloaded children
                             ' next to the old ones.
                             mContextMenu.TreeNode.Nodes.Clear()
-                            sl.Load(mContextMenu.TreeNode, TreeViewSaveLoadForTreeDBClass.eCreateMode.Normal, False, "")
+                            sl.Load(mContextMenu.TreeNode, TreeViewSaveLoadForTreeDBClass.eCreateMode.Add, False, "")
                     End Select
 
                 Case "AddToolReplace"

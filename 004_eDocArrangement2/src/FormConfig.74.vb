@@ -171,14 +171,14 @@ Partial Public Class FormConfig
             .TreeData = aiT1
 
             If position = 0 Then
-                .Load(aiN1, TreeViewSaveLoadForTreeDBClass.eCreateMode.Before, True)
+                .Load(aiN1, TreeViewSaveLoadForTreeDBClass.eCreateMode.Insert, True)
             ElseIf position = 1 Then
-                .Load(aiN1, TreeViewSaveLoadForTreeDBClass.eCreateMode.After, True)
+                .Load(aiN1, TreeViewSaveLoadForTreeDBClass.eCreateMode.InsertAfter, True)
             Else
                 If mContextMenu.TreeNode.GetNodeCount(False) = 0 Then
-                    .Load(aiN1, TreeViewSaveLoadForTreeDBClass.eCreateMode.Inside, True)
+                    .Load(aiN1, TreeViewSaveLoadForTreeDBClass.eCreateMode.Add, True)
                 Else
-                    .Load(aiN1, TreeViewSaveLoadForTreeDBClass.eCreateMode.After, True)
+                    .Load(aiN1, TreeViewSaveLoadForTreeDBClass.eCreateMode.InsertAfter, True)
                 End If
             End If
         End With

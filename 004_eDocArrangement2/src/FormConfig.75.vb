@@ -186,7 +186,7 @@ Partial Public Class FormConfig
             ' This local instance hides the field mMsg, so the field is not touched here.
             Dim mMsg As New MessageControlClass
             mMsg.Form = Me
-            Dim lstMsg As New ListViewMessage(livArchiveTarget, "", ListViewMessage.eListSequence.Add, -1)
+            Dim lstMsg As New ListViewMessage(livArchiveTarget, "", ListViewMessage.eListSequence.Tail, -1)
             lstMsg.NameOfMessage = "Folder"
             mMsg.RegisterObject("ファイル検索", livArchiveTarget.Name, lstMsg)
             For Each Itm As ListViewItem In livArchiveTarget.Items
@@ -291,7 +291,7 @@ Partial Public Class FormConfig
             Dim UseBackSlash As Boolean = False
             If mSetting.ExistsOfPath(TargetPath) Then
                 With mSetting.ThreadOfPath(TargetPath)
-                    If .Exists("Checked") AndAlso .DataType("Checked") = TreeDBClass.eDataType.ConstString Then
+                    If .Exists("Checked") AndAlso .DataType("Checked") = TreeDBClass.eDataType.StringData Then
                         If .DataValue("Checked") = "True" Then
                             UseBackSlash = True
                         End If

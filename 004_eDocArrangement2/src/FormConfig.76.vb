@@ -10,6 +10,8 @@ Partial Public Class FormConfig
     Private mSt As StringTokenizerOfeDocArrangementClass
     ''' <summary>文字列解析クラス</summary>
     Private mParse As ParseOfeDocArrangementClass
+    ''' <summary>設定画面用のマクロ（GET_GLOBAL_DATA等）</summary>
+    Private mAppMacro As AppMacroInConfigClass
 
 
     ''' <summary>
@@ -19,7 +21,7 @@ Partial Public Class FormConfig
     ''' <remarks>20210205</remarks>
     Private Sub ReplaceUnicodeYenToBackSlash(aData As TreeDBClass)
         For Each CurrentKey As String In aData.Keys
-            If aData.DataType(CurrentKey) = TreeDBClass.eDataType.eValue Then
+            If aData.DataType(CurrentKey) = TreeDBClass.eDataType.StringData Then
                 If CurrentKey = "Type" AndAlso aData.DataValue(CurrentKey) = "TextBox" Then
                     aData.DataValue("Text") = aData.DataValue("Text").Replace("\u00a5", "¥")
                 End If
@@ -70,7 +72,7 @@ Partial Public Class FormConfig
                 If CurrentKey = "String" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent.Name = livLocalDataList.Name Then
                     aData.DataValue(CurrentKey) = aData.DataValue(CurrentKey).Replace("\u00a5", "¥")
                 End If
-            ElseIf aData.DataType(CurrentKey) = TreeDBClass.eDataType.eThread Then
+            ElseIf aData.DataType(CurrentKey) = TreeDBClass.eDataType.Thread Then
                 'スレッドならその子もチェックする
                 ReplaceUnicodeYenToBackSlash(aData.Thread(CurrentKey))
             End If
@@ -88,7 +90,7 @@ Partial Public Class FormConfig
         If mSetting.Exists("Home") AndAlso mSetting.Thread("Home").Exists("SequentialNumberList") Then
             Dim lSeqSetting As TreeDBClass = mSetting.Thread("Home").Thread("SequentialNumberList")
             For Each lKey As String In lSeqSetting.Keys
-                If lSeqSetting.DataType(lKey) = TreeDBClass.eDataType.eThread Then
+                If lSeqSetting.DataType(lKey) = TreeDBClass.eDataType.Thread Then
                     Dim lChild As TreeDBClass = lSeqSetting.Thread(lKey)
                     ' Only children tagged SequentialNumberType carry a sequence-number setting.
                     If lChild.Exists("Tag") AndAlso lChild.DataValue("Tag") = "SequentialNumberType" Then
@@ -168,7 +170,7 @@ Partial Public Class FormConfig
         mSequentialNoSaveMessageFlags.Clear()
         lSeqSetting = mSetting.Thread("Home").Thread("SequentialNumberList")
         For Each lKey As String In lSeqSetting.Keys
-            If lSeqSetting.DataType(lKey) = TreeDBClass.eDataType.eThread Then
+            If lSeqSetting.DataType(lKey) = TreeDBClass.eDataType.Thread Then
                 Dim lChild As TreeDBClass = lSeqSetting.Thread(lKey)
                 If lChild.Exists("Tag") Then
                     If lChild.DataValue("Tag") = "SequentialNumberType" Then

@@ -1,6 +1,6 @@
 Option Strict On
 
-Imports eDocArrangement2Lib.DataClass
+Imports BelvoRo.Data.DataClass
 Imports eDocArrangement2Lib.PaperClass
 Imports eDocArrangement2Lib.ConvertClass
 Imports eDocArrangement2Lib.TextClass

@@ -118,7 +118,7 @@ Partial Public Class FormConfig
         'ロード
         If mSettingTool IsNot Nothing Then
             tTreeSaveLoad.TreeData = mSettingTool
-            tTreeSaveLoad.Load(Nothing, TreeViewSaveLoadForTreeDBClass.eCreateMode.Normal, False, "ToolHome")
+            tTreeSaveLoad.Load(Nothing, TreeViewSaveLoadForTreeDBClass.eCreateMode.Add, False, "ToolHome")
         End If
 
         '無ければ初期設定

@@ -88,7 +88,7 @@ Partial Public Class FormConfig
         Dim ctl1 As New ComboBoxClass(cboConvertPdfTargetFile)
         ctl1.AddItem("GroupFiles", "グループ内ファイル")
         ctl1.AddItem("FileName", "ファイルを指定する")
-        ctl1.BindData("FileName", ComboBoxClass.SelectType.None)
+        ctl1.BindData("FileName", ComboBoxClass.SelectType.selectedValue)
         txtConvertPdfTargetFile.Text = "{%GET(FullPathFileName)}"
 
         lblConvertPdfToFolder.Text = "変換先フォルダ"
@@ -109,13 +109,13 @@ Partial Public Class FormConfig
         ctl2.AddItem("LOSSLESS", "劣化無し圧縮")
         ctl2.AddItem("HIGHQUALITY", "高画質(JPEG)")
         ctl2.AddItem("HIGHCOMPRESS", "高圧縮(JPEG)")
-        ctl2.BindData("NORMAL", ComboBoxClass.SelectType.None)
+        ctl2.BindData("NORMAL", ComboBoxClass.SelectType.selectedValue)
 
         Dim ctl7 As New ComboBoxClass(cboConvertPdfDpi)
         ' Key and display text are the same string here, so the value kept is the visible wording.
         ctl7.AddItem("自動", "自動")
         ctl7.AddItem("指定する", "指定する")
-        ctl7.BindData("自動", ComboBoxClass.SelectType.None)
+        ctl7.BindData("自動", ComboBoxClass.SelectType.selectedValue)
         ' This default applies whichever DPI option is selected.
         txtConvertPdfDpi.Text = "200"
 
@@ -124,13 +124,13 @@ Partial Public Class FormConfig
         ctl5.AddItem("256色グレースケール", "256色グレースケール")
         ctl5.AddItem("白黒高画質", "白黒高画質 (ディザリング)")
         ctl5.AddItem("白黒", "白黒")
-        ctl5.BindData("しない", ComboBoxClass.SelectType.None)
+        ctl5.BindData("しない", ComboBoxClass.SelectType.selectedValue)
 
         Dim ctl3 As New ComboBoxClass(cboConvertPdfSizePattern)
         ctl3.AddItem("FIT", "イメージと同じ大きさにする")
         ctl3.AddItem("NearSizeFit", "最も近い定型サイズにする (ページにフィット)")
         ctl3.AddItem("DefinitionSize", "指定のサイズにする (ページにフィット)")
-        ctl3.BindData("NearSizeFit", ComboBoxClass.SelectType.None)
+        ctl3.BindData("NearSizeFit", ComboBoxClass.SelectType.selectedValue)
 
         Dim ctl4 As New ComboBoxClass(cboConvertPdfSizeSelect)
         ctl4.AddItem("A3", "A3")
@@ -150,12 +150,12 @@ Partial Public Class FormConfig
         ctl4.AddItem("B5縦", "B5縦")
 
         ' The chosen size only matters while the pattern is DefinitionSize.
-        ctl4.BindData("A4", ComboBoxClass.SelectType.None)
+        ctl4.BindData("A4", ComboBoxClass.SelectType.selectedValue)
 
         Dim ctlPlus As New ComboBoxClass(cboConvertPdfOverlap)
         ctlPlus.AddItem("AddSeqNo", "ファイル名に連番を付与する")
         ctlPlus.AddItem("OverWrite", "上書きする")
-        ctlPlus.BindData("AddSeqNo", ComboBoxClass.SelectType.None)
+        ctlPlus.BindData("AddSeqNo", ComboBoxClass.SelectType.selectedValue)
 
         ' Setting Checked to False above raises CheckedChanged only if the value changed, so the
         ' handlers are called directly to bring the dependent controls into line either way.

@@ -17,7 +17,7 @@ Partial Public Class FormConfig
             'キー一覧取得
             For Each Key In .Keys
                 'データ項目の場合
-                If (.DataType(Key) = TreeDBClass.eDataType.EDT_DATA) Then
+                If (.DataType(Key) = TreeDBClass.eDataType.StringData) Then
                     '項目タイプの設定を変更 2020/08/13
                     If Key = "Type" AndAlso .DataValue(Key) = "TextBox" Then
                         ' Keeps what follows a leading \root, e.g. \root\Home\A\ gives \Home\A\.
@@ -182,7 +182,7 @@ Partial Public Class FormConfig
 
                 ' Nested nodes are reached through Accept with this method as callback, so the
                 ' checks above run again for them.
-                ElseIf .DataType(Key) = TreeDBClass.eDataType.EDT_THREAD Then
+                ElseIf .DataType(Key) = TreeDBClass.eDataType.Thread Then
                     .Thread(Key).Accept(CallBack)
                 End If
             Next

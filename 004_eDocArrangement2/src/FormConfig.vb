@@ -78,7 +78,7 @@ Partial Public Class FormConfig
                 ' The subitem names set below ("File", "UnderFolder", "WithOutFile",
                 ' "WithOutSearchFolder") must match the column Names and the keys read back in
                 ' livArchiveTarget_SelectedIndexChanged.
-                .RegisterObject("ファイル検索", livArchiveTarget.Name, New ListViewMessage(livArchiveTarget, "", ListViewMessage.eListSequence.Addlast, -1) With {.NameOfMessage = "Folder"})
+                .RegisterObject("ファイル検索", livArchiveTarget.Name, New ListViewMessage(livArchiveTarget, "", ListViewMessage.eListSequence.Tail, -1) With {.NameOfMessage = "Folder"})
 
                 With CType(vMsg.GetObject("ファイル検索", livArchiveTarget.Name), ListViewMessage)
                     .SetSubItemMessage("File", txtArchiveTargetFile.Text)
@@ -287,7 +287,7 @@ Partial Public Class FormConfig
         With New ComboBoxClass(cboArchiveEncoding)
             .AddItem("SJIS", "SJIS")
             .AddItem("UTF-8", "UTF-8")
-            .BindData("SJIS", ComboBoxClass.SelectType.Value)
+            .BindData("SJIS", ComboBoxClass.SelectType.selectedValue)
         End With
 
         ' The handlers are called directly to bring the password box and the empty-folder

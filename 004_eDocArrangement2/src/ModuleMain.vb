@@ -54,7 +54,7 @@ Module ModuleMain
                 ' The Finally shuts down the resident STA thread even if the main window throws.
                 Try
                     Try
-                        DocuWorks.WorkFolder = AppCommonClass.CreateTempFolder(AppCommonClass.TempFolderName.fnameDocuWorksWorkFolder)
+                        DocuWorks.WorkFolder = AppCommonClass.CreateTempFolder(AppCommonClass.TempFolderName.DocuWorksWorkFolder)
                     Catch ex As System.Exception
                         ErrorMessage(ex)
                     End Try

@@ -79,7 +79,7 @@ Public Class ServiceMain
                                 If vTH_HomeType.DataType("chkDoNotOutputEventLog") = TreeDBClass.eDataType.Thread Then
                                     Dim vTH_CheckBox As TreeDBClass = vTH_HomeType.Thread("chkDoNotOutputEventLog")
                                     If vTH_CheckBox.Exists("Checked") Then
-                                        If vTH_CheckBox.DataType("Checked") = TreeDBClass.eDataType.Item Then
+                                        If vTH_CheckBox.DataType("Checked") = TreeDBClass.eDataType.StringData Then
                                             If vTH_CheckBox.DataValue("Checked") = "True" Then
                                                 mWriteRunTimeErrorToEventLog = True
                                             End If
@@ -92,7 +92,7 @@ Public Class ServiceMain
                 End If
             End If
 
-            Dim vWatchingFilePath As String = IO.Path.Combine(AppCommonClass.CreateTempFolderInAllusers(AppCommonClass.TempFolderName.TempFolderWatching), "watching.db")
+            Dim vWatchingFilePath As String = IO.Path.Combine(AppCommonClass.CreateTempFolderInAllusers(AppCommonClass.TempFolderName.CommonData), "watching.db")
             mLockWatching = New LockDbClass(vWatchingFilePath)
             ' Fails while another process holds watching.db. The file sits in the AllUsers temp
             ' folder, so the lock also covers other logged-on users.
@@ -148,7 +148,7 @@ Public Class ServiceMain
             End Try
             Try
                 'DocuWorks.WorkFolder設定
-                BelvoRo.DocuWorks.WorkFolder = AppCommonClass.CreateTempFolder(AppCommonClass.TempFolderName.TempFolderUseInDocuWorks)
+                BelvoRo.DocuWorks.WorkFolder = AppCommonClass.CreateTempFolder(AppCommonClass.TempFolderName.DocuWorksWorkFolder)
             Catch ex As Exception
                 WriteEventLogError(ex)
             End Try
@@ -450,7 +450,7 @@ Public Class ServiceMain
             End With
 
 
-            vTempFolder = AppCommonClass.CreateTempFolder(AppCommonClass.TempFolderName.TempFolderParent)
+            vTempFolder = AppCommonClass.CreateTempFolder(AppCommonClass.TempFolderName.FileList)
             ' The name follows the ini file, for example "abc.ini" gives "abc_FileList.db".
             mDbFilePath = Path.Combine(vTempFolder, Path.GetFileNameWithoutExtension(gIni.IniFileName) & "_FileList.db")
 

@@ -81,7 +81,7 @@ Public Class AppArchiveClass
 
             mMsg.MessageOut(FormatMessage("処理開始"), "正常")
 
-            mSQL = New SQLiteClass(mDbFilePath, BaseDatabase.enumLogMode.clear)
+            mSQL = New SQLiteClass(mDbFilePath)
             ' The primary key allows one row per FullPath and RelativePath pair. AddList is always
             ' guarded by ExistList to avoid a key violation.
             If mSQL.ExistsTable("FileList") = False Then

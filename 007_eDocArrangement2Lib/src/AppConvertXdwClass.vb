@@ -765,7 +765,7 @@ Public Class AppConvertXdwClass
       Dim encd As System.Text.Encoding = BelvoRo.Text.Ude.DetectEncoding(aFilePath)
       ' When detection fails, the system default ANSI encoding is used.
       If encd Is Nothing Then encd = System.Text.Encoding.Default
-      Using aObj As New BelvoRo.FileStreamClass
+      Using aObj As New FileStreamClass
         aObj.Encoding = encd
         aObj.Read(aFilePath)
         'ツリー構造をクラスで表現

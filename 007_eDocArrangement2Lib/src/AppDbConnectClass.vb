@@ -62,7 +62,7 @@ Public Class AppDbConnectClass
             If System.IO.File.Exists(lDbFilePath) = False Then
                 CreateDatabase(lDbFilePath, lDefine.Thread("DatabaseType"))
             End If
-            Dim lSQLite As SQLiteClass = New SQLiteClass(lDbFilePath, BelvoRo.Data.AppDataBaseClass.SESSION_RIGHT.ReadAndWrite)
+            Dim lSQLite As SQLiteClass = New SQLiteClass(lDbFilePath)
             mData.AddObjectByName(mCurrent.Parent.DataValue("Text"), lSQLite, AppDataManagerClass.enumObjectTypeByName.SQLiteClass)
             ' A transaction begun here is still open when the step returns.
             If mCurrent.Thread("chkDbConnectTransactionStart").DataValue("Checked") = "True" Then
@@ -83,7 +83,7 @@ Public Class AppDbConnectClass
     Private Sub CreateDatabase(ByVal aDbFilePath As String, ByVal aDbSetting As TreeDBClass)
         ' Creates the parent folders so the database file can be created there.
         System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(aDbFilePath))
-        Dim lDb As SQLiteClass = New SQLiteClass(aDbFilePath, BelvoRo.Data.AppDataBaseClass.SESSION_RIGHT.ReadAndWrite)
+        Dim lDb As SQLiteClass = New SQLiteClass(aDbFilePath)
         mMsg.MessageOut(FormatMessage(String.Format("DB接続 : データベースファイルが存在しないため新規作成します。({0})", aDbFilePath)), "正常", "")
         With aDbSetting.Thread("livDatabaseDbTableSql").Thread("ListViewItem")
             ' Statements run in key order. A failing one stops the rest and leaves a partly built

@@ -660,6 +660,7 @@ Public Class AppExecClass
         Try
             ' All calls share one tokenizer, so each call replaces the text of the previous one.
             mSt.Clear()
+            mSt.EscapeMode = False
             mSt.Text = vText
             Return mParse.Entry
         Catch ex As AppException

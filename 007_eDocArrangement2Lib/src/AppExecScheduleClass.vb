@@ -147,7 +147,7 @@ Public Class AppExecScheduleClass
                     ' folder, not to the schedule as a whole.
                     Dim fileCount As Integer = 0
                     ' Subfolders are searched only when the folder's setting is "する".
-                    Dim searchOpt As SearchOption = SearchOption.GlobSearch Or If(underFolder, SearchOption.RecurseSearch, CType(0, SearchOption))
+                    Dim searchOpt As Library.IO.SearchOption = Library.IO.SearchOption.TargetFile Or If(underFolder, Library.IO.SearchOption.AllFolders, Library.IO.SearchOption.TopFolderOnly)
                     ' 2024/10/21 ファイル名に"."を含む場合は、大文字小文字を含めた同名ファイルパスを列挙しない設定でファイルを列挙する
                     Dim fileInfos As IEnumerable(Of BelvoRo.InOut.Folder.FileInfo) = Folder.EnumerateGlobFileInfos(rootFolder, file, searchOpt, Nothing)
                     If Path.FileNameContainsDotToken(rootFolder) Then

@@ -63,7 +63,7 @@ End Sub
 
 Private Sub CreateDatabase()
 
-  mSQL = New SQLiteClass(mDbFilePath, SQLiteClass.enumAccessMode.Create)
+  mSQL = New SQLiteClass(mDbFilePath)
 
   '■必要なテーブル（ProcNo）が無ければ作成
   If Not mSQL.ExistsTable(TABLE_PROC_NO) Then

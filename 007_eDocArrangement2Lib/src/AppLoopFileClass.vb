@@ -475,15 +475,15 @@ Public Class AppLoopFileClass
                          ' Group1 is filled only for RegExp grouping, because Folder grouping uses
                          ' Path directly.
                          If GroupTypeRegExp.Length > 0 Then
-                             .PushItemAndValue("Group1", CommonLibClass.GetStringWithRegEx(sTarget, GroupTypeRegExp, RegexOptions.None), Data.SqlCreateClass.enumDataType.T_STRING)
+                             .PushItemAndValue("Group1", CommonLibClass.GetStringWithRegEx(sTarget, GroupTypeRegExp, RegexOptions.None), SqlCreateClass.enumDataType.T_STRING)
 
                          Else
-                             .PushItemAndValue("Group1", "", Data.SqlCreateClass.enumDataType.T_STRING)
+                             .PushItemAndValue("Group1", "", SqlCreateClass.enumDataType.T_STRING)
                          End If
 
 
                          If SortTypeRegExp.Length > 0 Then
-                             .PushItemAndValue("Group2", CommonLibClass.GetStringWithRegEx(sTarget, SortTypeRegExp, RegexOptions.None), Data.SqlCreateClass.enumDataType.T_STRING)
+                             .PushItemAndValue("Group2", CommonLibClass.GetStringWithRegEx(sTarget, SortTypeRegExp, RegexOptions.None), SqlCreateClass.enumDataType.T_STRING)
 
                          Else
                              If SortTarget = "UpdateDate" OrElse SortTarget = "CreateDate" Then
@@ -494,11 +494,11 @@ Public Class AppLoopFileClass
                                  ' order in Group2 matches time order. .NET returns a fixed
                                  ' earliest placeholder time for a missing file instead of
                                  ' throwing, so such rows sort first when ascending.
-                                 .PushItemAndValue("Group2", Format(File.GetLastWriteTime(StringLastCreatedForGroup), "yyyy/MM/dd HH:mm:ss"), Data.SqlCreateClass.enumDataType.T_STRING)
+                                 .PushItemAndValue("Group2", Format(File.GetLastWriteTime(StringLastCreatedForGroup), "yyyy/MM/dd HH:mm:ss"), SqlCreateClass.enumDataType.T_STRING)
                              ElseIf SortTarget = "CreateDate" Then
-                                 .PushItemAndValue("Group2", Format(File.GetCreationTime(StringLastCreatedForGroup), "yyyy/MM/dd HH:mm:ss"), Data.SqlCreateClass.enumDataType.T_STRING)
+                                 .PushItemAndValue("Group2", Format(File.GetCreationTime(StringLastCreatedForGroup), "yyyy/MM/dd HH:mm:ss"), SqlCreateClass.enumDataType.T_STRING)
                              Else
-                                 .PushItemAndValue("Group2", "", Data.SqlCreateClass.enumDataType.T_STRING)
+                                 .PushItemAndValue("Group2", "", SqlCreateClass.enumDataType.T_STRING)
                              End If
 
 
@@ -552,7 +552,7 @@ Public Class AppLoopFileClass
             .PushItem("*")
             'SQLを作成 と where
             With .Block("and", "条件", "")
-                .AddOperator("ProcNo", "=", mProcNo, Data.SqlCreateClass.enumDataType.T_NUMERIC, "")
+                .AddOperator("ProcNo", "=", mProcNo, SqlCreateClass.enumDataType.T_NUMERIC, "")
             End With
             .Where = .Block("条件", "SqlBlockClassNullString", "").CreateWhere()
             .OtherOption = "order by No asc"

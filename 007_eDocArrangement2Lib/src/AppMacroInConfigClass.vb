@@ -59,7 +59,7 @@ Public Class AppMacroInConfigClass
 
   '----------------------------------------------------------------------------------------
 
-  Public Function Macro(aMacroName As String, aArg As List(Of String)) As String
+  Public Overloads Function Macro(aMacroName As String, aArg As List(Of String)) As String
     Dim tGetText As String = ""
 
     If Macro(aMacroName, aArg, tGetText) Then

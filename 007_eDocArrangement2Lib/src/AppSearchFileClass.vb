@@ -71,8 +71,8 @@ Public Class AppSearchFileClass
                     End With
                 End If
 
-                Dim searchOption = InOut.SearchOption.Normalize Or
-                                   (If(underFolder, InOut.SearchOption.UnderFolder, 0))
+                Dim searchOption = Library.IO.SearchOption.TargetFile Or
+                                   (If(underFolder, Library.IO.SearchOption.AllFolders, Library.IO.SearchOption.TopFolderOnly))
 
                 Dim infos = InOut.Folder.EnumerateGlobFileInfos(folderPath, filePattern, searchOption, Nothing)
 

@@ -31,6 +31,8 @@ Public Class ExcelMacroClass
 		{"EXCEL_GET_CELL_ALIGNMENTS", Function(a0, a1, a2) ExcelGetCellAlignments(a0, a1, a2)},
 		{"EXCEL_GET_CELL_FORMULAS", Function(a0, a1, a2) ExcelGetCellFormulas(a0, a1, a2)},
 		{"EXCEL_GET_CELL_VALUES", Function(a0, a1, a2) ExcelGetCellValues(a0, a1, a2)},
+		{"EXCEL_SET_CELL_FORMATS", Function(a0, a1, a2) ExcelSetCellFormats(a0, a1, a2)},
+		{"EXCEL_SET_CELL_FORMATS_UD", Function(a0, a1, a2) ExcelSetCellFormatsUserData(a0, a1, a2)},
 		{"EXCEL_SET_CELL_ALIGNMENTS", Function(a0, a1, a2) ExcelSetCellAlignments(a0, a1, a2)},
 		{"EXCEL_SET_CELL_ALIGNMENTS_UD", Function(a0, a1, a2) ExcelSetCellAlignmentsUserData(a0, a1, a2)},
 		{"EXCEL_SET_CELL_FORMULAS", Function(a0, a1, a2) ExcelSetCellFormulas(a0, a1, a2)},

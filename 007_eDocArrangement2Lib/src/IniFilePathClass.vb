@@ -55,7 +55,7 @@ Public Class IniFilePathClass
     Public Function GetUserAppDataIniFilePath() As String
         Dim jUserFilePath As String '特定ユーザー専用のiniファイル格納場所
 
-        jUserFilePath = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData) & "\" & mCompanyName & "\" & mApplicationName & "\" & mIniFileName
+        jUserFilePath = IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData), mCompanyName, mApplicationName, mIniFileName)
 
         GetUserAppDataIniFilePath = jUserFilePath
 
@@ -64,7 +64,7 @@ Public Class IniFilePathClass
     Public Function GetAllUsersAppDataIniFilePath() As String
         Dim jAllUsersFilePath As String '全ユーザー共有のiniファイル格納場所
 
-        jAllUsersFilePath = System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData) & "\" & mCompanyName & "\" & mApplicationName & "\" & mIniFileName
+        jAllUsersFilePath = IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData), mCompanyName, mApplicationName, mIniFileName)
 
         GetAllUsersAppDataIniFilePath = jAllUsersFilePath
 
@@ -77,7 +77,7 @@ Public Class IniFilePathClass
     Public Function CreateFolderUserAppData()
         Dim jUserFilePath As String '特定ユーザー専用のiniファイル格納場所
 
-        jUserFilePath = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData) & "\" & mCompanyName & "\" & mApplicationName
+        jUserFilePath = IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData), mCompanyName, mApplicationName)
 
         IO.Directory.CreateDirectory(jUserFilePath)
 
@@ -89,7 +89,7 @@ Public Class IniFilePathClass
 
         Dim jAllUsersFilePath As String '全ユーザー共有のiniファイル格納場所
 
-        jAllUsersFilePath = System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData) & "\" & mCompanyName & "\" & mApplicationName
+        jAllUsersFilePath = IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData), mCompanyName, mApplicationName)
 
         IO.Directory.CreateDirectory(jAllUsersFilePath)
 
@@ -115,11 +115,11 @@ Public Class IniFilePathClass
         If mIniFileFolderPath = "" Then
             '実行ファイルのフォルダ
             mIniFileFolderPath = My.Application.Info.DirectoryPath
-            jIniFilePath = My.Application.Info.DirectoryPath & "\" & mIniFileName
+            jIniFilePath = IO.Path.Combine(My.Application.Info.DirectoryPath, mIniFileName)
         Else
 
             If AllUserMode AndAlso jAllUsersFilePath <> "" Then
-                If My.Computer.FileSystem.FileExists(jAllUsersFilePath & "\" & mCompanyName & "\" & mApplicationName & "\" & mIniFileName) Then
+                If My.Computer.FileSystem.FileExists(IO.Path.Combine(jAllUsersFilePath, mCompanyName, mApplicationName, mIniFileName)) Then
                     mIniFileFolderPath = jAllUsersFilePath
                     ' Nothing in this class sets it back to False, so it stays True on later calls
                     ' on this instance.
@@ -127,7 +127,7 @@ Public Class IniFilePathClass
                 End If
             End If
 
-            mIniFileFolderPath = mIniFileFolderPath + "\" & mCompanyName & "\" & mApplicationName
+            mIniFileFolderPath = IO.Path.Combine(mIniFileFolderPath, mCompanyName, mApplicationName)
             If My.Computer.FileSystem.DirectoryExists(mIniFileFolderPath) = False Then
                 My.Computer.FileSystem.CreateDirectory(mIniFileFolderPath)
             End If

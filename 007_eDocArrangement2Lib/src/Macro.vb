@@ -538,7 +538,7 @@ Public Class MacroMethod_StrConv
 
 		' The number is a VbStrConv value, and flags combine by adding. Example: 20 is Wide
 		' (4) plus Katakana (16).
-		Return StrConv(aArg(0), CType(aArg(1), Microsoft.VisualBasic.VbStrConv))
+		Return StrConv(aArg(0), CType(number, Microsoft.VisualBasic.VbStrConv))
 	End Function
 End Class
 

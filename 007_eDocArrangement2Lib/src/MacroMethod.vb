@@ -37,7 +37,7 @@ Public Class MacroMethod_ExcelSetCellValues
             Dim value As String = args(4)
 
             Dim saveLoad As eDocArrangement2Lib.DataSaveLoadClass = New eDocArrangement2Lib.DataSaveLoadClass()
-            Dim saveLoad2 As BelvoRo.Data.DataSaveLoadClass = New BelvoRo.Data.DataSaveLoadClass()
+            Dim saveLoad2 As DataSaveLoadClass = New DataSaveLoadClass()
             ' Excelオブジェクトを取得する
             Dim excel As BelvoRo.Excel.[Object] = mMacroClass.AppMacro.DataManager.GetExcel()
 
@@ -63,7 +63,7 @@ Public Class MacroMethod_ExcelSetCellValues
 
             mMacroClass.OutputMessage(String.Format("セル値を設定しました。 Excelブック識別子: {0}  シート名: {1}  セル範囲: {2}  セル値: {3}", bookKey, sheetName, range, value))
 
-        Catch ex As Exception When ex IsNot GetType(AppException)
+        Catch ex As Exception When ex.GetType IsNot GetType(AppException)
             Throw New AppException(String.Format("{0}マクロでエラーが発生しました。{1}", mMacroName, ex.Message))
         End Try
 
@@ -112,7 +112,7 @@ Public Class MacroMethod_ExcelSetCellValuesUserData
             Dim udKey As String = args(4)
 
             Dim saveLoad As DataSaveLoadClass = New DataSaveLoadClass()
-            Dim saveLoad2 As BelvoRo.Data.DataSaveLoadClass = New BelvoRo.Data.DataSaveLoadClass()
+            Dim saveLoad2 As DataSaveLoadClass = New DataSaveLoadClass()
             ' ユーザーデータをThreadデータに変換する
             Dim thread As BelvoRo.Data.DataClass = Nothing
             ' A blank name is rejected here, before any conversion work.
@@ -175,7 +175,7 @@ Public Class MacroMethod_ExcelSetCellValuesUserData
 
             mMacroClass.OutputMessage(String.Format("セル値を設定しました。 Excelブック識別子: {0}  シート名: {1}  セル範囲: {2}  セル値ユーザーデータ名: {3}", bookKey, sheetName, range, udKey))
 
-        Catch ex As Exception When ex IsNot GetType(AppException)
+        Catch ex As Exception When ex.GetType IsNot GetType(AppException)
             Throw New AppException(String.Format("{0}マクロでエラーが発生しました。{1}", mMacroName, ex.Message))
         End Try
 
@@ -224,7 +224,7 @@ Public Class MacroMethod_ExcelFindFirstEmptyRow
                 Throw New Exception(String.Format("開始行は1以上の整数を指定してください。 {0}", strStartRow))
             End If
             Dim saveLoad As DataSaveLoadClass = New DataSaveLoadClass()
-            Dim saveLoad2 As BelvoRo.Data.DataSaveLoadClass = New BelvoRo.Data.DataSaveLoadClass()
+            Dim saveLoad2 As DataSaveLoadClass = New DataSaveLoadClass()
             ' Excelオブジェクトを取得する
             Dim excel As BelvoRo.Excel.[Object] = mMacroClass.AppMacro.DataManager.GetExcel()
 
@@ -252,7 +252,7 @@ Public Class MacroMethod_ExcelFindFirstEmptyRow
 
             mMacroClass.OutputMessage(String.Format("空行を検索しました。 Excelブック識別子: {0}  シート名: {1}  セル範囲: {2}", bookKey, sheetName, range))
 
-        Catch ex As Exception When ex IsNot GetType(AppException)
+        Catch ex As Exception When ex.GetType IsNot GetType(AppException)
             Throw New AppException(String.Format("{0}マクロでエラーが発生しました。{1}", mMacroName, ex.Message))
         End Try
 
@@ -293,7 +293,7 @@ Public Class MacroMethod_ExcelSetActiveSheet
             Dim bookKey As String = If(args(0) = "#Key", args(1), mMacroClass.BookKey)
             Dim sheetName As String = args(2)
             Dim saveLoad As DataSaveLoadClass = New DataSaveLoadClass()
-            Dim saveLoad2 As BelvoRo.Data.DataSaveLoadClass = New BelvoRo.Data.DataSaveLoadClass()
+            Dim saveLoad2 As DataSaveLoadClass = New DataSaveLoadClass()
             ' Excelオブジェクトを取得する
             Dim excel As BelvoRo.Excel.[Object] = mMacroClass.AppMacro.DataManager.GetExcel()
 
@@ -314,7 +314,7 @@ Public Class MacroMethod_ExcelSetActiveSheet
 
             mMacroClass.OutputMessage(String.Format("アクティブシートを変更しました。 Excelブック識別子: {0}  シート名: {1}", bookKey, sheetName))
 
-        Catch ex As Exception When ex IsNot GetType(AppException)
+        Catch ex As Exception When ex.GetType IsNot GetType(AppException)
             Throw New AppException(String.Format("{0}マクロでエラーが発生しました。{1}", mMacroName, ex.Message))
         End Try
 
@@ -353,7 +353,7 @@ Public Class MacroMethod_ExcelSaveCsv
             Dim offSet As String = If(6 < aArg.Count, aArg(6), String.Empty)
 
             Dim saveLoad As DataSaveLoadClass = New DataSaveLoadClass()
-            Dim saveLoad2 As BelvoRo.Data.DataSaveLoadClass = New BelvoRo.Data.DataSaveLoadClass()
+            Dim saveLoad2 As DataSaveLoadClass = New DataSaveLoadClass()
             ' ユーザーデータをThreadデータに変換する
             Dim thread As BelvoRo.Data.DataClass = Nothing
             ' An empty name is allowed, and then thread stays Nothing. A name that is given but

@@ -51,7 +51,7 @@ Public Class MacroMethod_ExcelGetAllSheetNames
 			Dim sheetName As String = macroArg(2)
 
 			Dim dataSave As New DataSaveLoadClass
-			Dim saveLoadData As New BelvoRo.Data.DataSaveLoadClass
+			Dim saveLoadData As New DataSaveLoadClass
 			Dim excel As BelvoRo.Excel.[Object] = mMacroClass.AppMacro.DataManager.GetExcel()
 			Dim resultDataSheetNames As New BelvoRo.Data.DataClass
 			resultDataSheetNames = excel.GetSheetNames(bookKey)

@@ -56,7 +56,7 @@ Public Class MacroMethod_ExcelGetCellAlignments
 			Dim userDataCellAlignmentKey As String = macroArg(5)
 
 			Dim dataSave As New DataSaveLoadClass
-			Dim saveLoadData As New BelvoRo.Data.DataSaveLoadClass
+			Dim saveLoadData As New DataSaveLoadClass
 			Dim excel As BelvoRo.Excel.[Object] = mMacroClass.AppMacro.DataManager.GetExcel()
 			Dim resultDataCellAlignments As New BelvoRo.Data.DataClass
 			resultDataCellAlignments = excel.GetCellAlignments(bookKey, sheetName, cellRange, isAlignToLeft)

@@ -56,7 +56,7 @@ Public Class MacroMethod_ExcelGetCellFormulas
             Dim userDataKey As String = args.Item(5)
             '
             Dim appSaveLoad As New DataSaveLoadClass
-            Dim dataSaveLoad As New BelvoRo.Data.DataSaveLoadClass
+            Dim dataSaveLoad As New DataSaveLoadClass
             '
             Dim excel As BelvoRo.Excel.Object = mMacroClass.AppMacro.DataManager.GetExcel
             Dim resultData As New BelvoRo.Data.DataClass
@@ -96,7 +96,7 @@ Public Class MacroMethod_ExcelGetCellFormulas
                 Throw New Exception("内部モジュールの結果データにセル式のキーが存在しません。")
             End If
             mMacroClass.OutputMessage(String.Format("セル式を取得しました。 Excelブック識別子: {0}  シート名: {1}  セル範囲: {2}", key, sheetName, rangeName))
-        Catch ex As Exception When (ex IsNot GetType(AppException))
+        Catch ex As Exception When (ex.GetType IsNot GetType(AppException))
             Throw New AppException(String.Format("{0}マクロでエラーが発生しました。{1}", mMacroName, ex.Message))
         End Try
         '

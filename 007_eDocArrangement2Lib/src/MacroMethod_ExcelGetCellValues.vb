@@ -58,7 +58,7 @@ Public Class MacroMethod_ExcelGetCellValues
             Dim clearKey As String = If(6 < args.Count, args.Item(6), String.Empty)
             '
             Dim appSaveLoad As New DataSaveLoadClass
-            Dim dataSaveLoad As New BelvoRo.Data.DataSaveLoadClass
+            Dim dataSaveLoad As New DataSaveLoadClass
             '
             Dim clearDataClass As BelvoRo.Data.DataClass = Nothing
             ' A blank or whitespace clear key passes Nothing to GetCellValues. Any other value
@@ -111,7 +111,7 @@ Public Class MacroMethod_ExcelGetCellValues
                 Throw New Exception("内部モジュールの結果データにセル値のキーが存在しません。")
             End If
             mMacroClass.OutputMessage(String.Format("セル値を取得しました。 Excelブック識別子: {0}  シート名: {1}  セル範囲: {2}", key, sheetName, rangeName))
-        Catch ex As Exception When (ex IsNot GetType(AppException))
+        Catch ex As Exception When (ex.GetType IsNot GetType(AppException))
             Throw New AppException(String.Format("{0}マクロでエラーが発生しました。{1}", mMacroName, ex.Message))
         End Try
         '

@@ -53,7 +53,7 @@ Public Class MacroMethod_ExcelSetCellFormatsUserData
             Dim userDataKey As String = args.Item(4)
             '
             Dim appSaveLoad As New DataSaveLoadClass
-            Dim dataSaveLoad As New BelvoRo.Data.DataSaveLoadClass
+            Dim dataSaveLoad As New DataSaveLoadClass
             '
             Dim userDataClass As BelvoRo.Data.DataClass = Nothing
             ' A blank or whitespace name is rejected before user data is read.
@@ -99,7 +99,7 @@ Public Class MacroMethod_ExcelSetCellFormatsUserData
             End If
             '
             mMacroClass.OutputMessage(String.Format("書式文字列を設定しました。 Excelブック識別子: {0}  シート名: {1}  セル範囲: {2}  セル値ユーザーデータ名: {3}", key, sheetName, rangeName, userDataKey))
-        Catch ex As Exception When (ex IsNot GetType(AppException))
+        Catch ex As Exception When (ex.GetType IsNot GetType(AppException))
             Throw New AppException(String.Format("{0}マクロでエラーが発生しました。{1}", mMacroName, ex.Message))
         End Try
         '

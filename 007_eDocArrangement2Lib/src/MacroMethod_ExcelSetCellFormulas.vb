@@ -54,7 +54,7 @@ Public Class MacroMethod_ExcelSetCellFormulas
             Dim formula As String = args.Item(4)
             '
             Dim appSaveLoad As New DataSaveLoadClass
-            Dim dataSaveLoad As New BelvoRo.Data.DataSaveLoadClass
+            Dim dataSaveLoad As New DataSaveLoadClass
             '
             Dim excel As BelvoRo.Excel.Object = mMacroClass.AppMacro.DataManager.GetExcel
             Dim resultData As New BelvoRo.Data.DataClass
@@ -82,7 +82,7 @@ Public Class MacroMethod_ExcelSetCellFormulas
             End If
             '
             mMacroClass.OutputMessage(String.Format("式を設定しました。 Excelブック識別子: {0}  シート名: {1}  セル範囲: {2}  書式文字列: {3}", key, sheetName, rangeName, formula))
-        Catch ex As Exception When (ex IsNot GetType(AppException))
+        Catch ex As Exception When (ex.GetType IsNot GetType(AppException))
             Throw New AppException(String.Format("{0}マクロでエラーが発生しました。{1}", mMacroName, ex.Message))
         End Try
         '

@@ -301,7 +301,7 @@ Public Class MacroMethod_PdfDecodeQr
       lInfoUserData.AddData(CStr(lSuspected), "SuspectedRegionCount")
 
       Me.mMacroClass.OutputMessage(String.Format("QRコードを読み取りました。 PDFファイル識別子: {0}  ページ: {1}  件数: {2}", lPdfKey, lPagesStr, lTotalCount))
-    Catch ex As Exception When (ex IsNot GetType(AppException))
+    Catch ex As Exception When (ex.GetType IsNot GetType(AppException))
       Throw New AppException(String.Format("{0}マクロでエラーが発生しました。{1}", Me.mMacroName, ex.Message))
     End Try
 

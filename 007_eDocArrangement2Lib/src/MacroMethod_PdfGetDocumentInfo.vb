@@ -106,7 +106,7 @@ Public Class MacroMethod_PdfGetDocumentInfo
       End With
 
       Me.mMacroClass.OutputMessage(String.Format("文書情報を取得しました。 PDFファイル識別子: {0}  ページ数: {1}  バージョン: {2}", lPdfKey, lPages, lVer))
-    Catch ex As Exception When (ex IsNot GetType(AppException))
+    Catch ex As Exception When (ex.GetType IsNot GetType(AppException))
       Throw New AppException(String.Format("{0}マクロでエラーが発生しました。{1}", Me.mMacroName, ex.Message))
     End Try
 

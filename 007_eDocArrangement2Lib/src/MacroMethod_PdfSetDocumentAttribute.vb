@@ -53,7 +53,7 @@ Public Class MacroMethod_PdfSetDocumentAttribute
       Dim lValue = lParams(3)
 
       Dim lSaveLoad = New DataSaveLoadClass
-      Dim lHashTable = New BelvoRo.Data.DataSaveLoadClass
+      Dim lHashTable = New DataSaveLoadClass
 
       '--------------------------------------------------------------------
       ' PDF文書情報設定
@@ -82,7 +82,7 @@ Public Class MacroMethod_PdfSetDocumentAttribute
       End If
 
       Me.mMacroClass.OutputMessage(String.Format("文書属性を設定しました。 PDFファイル識別子: {0}  キー: {1}  値: {2}", lPdfKey, lKey, lValue))
-    Catch ex As Exception When (ex IsNot GetType(AppException))
+    Catch ex As Exception When (ex.GetType IsNot GetType(AppException))
       Throw New AppException(String.Format("{0}マクロでエラーが発生しました。{1}", Me.mMacroName, ex.Message))
     End Try
 

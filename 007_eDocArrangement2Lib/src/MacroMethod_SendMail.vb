@@ -159,9 +159,9 @@ Public Class MacroMethod_SendMail
 				Dim aSecureType As String = .Thread("cboMailServerSecureType").DataValue("SelectedValue")
 				' Any other secure type value leaves SecureType at the SmtpClass default.
 				If aSecureType = "STARTTLS" Then
-					aSmtp.SecureType = SmtpClass.SmtpSecureType.Explicit
+					aSmtp.SecureType = SmtpClass.SmtpSecureType.StartTLS
 				ElseIf aSecureType = "TLS/SSL" Then
-					aSmtp.SecureType = SmtpClass.SmtpSecureType.Implicit
+					aSmtp.SecureType = SmtpClass.SmtpSecureType.SmtpOverTLS
 				End If
 
 				' When the entry lacks this checkbox, it counts as unchecked.
@@ -199,11 +199,11 @@ Public Class MacroMethod_SendMail
 
 			' Port 465 rejects STARTTLS, and ports 25 or 587 reject implicit TLS/SSL. Other ports,
 			' and no encryption, pass these checks.
-			If aSmtp.Port = 465 AndAlso aSmtp.SecureType = SmtpClass.SmtpSecureType.Explicit Then
+			If aSmtp.Port = 465 AndAlso aSmtp.SecureType = SmtpClass.SmtpSecureType.StartTLS Then
 				Throw New Exception("ポート 465 を指定した時は STARTTLS を指定できません。SMTP over TLS/SSL を指定してください。")
 			End If
 			If aSmtp.Port = 25 OrElse aSmtp.Port = 587 Then
-				If aSmtp.SecureType = SmtpClass.SmtpSecureType.Implicit Then
+				If aSmtp.SecureType = SmtpClass.SmtpSecureType.SmtpOverTLS Then
 					Throw New Exception("ポート 25 または 587 を指定した時は SMTP over TLS/SSL を指定できません。STARTTLS を指定してください。")
 				End If
 			End If

@@ -4,6 +4,8 @@
 ''' their Sub methods test for.
 ''' </summary>
 Public Class MessageControlClass
+    ''' <summary>正常終了のメッセージを出力する名前</summary>
+    Public Const MSG_STATUS_NORMAL As String = "正常"
     Public Event eMessageOut(ByVal vName As String, ByVal vContorlName As String, ByVal vMessage As String)
     Public Event eError(ByVal vName As String, ByVal vContorlName As String, ByVal vMessage As String)
     Private mForm As System.Windows.Forms.Form

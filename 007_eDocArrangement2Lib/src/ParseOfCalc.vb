@@ -31,7 +31,7 @@ Public Class ParseOfCalc
             mToken = mStringTokenizer.Current
             Dim Value As String = Calc()
             ' Any tokens left after a complete expression are a syntax error.
-            XMatch(StringTokenizerOfCalc.TokenDef.eEND)
+            XMatch(StringTokenizerOfCalc.TokenDef.eEOF)
             'スタックをクリア
             mLevelStack.Clear()
             Return (Value)
@@ -100,11 +100,11 @@ Public Class ParseOfCalc
     End Function 'CalcList2 
 
     Private Function CalcList3() As String
-        If Match(StringTokenizerOfCalc.TokenDef.eLPAREN) Then
+        If Match(StringTokenizerOfCalc.TokenDef.eSOPEN) Then
             MoveNext()
             mLevelStack.Push(New Stack())
             Dim Value As String = CalcList1()
-            XMatch(StringTokenizerOfCalc.TokenDef.eRPAREN)
+            XMatch(StringTokenizerOfCalc.TokenDef.eSCLOSE)
             Dim tmp As Decimal
             tmp = CType(mLevelStack.Peek(), Stack).Pop
             mLevelStack.Pop()

@@ -41,6 +41,7 @@ Public Class ParseOfeDocArrangementClass
     ''' than one entry.
     ''' </summary>
     Private mEscape As Stack(Of String)
+    Private mEscapeDepth As Integer
     Private mFileLoopExecute As FileLoopExecuteDelegate
 
     Public Property StringTokenizer As StringTokenizerOfeDocArrangementClass
@@ -115,7 +116,7 @@ Public Class ParseOfeDocArrangementClass
     ''' operator. With no pushed status only the terminal token ends the list.
     ''' </summary>
     Private Function GetConditionByStatus() As Boolean
-        If Match(StringTokenizerOfeDocArrangementClass.TokenDef.eTERMINAL) Then
+        If Match(StringTokenizerOfeDocArrangementClass.TokenDef.eEOF) Then
             '終端
             Return False
         End If
@@ -136,20 +137,20 @@ Public Class ParseOfeDocArrangementClass
             Case "Arg"
                 Return Match(StringTokenizerOfeDocArrangementClass.TokenDef.eCOMMA) = False
             Case "EndArg"
-                Return Match(StringTokenizerOfeDocArrangementClass.TokenDef.eRFBRKT) = False
+                Return Match(StringTokenizerOfeDocArrangementClass.TokenDef.eMCLOSE) = False
             Case "LoopIdent"
                 Return Match(StringTokenizerOfeDocArrangementClass.TokenDef.eSPACE) = False
             Case "LoopCount", "LoopIndex"
-                Return Match(StringTokenizerOfeDocArrangementClass.TokenDef.eLPBRKT) = False
+                Return Match(StringTokenizerOfeDocArrangementClass.TokenDef.eSOPEN) = False
             Case "LoopIdentK"
-                Return Match(StringTokenizerOfeDocArrangementClass.TokenDef.eRSQBRKT) = False
+                Return Match(StringTokenizerOfeDocArrangementClass.TokenDef.eKCLOSE) = False
             Case "MacroArg"
                 Return Match(StringTokenizerOfeDocArrangementClass.TokenDef.eCOMMA) = False AndAlso
-                       Match(StringTokenizerOfeDocArrangementClass.TokenDef.eRFBRKT) = False
+                       Match(StringTokenizerOfeDocArrangementClass.TokenDef.eMCLOSE) = False
             Case "FileLoopIdent"
-                Return Match(StringTokenizerOfeDocArrangementClass.TokenDef.eLPBRKT) = False
+                Return Match(StringTokenizerOfeDocArrangementClass.TokenDef.eSOPEN) = False
             Case "FileLoopArg"
-                Return Match(StringTokenizerOfeDocArrangementClass.TokenDef.eRPBRKT) = False
+                Return Match(StringTokenizerOfeDocArrangementClass.TokenDef.eSCLOSE) = False
             Case Else
                 Return False
         End Select
@@ -157,7 +158,7 @@ Public Class ParseOfeDocArrangementClass
 
     Private Function Statement() As String
         Statement = ""
-        If Match(StringTokenizerOfeDocArrangementClass.TokenDef.eLFBRKT) Then
+        If Match(StringTokenizerOfeDocArrangementClass.TokenDef.eMOPEN) Then
             MoveNext()
             If Match(StringTokenizerOfeDocArrangementClass.TokenDef.eIF) Then
                 MoveNext()
@@ -167,11 +168,11 @@ Public Class ParseOfeDocArrangementClass
                 MoveNext()
                 Statement = LoopStatement("")
                 Return Statement
-            ElseIf Match(StringTokenizerOfeDocArrangementClass.TokenDef.eFILE_LOOP_START) Then
+            ElseIf Match(StringTokenizerOfeDocArrangementClass.TokenDef.eLOOP_FILE) Then
                 MoveNext()
                 Statement = FileLoopStatement("")
                 Return Statement
-            ElseIf Match(StringTokenizerOfeDocArrangementClass.TokenDef.eIDENT) Then
+            ElseIf Match(StringTokenizerOfeDocArrangementClass.TokenDef.eIDENT) OrElse Match(StringTokenizerOfeDocArrangementClass.TokenDef.eMACRO) Then
                 Statement = MacroStatment("")
                 Return Statement
             Else
@@ -180,9 +181,9 @@ Public Class ParseOfeDocArrangementClass
                 Statement = "{%"
                 Return Statement
             End If
-        ElseIf Match(StringTokenizerOfeDocArrangementClass.TokenDef.eLSQBRKT) Then
+        ElseIf Match(StringTokenizerOfeDocArrangementClass.TokenDef.eBOPEN) Then
             MoveNext()
-            If Match(StringTokenizerOfeDocArrangementClass.TokenDef.eLOOPIDX) Then
+            If Match(StringTokenizerOfeDocArrangementClass.TokenDef.eLOOPINDEX) Then
                 MoveNext()
                 Statement = LoopIndexStatement("")
                 Return Statement
@@ -200,7 +201,7 @@ Public Class ParseOfeDocArrangementClass
         Dim name As String = Me.mToken.str
         Dim array As New List(Of String)
         Me.MoveNext()
-        If Match(StringTokenizerOfeDocArrangementClass.TokenDef.eLPBRKT) Then
+        If Match(StringTokenizerOfeDocArrangementClass.TokenDef.eSOPEN) Then
             Me.PushStatus()
             MoveNext()
             Me.SetStatus("MacroArg")
@@ -211,29 +212,30 @@ Public Class ParseOfeDocArrangementClass
             ' being expanded.
             If Me.mEscape.Count = 0 AndAlso mStringTokenizer.ExistsReservedEscapeWord(name) Then
                 Me.mEscape.Push(name)
+                mEscapeDepth = mStatus.Count
                 escapeFlag = True
                 Me.mStringTokenizer.EscapeMode = True
             End If
             ' "name()" passes a single empty argument, and a trailing comma adds a final empty
             ' one, so the argument list is never empty.
-            If Match(StringTokenizerOfeDocArrangementClass.TokenDef.eRFBRKT) Then
+            If Match(StringTokenizerOfeDocArrangementClass.TokenDef.eMCLOSE) Then
                 array.Add("")
             End If
-            While Not Match(StringTokenizerOfeDocArrangementClass.TokenDef.eRFBRKT)
+            While Not Match(StringTokenizerOfeDocArrangementClass.TokenDef.eMCLOSE)
                 array.Add(Statlist(""))
-                If Not Match(StringTokenizerOfeDocArrangementClass.TokenDef.eRFBRKT) Then
+                If Not Match(StringTokenizerOfeDocArrangementClass.TokenDef.eMCLOSE) Then
                     XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eCOMMA)
                     ' In escape mode each separating comma is kept as its own "," element, so the
                     ' arguments can be split again once the whole list is read.
                     If 0 < Me.mEscape.Count Then
                         array.Add(",")
                     End If
-                    If Match(StringTokenizerOfeDocArrangementClass.TokenDef.eRFBRKT) Then
+                    If Match(StringTokenizerOfeDocArrangementClass.TokenDef.eMCLOSE) Then
                         array.Add("")
                     End If
                 End If
             End While
-            Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eRFBRKT)
+            Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eMCLOSE)
             Me.PopStatus()
             If escapeFlag Then
                 Me.mEscape.Clear()
@@ -289,8 +291,8 @@ Public Class ParseOfeDocArrangementClass
                 repeat_str.Add(" ")
                 Me.SetStatus("LoopCount")
                 repeat_str.Add(Statlist(""))
-                Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eLPBRKT)
-                repeat_str.Add("{")
+                Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eSOPEN)
+                repeat_str.Add("(")
                 Me.SetStatus("EndArg")
                 repeat_str.Add(Statlist(""))
                 repeat_str.Add(")}")
@@ -310,7 +312,7 @@ Public Class ParseOfeDocArrangementClass
                 If Me.mIfFalse.Count = 0 Then
                     Me.mLoopCount(key) = ki
                 End If
-                Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eLPBRKT)
+                Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eSOPEN)
                 If Me.mIfFalse.Count = 0 Then
                     ' The body is re-parsed once per pass, so the tokenizer position, its
                     ' push-back stack and the current token are captured here and restored before
@@ -353,7 +355,7 @@ Public Class ParseOfeDocArrangementClass
                     Me.SkipStringToNextMacroClose()
                 End If
             End If
-            Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eRFBRKT)
+            Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eMCLOSE)
             Me.PopStatus()
         Else
             vRet = vRet & "{%LOOP"
@@ -375,13 +377,13 @@ Public Class ParseOfeDocArrangementClass
                     "{%LOOP_FILE", " "}
                 Me.SetStatus("FileLoopIdent")
                 repeat_str.Add(Statlist(""))
-                Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eLPBRKT)
+                Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eSOPEN)
                 repeat_str.Add("(")
                 Me.SetStatus("FileLoopArg")
                 repeat_str.Add(Statlist(""))
-                Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eRPBRKT)
+                Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eSCLOSE)
                 repeat_str.Add(")")
-                Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eLPBRKT)
+                Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eSOPEN)
                 repeat_str.Add("(")
                 Me.SetStatus("EndArg")
                 repeat_str.Add(Statlist(""))
@@ -391,12 +393,12 @@ Public Class ParseOfeDocArrangementClass
                 'ループ識別子取得
                 Me.SetStatus("FileLoopIdent")
                 loop_ident = Statlist("")
-                Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eLPBRKT)
+                Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eSOPEN)
                 'ループ識別子に対応するユーザーデータを取得するためのキーを取得
                 Me.SetStatus("FileLoopArg")
                 user_data_value = Statlist("")
-                Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eRPBRKT)
-                Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eLPBRKT)
+                Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eSCLOSE)
+                Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eSOPEN)
                 'ループ本体の初期LOOP_INDEX=1をセット
                 If Me.mIfFalse.Count = 0 Then
                     Me.mLoopCount(loop_ident) = 1
@@ -444,7 +446,7 @@ Public Class ParseOfeDocArrangementClass
                     SkipStringToNextMacroClose()
                 End If
             End If
-            Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eRFBRKT)
+            Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eMCLOSE)
             Me.PopStatus()
         Else
             vRet = vRet & "{%LOOP_FILE"
@@ -475,14 +477,14 @@ Public Class ParseOfeDocArrangementClass
     ''' return the current token is the close, left for the caller's XMatch.
     ''' </summary>
     Private Sub SkipStringToNextMacroClose()
-        If Me.Match(StringTokenizerOfeDocArrangementClass.TokenDef.eTERMINAL) = False Then
+        If Me.Match(StringTokenizerOfeDocArrangementClass.TokenDef.eEOF) = False Then
             Me.MoveNext()
         End If
         While True
-            If Match(StringTokenizerOfeDocArrangementClass.TokenDef.eLFBRKT) Then
+            If Match(StringTokenizerOfeDocArrangementClass.TokenDef.eMOPEN) Then
                 SkipStringToNextMacroClose()
-            ElseIf Match(StringTokenizerOfeDocArrangementClass.TokenDef.eRFBRKT) OrElse
-                    Match(StringTokenizerOfeDocArrangementClass.TokenDef.eTERMINAL) Then
+            ElseIf Match(StringTokenizerOfeDocArrangementClass.TokenDef.eMCLOSE) OrElse
+                    Match(StringTokenizerOfeDocArrangementClass.TokenDef.eEOF) Then
                 Exit While
             End If
             MoveNext()
@@ -491,7 +493,7 @@ Public Class ParseOfeDocArrangementClass
 
     Private Function LoopIndexStatement(vRet As String) As String
         Dim key As String
-        If Match(StringTokenizerOfeDocArrangementClass.TokenDef.eLPBRKT) Then
+        If Match(StringTokenizerOfeDocArrangementClass.TokenDef.eSOPEN) Then
             MoveNext()
             Me.PushStatus()
             If 0 < Me.mEscape.Count Then
@@ -524,7 +526,7 @@ Public Class ParseOfeDocArrangementClass
                     End If
                 End If
             End If
-            Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eRSQBRKT)
+            Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eKCLOSE)
             Me.PopStatus()
         Else
             vRet = vRet & "[L_IDX"
@@ -534,7 +536,7 @@ Public Class ParseOfeDocArrangementClass
     End Function
 
     Private Function IfStatement(vRet As String) As String
-        If Match(StringTokenizerOfeDocArrangementClass.TokenDef.eLPBRKT) Then
+        If Match(StringTokenizerOfeDocArrangementClass.TokenDef.eSOPEN) Then
             Me.PushStatus()
             MoveNext()
             If 0 < Me.mEscape.Count Then
@@ -587,7 +589,7 @@ Public Class ParseOfeDocArrangementClass
                 'Statlistの再帰呼び出し
                 vRet = vRet & Statlist("")
             End If
-            Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eRFBRKT)
+            Me.XMatch(StringTokenizerOfeDocArrangementClass.TokenDef.eMCLOSE)
             Me.PopStatus()
         Else
             vRet = vRet & "{%IF"
@@ -629,7 +631,7 @@ Public Class ParseOfeDocArrangementClass
                     vret = CDec(vLeftString) <= CDec(vRightString)
                 Case "="
                     vret = CDec(vLeftString) = CDec(vRightString)
-                Case "!="
+                Case "!=", "<>"
                     vret = CDec(vLeftString) <> CDec(vRightString)
                 Case Else
                     vret = False
@@ -649,7 +651,7 @@ Public Class ParseOfeDocArrangementClass
                     vret = vLeftString <= vRightString
                 Case "="
                     vret = vLeftString = vRightString
-                Case "!="
+                Case "!=", "<>"
                     vret = vLeftString <> vRightString
                 Case Else
                     vret = False
@@ -687,9 +689,9 @@ Public Class ParseOfeDocArrangementClass
                     ' characters, so eVBCOMMA becomes "," without separating arguments. In other
                     ' statuses the token text is kept as it is.
                     If mToken.def = StringTokenizerOfeDocArrangementClass.TokenDef.eVBAR2 Then
-                        Literal = Literal & "|"
+                        Literal = Literal & If(0 < Me.mEscape.Count AndAlso mEscapeDepth < mStatus.Count, mToken.str, "|")
                     ElseIf mToken.def = StringTokenizerOfeDocArrangementClass.TokenDef.eVBCOMMA Then
-                        Literal = Literal & ","
+                        Literal = Literal & If(0 < Me.mEscape.Count AndAlso mEscapeDepth < mStatus.Count, mToken.str, ",")
                     ElseIf mToken.def = StringTokenizerOfeDocArrangementClass.TokenDef.eTAB Then
                         Literal = Literal & vbTab
                     ElseIf mToken.def = StringTokenizerOfeDocArrangementClass.TokenDef.eCRETURN Then

@@ -93,7 +93,7 @@ Public Class MacroMethod_PdfOpen
             mMacroClass.PdfKey = key
             mMacroClass.AppMacro.DataManager.AddStringByName(mMacroClass.AppMacro.GetProcName, key, AppDataManagerClass.enumObjectTypeByName.PdfOpenKey)
 
-        Catch ex As Exception When Not ex Is GetType(AppException)
+        Catch ex As Exception When Not ex.GetType Is GetType(AppException)
             Throw New AppException($"{mMacroName}マクロでエラーが発生しました。{ex.Message}")
 
         End Try
@@ -194,7 +194,7 @@ Public Class MacroMethod_PdfExtractText
             Dim pdfPageInfoKeyName As String = If(arguments.Count > 4, arguments(4), String.Empty)
 
             Dim saveLoad As New DataSaveLoadClass
-            Dim xmlSaveLoad As New BelvoRo.Data.DataSaveLoadClass
+            Dim xmlSaveLoad As New DataSaveLoadClass
             Dim romPageInfoData As BelvoRo.Data.DataClass = Nothing
             If Not String.IsNullOrWhiteSpace(pdfPageInfoKeyName) Then
                 Dim userData As DataClass = mMacroClass.AppMacro.UserDataMacro.UserData
@@ -265,7 +265,7 @@ Public Class MacroMethod_PdfExtractText
             End If
             mMacroClass.OutputMessage($"テキストを抽出しました。 PDFファイル識別子: {key}  ページ: {pageNo}")
 
-        Catch ex As Exception When Not ex Is GetType(AppException)
+        Catch ex As Exception When Not ex.GetType Is GetType(AppException)
             Throw New AppException($"{mMacroName}マクロでエラーが発生しました。{ex.Message}")
 
         End Try

@@ -65,7 +65,7 @@ Public Class MacroMethod_PdfGetDocumentAttribute
 
             Dim pdfIf As BelvoRo.Pdf.Object
             Dim dsl As New DataSaveLoadClass
-            Dim tndsl As New BelvoRo.Data.DataSaveLoadClass
+            Dim tndsl As New DataSaveLoadClass
 
             pdfIf = mMacroClass.AppMacro.DataManager.GetPdf
             Dim result As New BelvoRo.Data.DataClass
@@ -156,7 +156,7 @@ Public Class MacroMethod_PdfExistsDocumentAttribute
 
             Dim pdfIf As BelvoRo.Pdf.Object
             Dim dsl As New DataSaveLoadClass
-            Dim tndsl As New BelvoRo.Data.DataSaveLoadClass
+            Dim tndsl As New DataSaveLoadClass
 
             pdfIf = mMacroClass.AppMacro.DataManager.GetPdf
             Dim result As New BelvoRo.Data.DataClass
@@ -241,7 +241,7 @@ Public Class MacroMethod_PdfDeleteDocumentAttribute
 
             Dim pdfIf As BelvoRo.Pdf.Object
             Dim dsl As New DataSaveLoadClass
-            Dim tndsl As New BelvoRo.Data.DataSaveLoadClass
+            Dim tndsl As New DataSaveLoadClass
 
             Dim attributes As New BelvoRo.Data.DataClass
             ' RemoveDocumentProperties takes a tree, so the single attribute name is wrapped
@@ -323,7 +323,7 @@ Public Class MacroMethod_PdfDeletePage
 
             Dim pdfIf As BelvoRo.Pdf.Object
             Dim dsl As New DataSaveLoadClass
-            Dim tndsl As New BelvoRo.Data.DataSaveLoadClass
+            Dim tndsl As New DataSaveLoadClass
 
             pdfIf = mMacroClass.AppMacro.DataManager.GetPdf
             Dim result As New BelvoRo.Data.DataClass
@@ -403,7 +403,7 @@ Public Class MacroMethod_PdfSplitPage
 
             Dim pdfIf As BelvoRo.Pdf.Object
             Dim dsl As New DataSaveLoadClass
-            Dim tndsl As New BelvoRo.Data.DataSaveLoadClass
+            Dim tndsl As New DataSaveLoadClass
 
             pdfIf = mMacroClass.AppMacro.DataManager.GetPdf
             Dim result As New BelvoRo.Data.DataClass
@@ -472,7 +472,7 @@ Public Class MacroMethod_PdfMergeFiles
             Dim mergeType As String = If(2 < arg.Count, arg(2), "末尾")
 
             Dim dsl As New DataSaveLoadClass
-            Dim tndsl As New BelvoRo.Data.DataSaveLoadClass
+            Dim tndsl As New DataSaveLoadClass
 
             Dim readData As BelvoRo.Data.DataClass = Nothing
             ' A blank or whitespace-only key skips the lookup entirely, and MergeFiles then
@@ -583,7 +583,7 @@ Public Class MacroMethod_PdfCreateTool
 
 
             Dim dsl As New DataSaveLoadClass
-            Dim tndsl As New BelvoRo.Data.DataSaveLoadClass
+            Dim tndsl As New DataSaveLoadClass
 
             Dim pdfIf As BelvoRo.Pdf.Object = mMacroClass.AppMacro.DataManager.GetPdf
             Dim result As New BelvoRo.Data.DataClass
@@ -697,7 +697,7 @@ Public Class AppReadTextClass
 
             ' Count is filled from the file path before the reader is created, and the Count
             ' property exposes it to other steps.
-            mCount = BelvoRo.Text.Various.NumberOfLines(FilePath, 4, 4)
+            mCount = BelvoRo.InOut.File.NumberOfLines(FilePath, 4, 4)
 
             Dim R As New SvReader(FilePath, Enc)
 

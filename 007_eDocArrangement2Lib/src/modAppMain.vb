@@ -36,7 +36,7 @@ Public Class MacroMethod_DeleteSeqNoSetting
             Throw New AppException(String.Format("{0}マクロの引数は1個指定してください。", mMacroName))
         End If
         Dim SeqNoSettingText As String = aArg(0)
-        Dim CommonDataProjectFile As BelvoRo.Data.TreeDBClass = AppCommonClass.SequentialNumberListThread
+        Dim CommonDataProjectFile As TreeDBClass = AppCommonClass.SequentialNumberListThread
 
         ' The lookup matches the setting's "Text" value, not its key, so the node is then
         ' removed through its parent by its own key name.
@@ -123,7 +123,7 @@ Public Class MacroMethod_SetSeqNoSettingFile
                 mMacroClass.Msg.MessageOut("連番設定ファイルを解除しました。", "正常", "")
             Else
                 '連番設定用データファイルを開く
-                Dim SeqNoSettingData = New BelvoRo.Data.TreeDBClass(SeqNoSettingFileName, 65536)
+                Dim SeqNoSettingData = New TreeDBClass(SeqNoSettingFileName, 65536)
                 '連番共有ファイルでないことの確認
                 If SeqNoSettingData.Exists("連番") Then
                     Throw New AppException(String.Format("{0}マクロの引数に指定された連番設定ファイル {1} は連番共有ファイルです。連番共有ファイルは連番設定ファイルとして使用できません。", mMacroName, SeqNoSettingFileName))
@@ -205,13 +205,13 @@ Public Class MacroMethod_GetSeqNoSettingList
 
             Dim UserDataList = mMacroClass.UserDataMacro.UserData.CreateThread(ListUserDataName)
 
-            Dim CommonDataProjectFile As BelvoRo.Data.TreeDBClass = AppCommonClass.SequentialNumberListThread
+            Dim CommonDataProjectFile As TreeDBClass = AppCommonClass.SequentialNumberListThread
 
             ' Index advances only for real settings, so the keys are "1", "2", ... with no
             ' gaps, in the order Keys returns them.
             Dim Index As Integer = 1
             For Each SeqNoSettingTypeThreadKey In CommonDataProjectFile.Keys
-                If CommonDataProjectFile.DataType(SeqNoSettingTypeThreadKey) = BelvoRo.Data.TreeDBClass.eDataType.Thread AndAlso SeqNoSettingTypeThreadKey <> "SequentialNumberListType" Then
+                If CommonDataProjectFile.DataType(SeqNoSettingTypeThreadKey) = TreeDBClass.eDataType.Thread AndAlso SeqNoSettingTypeThreadKey <> "SequentialNumberListType" Then
                     Dim SeqNoSettingTypeThread = CommonDataProjectFile.Thread(SeqNoSettingTypeThreadKey)
                     Dim NameText = SeqNoSettingTypeThread.DataValue("Text")
                     ' The setting's display text is stored as the value under its index text.
@@ -288,7 +288,7 @@ Public Class MacroMethod_GetSeqNoSetting
             Dim SeqNoSettingResetUserDataList = If(String.IsNullOrWhiteSpace(SeqNoSettingResetUserDataName), Nothing,
                                                     mMacroClass.UserDataMacro.UserData.CreateThread(SeqNoSettingResetUserDataName))
 
-            Dim CommonDataProjectFile As BelvoRo.Data.TreeDBClass = AppCommonClass.SequentialNumberListThread
+            Dim CommonDataProjectFile As TreeDBClass = AppCommonClass.SequentialNumberListThread
 
             Dim EachSeqNoSettingData =
                 Sub(seqNoSettingNameText As String, seqNoTypeThread As TreeDBClass, seqNoResetThread As TreeDBClass)
@@ -318,7 +318,7 @@ Public Class MacroMethod_GetSeqNoSetting
                     ' thread-typed children.
                     Dim ResetTiningIndex As Integer = 1
                     For Each resetSettingThreadKey In seqNoResetThread.Keys
-                        If seqNoResetThread.DataType(resetSettingThreadKey) = BelvoRo.Data.TreeDBClass.eDataType.Thread Then
+                        If seqNoResetThread.DataType(resetSettingThreadKey) = TreeDBClass.eDataType.Thread Then
                             Dim resetSettingThread = seqNoResetThread.Thread(resetSettingThreadKey)
                             Dim aResetUserDataList = aSettingResetUserDataList.CreateThread(ResetTiningIndex.ToString())
                             aResetUserDataList.AddData(resetSettingThread.DataValue("Text"), "単位")
@@ -332,7 +332,7 @@ Public Class MacroMethod_GetSeqNoSetting
                 End Sub
 
             For Each SeqNoSettingTypeThreadKey In CommonDataProjectFile.Keys
-                If CommonDataProjectFile.DataType(SeqNoSettingTypeThreadKey) = BelvoRo.Data.TreeDBClass.eDataType.Thread AndAlso SeqNoSettingTypeThreadKey <> "SequentialNumberListType" Then
+                If CommonDataProjectFile.DataType(SeqNoSettingTypeThreadKey) = TreeDBClass.eDataType.Thread AndAlso SeqNoSettingTypeThreadKey <> "SequentialNumberListType" Then
                     Dim SeqNoSettingTypeThread = CommonDataProjectFile.Thread(SeqNoSettingTypeThreadKey)
                     Dim NameText = SeqNoSettingTypeThread.DataValue("Text")
                     Dim SeqNoTypeThread = SeqNoSettingTypeThread.Thread("SequentialNumberType")

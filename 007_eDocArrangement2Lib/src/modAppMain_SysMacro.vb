@@ -374,9 +374,9 @@ Public Class MacroMethod_SearchFile
             End If
             Dim aSeqNoSettingList = UserDataList.CreateThread(SaveUserDataName)
 
-            Dim fileSearchOption As BelvoRo.InOut.SearchOption = BelvoRo.InOut.SearchOption.EnableMultiPattern
-            fileSearchOption = fileSearchOption Or If(SubFolderSearch.ToLower() = "current", BelvoRo.InOut.SearchOption.Current, BelvoRo.InOut.SearchOption.Sub)
-            fileSearchOption = fileSearchOption Or If(SearchItem.ToLower() = "file", BelvoRo.InOut.SearchOption.File, BelvoRo.InOut.SearchOption.Folder)
+            Dim fileSearchOption As Library.IO.SearchOption = Library.IO.SearchOption.EnableMultiPattern
+            fileSearchOption = fileSearchOption Or If(SubFolderSearch.ToLower() = "current", Library.IO.SearchOption.TopFolderOnly, Library.IO.SearchOption.AllFolders)
+            fileSearchOption = fileSearchOption Or If(SearchItem.ToLower() = "file", Library.IO.SearchOption.TargetFile, Library.IO.SearchOption.TargetFolder)
 
             Dim FileList As System.Collections.Generic.IEnumerable(Of String) = BelvoRo.InOut.Folder.EnumerateGlobFiles(FolderPath, FileName, fileSearchOption, Nothing)
 

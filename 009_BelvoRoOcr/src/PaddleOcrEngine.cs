@@ -75,9 +75,10 @@ namespace BelvoRo.Ocr {
 		private static string ModelDir { get { return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "models"); } }
 
 		// The relative path of the first required file missing, else null.
-		// The runtime (onnxruntime.dll) lies next to these assemblies, in the same directory.
+		// The runtime (onnxruntime.dll, on Linux libonnxruntime.so) lies next to these assemblies, in the same directory.
 		public static string MissingFile() {
-			if (!File.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "onnxruntime.dll"))) {
+			if (!File.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "onnxruntime.dll"))
+				&& !File.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "libonnxruntime.so"))) {
 				return "onnxruntime.dll";
 			}
 			foreach (string f in new[] { DetFile, RecFile, DictFile }) {

@@ -378,8 +378,8 @@ namespace BelvoRo.Pdf2
             }
         }
 
-        internal Dictionary<string, object> CallDoc(string command, JsonArgs args, IProgress<PdfProgress> progress,
-                                                    CancellationToken token)
+        internal Dictionary<string, object> CallDoc(string command, JsonArgs args, IProgress<PdfProgress> progress = null,
+                                                    CancellationToken token = default(CancellationToken))
         {
             ThrowIfClosed();
             return mSession.Call(command, args.Add("doc", mDocId).ToString(), progress, token);

@@ -33,6 +33,12 @@ namespace BelvoRo.Pdf2
             // the caller from reaching a session in use.
             var copy = (PdfOptions)MemberwiseClone();
             copy.FontFolders = FontFolders == null ? new List<string>() : new List<string>(FontFolders);
+            // The in-process core loads its DLL through kernel32, which only Windows has; elsewhere
+            // the child process is the core.
+            if (copy.Hosting == PdfHosting.InProcess && Environment.OSVersion.Platform != PlatformID.Win32NT)
+            {
+                copy.Hosting = PdfHosting.ChildProcess;
+            }
             return copy;
         }
 

@@ -216,7 +216,7 @@ namespace BelvoRo.Pdf2.Compat
 				Dictionary<int, bool> targetPages = new Dictionary<int, bool>();
 				try
 				{
-					PageSpec.ParseTargetPages(page, targetPages, pageCount);
+					foreach (int index in PdfPageSelection.Parse(page, pageCount)) targetPages[index + 1] = true;
 				}
 				catch (Exception ex)
 				{
@@ -288,7 +288,7 @@ namespace BelvoRo.Pdf2.Compat
 		/// </summary>
 		private List<string> RenderToTiff(PdfDocument document, List<int> pageNos, string outputImageFolderName, float dpi, bool smoothText, bool smoothImage, bool smoothPath, Action<int> progress)
 		{
-			List<string> fileNames = Enumerable.ToList(Enumerable.Select(pageNos, (int pageNo) => PathUtil.Combine(outputImageFolderName, $"{pageNo}.tiff")));
+			List<string> fileNames = Enumerable.ToList(Enumerable.Select(pageNos, (int pageNo) => Path.Combine(outputImageFolderName, $"{pageNo}.tiff")));
 			if (pageNos.Count == 0)
 			{
 				return fileNames;
@@ -667,7 +667,7 @@ namespace BelvoRo.Pdf2.Compat
 				Dictionary<int, bool> targetPages = new Dictionary<int, bool>();
 				try
 				{
-					PageSpec.ParseTargetPages(page, targetPages, pageCount);
+					foreach (int index in PdfPageSelection.Parse(page, pageCount)) targetPages[index + 1] = true;
 				}
 				catch (Exception ex)
 				{
@@ -689,7 +689,7 @@ namespace BelvoRo.Pdf2.Compat
 						try
 						{
 							rectPages[pageKey] = new Dictionary<int, bool>();
-							PageSpec.ParseTargetPages(pageKey, rectPages[pageKey], pageCount);
+							foreach (int index in PdfPageSelection.Parse(pageKey, pageCount)) rectPages[pageKey][index + 1] = true;
 						}
 						catch (Exception ex)
 						{
@@ -984,7 +984,7 @@ namespace BelvoRo.Pdf2.Compat
 				Dictionary<int, bool> targetPages = new Dictionary<int, bool>();
 				try
 				{
-					PageSpec.ParseTargetPages(page, targetPages, pageCount);
+					foreach (int index in PdfPageSelection.Parse(page, pageCount)) targetPages[index + 1] = true;
 				}
 				catch (Exception ex)
 				{
@@ -1045,7 +1045,7 @@ namespace BelvoRo.Pdf2.Compat
 							{
 								int firstIndex = startPage - 1;
 								int lastIndex = nextStartIndexes[i] - 1;
-								string splitedPdfFileName = PathUtil.Combine(directoryName, fileNameWithoutExtension + string.Format(suffixFormat, startPage) + extension);
+								string splitedPdfFileName = Path.Combine(directoryName, fileNameWithoutExtension + string.Format(suffixFormat, startPage) + extension);
 								document.Pages.ExtractTo(splitedPdfFileName, Enumerable.Range(firstIndex, lastIndex - firstIndex + 1), new PdfSaveOptions
 								{
 									Overwrite = true,
@@ -1246,7 +1246,7 @@ namespace BelvoRo.Pdf2.Compat
 				Dictionary<int, bool> targetPages = new Dictionary<int, bool>();
 				try
 				{
-					PageSpec.ParseTargetPages(page, targetPages, pageCount);
+					foreach (int index in PdfPageSelection.Parse(page, pageCount)) targetPages[index + 1] = true;
 				}
 				catch (Exception ex)
 				{

@@ -31,7 +31,7 @@ namespace BelvoRo.TextRecognition
       // 部品（実行ファイル・onnxruntime.dll・モデル）が 揃っているか
       public bool Available => Environment.Is64BitOperatingSystem
                             && File.Exists( ExePath )
-                            && File.Exists( Path.Combine( Folder, "onnxruntime.dll" ) )
+                            && ( File.Exists( Path.Combine( Folder, "onnxruntime.dll" ) ) || File.Exists( Path.Combine( Folder, "libonnxruntime.so" ) ) )
                             && Array.TrueForAll( ModelFiles, lM =>
                                    File.Exists( Path.Combine( Folder, "models", lM ) ) );
 

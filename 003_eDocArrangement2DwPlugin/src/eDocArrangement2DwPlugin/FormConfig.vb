@@ -38,7 +38,7 @@ Public Class FormConfig
 
             ' コンボボックスへの選択値指定
             If processList.Count > 0 Then
-                ctrlComboBox.BindData(processList(0).Key, ComboBoxClass.SelectType.Value)
+                ctrlComboBox.BindData(processList(0).Key, ComboBoxClass.SelectType.selectedValue)
             End If
 
             ' コンボボックス制御クラスの破棄

@@ -64,14 +64,14 @@ Public Class FormMessage
 
                 Dim lReg As ListViewMessage
 
-                lReg = New ListViewMessage(Me, livLogList, "Info", ListViewMessage.eListSequence.eTop, 100)
+                lReg = New ListViewMessage(Me, livLogList, "Info", ListViewMessage.eListSequence.Front, 100)
                 lReg.SetSubItemMessage("Status", "正常")
                 lReg.SetSubItemDateFormat("Date", "yyyy/MM/dd")
                 lReg.SetSubItemDateFormat("Time", "HH:mm:ss")
                 lReg.RefDispControlFlag = AddressOf IsRunning
                 .RegisterObject("正常", livLogList.Name, lReg)
 
-                lReg = New ListViewMessage(livLogList, "Err", ListViewMessage.eListSequence.eTop, 100)
+                lReg = New ListViewMessage(livLogList, "Err", ListViewMessage.eListSequence.Front, 100)
                 lReg.SetSubItemMessage("Status", "エラー")
                 lReg.SetSubItemDateFormat("Date", "yyyy/MM/dd")
                 lReg.SetSubItemDateFormat("Time", "HH:mm:ss")

@@ -142,7 +142,12 @@ namespace Library
 
 				// The first process creates the 8 MiB mapping and later ones open the same one. A
 				// new mapping is zero-filled, so its stored write position reads 0.
-				mSharedMemory = global::System.IO.MemoryMappedFiles.MemoryMappedFile.CreateOrOpen(mSharedMemoryName, SharedMemoryBufferSize);
+				// Named maps do not cross processes on Mono, so there the map lives in a file of the same name in the
+				// temp folder, which every process opens alike.
+				if (Environment.OSVersion.Platform == PlatformID.Win32NT)
+					mSharedMemory = global::System.IO.MemoryMappedFiles.MemoryMappedFile.CreateOrOpen(mSharedMemoryName, SharedMemoryBufferSize);
+				else
+					mSharedMemory = global::System.IO.MemoryMappedFiles.MemoryMappedFile.CreateFromFile(global::System.IO.Path.Combine(global::System.IO.Path.GetTempPath(), mSharedMemoryName + ".map"), global::System.IO.FileMode.OpenOrCreate, null, SharedMemoryBufferSize);
 
 				mAccessor = mSharedMemory.CreateViewAccessor();
 

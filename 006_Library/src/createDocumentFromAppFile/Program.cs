@@ -1031,7 +1031,7 @@ namespace createDocumentFromAppFile
 				//--------------------------------------------------------------------------------
 				// キューにジョブがあるか確認
 				//--------------------------------------------------------------------------------
-				var queue = Library.IO.Folder.EnumerateGlobFiles(jobQueueFolderName).OrderBy(a =>
+				var queue = Library.IO.Folder.EnumerateGlobFiles(jobQueueFolderName, "*", Library.IO.SearchOption.TargetFolder).OrderBy(a =>
 				{
 					// "*~2" を "*~00000002" に変換して整列する
 					var m = reJobFolderOrder.Match(a);

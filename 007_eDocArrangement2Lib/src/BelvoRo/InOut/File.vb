@@ -1103,7 +1103,7 @@ Namespace Global.BelvoRo.InOut
         ''' <param name="reader">StreamReader</param>
         ''' <returns>行</returns>
         Public Shared Iterator Function Iterate(
-                                            reader As IO.TextReader
+                                            reader As System.IO.TextReader
                                         ) As IEnumerable(Of String)
             ' Reading stops at the first Nothing from ReadLine. The reader is neither opened nor
             ' closed here, and lines are produced one by one as they are enumerated.
@@ -1122,7 +1122,7 @@ Namespace Global.BelvoRo.InOut
         ''' <param name="reader">StreamReader</param>
         ''' <returns>行</returns>
         Public Shared Iterator Function Iterate(
-                                            reader As IO.StreamReader
+                                            reader As System.IO.StreamReader
                                         ) As IEnumerable(Of String)
             ' Being the more specific overload, this one is chosen whenever the argument is typed
             ' as StreamReader. An empty stream yields nothing.

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using System.Runtime.ConstrainedExecution;
 using System.Runtime.InteropServices;
 using Microsoft.Win32.SafeHandles;
@@ -69,6 +70,9 @@ namespace Library.IO {
 		/// <returns>
 		/// <returns>指定されたファイルやディレクトリーのハンドルを返します。1個目のファイルのハンドルと見做せるかもしれません。</returns>
 		/// </returns>
+		[DllImport("kernel32.dll", SetLastError=true, CharSet=CharSet.Unicode)]
+		private static extern bool CreateDirectory(string lpPathName, IntPtr lpSecurityAttributes);
+
 		[DllImport("kernel32.dll", SetLastError=true, CharSet=CharSet.Unicode)]
 		private static extern SafeFindHandle FindFirstFile(string fileName, [In, Out] ref WIN32_FIND_DATA findData);
 
@@ -328,6 +332,38 @@ namespace Library.IO {
 		#region Static Method
 
 		/// <summary>
+		/// フォルダーを 1 つ作成します。既に存在する場合は IOException、その他の失敗は Win32Exception を投げます。
+		/// </summary>
+		public static void CreateFolderExclusive(string path) {
+			if (!CreateDirectory(path, IntPtr.Zero)) {
+				var errorNumber = Marshal.GetLastWin32Error();
+				// 0xB7 (183) は ERROR_ALREADY_EXISTS
+				if (errorNumber == 0xB7) {
+					throw new System.IO.IOException("フォルダーの作成に失敗しました。指定されたフォルダーは存在します。 " + path);
+				}
+				throw new System.ComponentModel.Win32Exception(errorNumber);
+			}
+		}
+
+		/// <summary>
+		/// フォルダーを 1 つ作成します。作成されたフォルダーは終端に ~0000000 のように 7 桁の連番が付与されます。
+		/// </summary>
+		/// <returns>作成したフォルダー名</returns>
+		public static string CreateFolderExclusiveAddSerialNumber(string path) {
+			const int MAX_SERIAL_NUMBER = int.MaxValue >> 11; // 1,048,575 (1M)
+			for (int serialNumber = 0; serialNumber <= MAX_SERIAL_NUMBER; serialNumber++) {
+				string result = string.Format("{0}~{1:D7}", path, serialNumber);
+				try {
+					CreateFolderExclusive(result);
+					return result;
+				}
+				catch (System.IO.IOException) {
+				}
+			}
+			throw new System.IO.IOException("連番付きフォルダーの作成に失敗しました。 " + path);
+		}
+
+		/// <summary>
 		/// フォルダーを削除します。アクセス拒否状態も回避します。
 		/// </summary>
 		/// <param name="sourceFolderName">削除したいフォルダー名</param>
@@ -483,6 +519,8 @@ namespace Library.IO {
 		#region Local Method
 
 		private static readonly System.Text.RegularExpressions.Regex	mReEscape = new System.Text.RegularExpressions.Regex(@"([\.\$\^\{\[\(\|\)\*\+\?\\])");
+		private static readonly System.Text.RegularExpressions.Regex	mReDriveLetter = new System.Text.RegularExpressions.Regex(@"^(?i)[A-Z]:$");
+		private static readonly System.Text.RegularExpressions.Regex	mReDotToken = new System.Text.RegularExpressions.Regex(@"^\.{1,2}$");
 		#endregion
 
 		#region Static Method
@@ -797,6 +835,95 @@ namespace Library.IO {
 		/// <returns></returns>
 		public static System.Collections.Generic.IEnumerable<string> GetFiles(System.Collections.Generic.IEnumerable<string> paths, System.IO.SearchOption searchOption = System.IO.SearchOption.TopDirectoryOnly, Cancel cancel = null) {
 			return(EnumerateFiles(paths, searchOption, cancel));
+		}
+		/// <summary>
+		/// パスの各階層のワイルドカード（"*"、"?"、"**" はサブフォルダーも対象）を展開し、条件に一致するファイルの FileInfo を列挙します。
+		/// </summary>
+		public static IEnumerable<FileInfo> EnumerateGlobFileInfos(string path, string searchPattern, SearchOption searchOption = SearchOption.TargetFile, Cancel cancel = null) {
+			if (string.IsNullOrEmpty(path) || !Path.FileNameContainsWildcardChar(path)) {
+				foreach (var info in EnumerateFileInfos(path, searchPattern, searchOption, cancel)) {
+					yield return info;
+				}
+				yield break;
+			}
+			bool isUnc = path.StartsWith(@"\\");
+			var segments = new List<string>(path.Split('\\', '/'));
+			segments.RemoveAll(string.IsNullOrEmpty);
+
+			// 末尾が ** の場合はサブフォルダーも対象にする
+			if (segments[segments.Count - 1] == "**") {
+				searchOption |= SearchOption.AllFolders;
+			}
+
+			string startFolder = "";
+			int startIndex = 0;
+			if (mReDotToken.IsMatch(segments[0]) || mReDriveLetter.IsMatch(segments[0])) {
+				startFolder = segments[0];
+				startIndex = 1;
+			}
+			else if (path.StartsWith("/")) {
+				// Unix の絶対パスはルート直下の階層から始める
+				startFolder = "/" + segments[0];
+				startIndex = 1;
+			}
+			else if (isUnc) {
+				startFolder = @"\\" + segments[0];
+				startIndex = 1;
+				if (1 < segments.Count) {
+					startFolder = Path.Combine(startFolder, segments[1]);
+					startIndex++;
+				}
+			}
+
+			foreach (var folderName in EnumerateGlobSegments(segments, startFolder, startIndex)) {
+				foreach (var info in EnumerateFileInfos(folderName, searchPattern, searchOption, cancel)) {
+					yield return info;
+				}
+			}
+		}
+		/// <summary>
+		/// パスの階層を 1 つずつ展開してフォルダーを列挙します。
+		/// </summary>
+		private static IEnumerable<string> EnumerateGlobSegments(List<string> segments, string segment, int segmentIndex) {
+			// 途中の階層はフォルダーのみ、読めないフォルダーは無視して検索する
+			var folderOption = SearchOption.TargetFolder | SearchOption.IgnoreErrors;
+			// "." と ".." はそのまま連結し、"**" は直後の階層をサブフォルダーまで検索する指示とする
+			while (segmentIndex < segments.Count && (mReDotToken.IsMatch(segments[segmentIndex]) || segments[segmentIndex] == "**")) {
+				if (segments[segmentIndex] == "**") {
+					folderOption |= SearchOption.AllFolders;
+				}
+				else {
+					segment = Path.Combine(segment, segments[segmentIndex]);
+				}
+				segmentIndex++;
+			}
+			if (segments.Count <= segmentIndex) {
+				yield return segment;
+				yield break;
+			}
+			foreach (var folderInfo in EnumerateFileInfos(segment, segments[segmentIndex], folderOption, null)) {
+				foreach (var subFolderName in EnumerateGlobSegments(segments, folderInfo.FolderFileName, segmentIndex + 1)) {
+					yield return subFolderName;
+				}
+			}
+		}
+		/// <summary>
+		/// パスのワイルドカードを展開し、条件に一致するファイルの FileInfo を列挙します（パスの最後の部分を検索パターンとします）。
+		/// </summary>
+		public static IEnumerable<FileInfo> EnumerateGlobFileInfos(string path, SearchOption searchOption = SearchOption.TargetFile, Cancel cancel = null) {
+			var dir = path;
+			var filter = "*";
+			if ((global::System.IO.Directory.Exists(path) == false) && string.IsNullOrWhiteSpace(path) == false) {
+				dir = System.IO.Path.GetDirectoryName(path);
+				filter = System.IO.Path.GetFileName(path);
+			}
+			return EnumerateGlobFileInfos(dir, filter, searchOption, cancel);
+		}
+		public static IEnumerable<string> EnumerateGlobFiles(string path, string searchPattern, SearchOption searchOption = SearchOption.TargetFile, Cancel cancel = null) {
+			return EnumerateGlobFileInfos(path, searchPattern, searchOption, cancel).Select(fileInfo => fileInfo.FolderFileName);
+		}
+		public static IEnumerable<string> EnumerateGlobFiles(string path, SearchOption searchOption = SearchOption.TargetFile, Cancel cancel = null) {
+			return EnumerateGlobFileInfos(path, searchOption, cancel).Select(fileInfo => fileInfo.FolderFileName);
 		}
 		#endregion
 

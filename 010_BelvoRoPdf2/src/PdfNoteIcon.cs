@@ -1,0 +1,8 @@
+namespace BelvoRo.Pdf2
+{
+    /// <summary>ノートのアイコンの形。</summary>
+    public enum PdfNoteIcon
+    {
+        Note,
+    }
+}

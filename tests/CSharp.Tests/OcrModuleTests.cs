@@ -1,0 +1,62 @@
+using System;
+using System.Diagnostics;
+using System.Drawing;
+using System.Drawing.Imaging;
+using System.Globalization;
+using System.IO;
+using System.Linq;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace CSharp.Tests
+{
+	// 009 BelvoRo.Ocr.Module as its parent starts it: <app>/BelvoRo.Ocr/BelvoRo.Ocr.Module.exe, JSON on stdin/stdout.
+	public class OcrModuleTests
+	{
+		static string Module(string aArgs, string aInput)
+		{
+			string exe = Path.Combine(Path.GetDirectoryName(new Uri(typeof(OcrModuleTests).Assembly.CodeBase).LocalPath), "BelvoRo.Ocr", "BelvoRo.Ocr.Module.exe");
+			var p = Process.Start(new ProcessStartInfo(exe, aArgs) { UseShellExecute = false, RedirectStandardInput = true, RedirectStandardOutput = true });
+			p.StandardInput.Write(aInput);
+			p.StandardInput.Close();
+			string output = p.StandardOutput.ReadToEnd();
+			Assert.True(p.WaitForExit(60000));
+			return output;
+		}
+
+		[Fact]
+		public void Version_ReportsRuntimeAndModelsAvailable()
+		{
+			Assert.Contains("\"available\":true", Module("", "{\"cmd\":\"version\"}"));
+		}
+
+		[Fact]
+		public void Serve_ReadsPrintedLinesWithBoxes_AndRefusesMissingImage()
+		{
+			string dir = Path.Combine(Path.GetTempPath(), "ocr-" + Guid.NewGuid().ToString("N"));
+			Directory.CreateDirectory(dir);
+			string png = Path.Combine(dir, "two.png");
+			using (var bmp = new Bitmap(900, 260))
+			using (var g = Graphics.FromImage(bmp))
+			using (var font = new Font("DejaVu Sans", 36, GraphicsUnit.Pixel))
+			{
+				g.Clear(Color.White);
+				g.DrawString("Invoice number 2024", font, Brushes.Black, 40, 50);
+				g.DrawString("Total amount 1,250 yen", font, Brushes.Black, 40, 150);
+				bmp.Save(png, ImageFormat.Png);
+			}
+			string[] replies = Module("--serve", "{\"cmd\":\"ocr\",\"image\":\"" + png + "\"}\n{\"cmd\":\"ocr\",\"image\":\"" + Path.Combine(dir, "none.png")
+				+ "\"}\n{\"cmd\":\"quit\"}\n{\"cmd\":\"version\"}\n").Split(new[] { '\n' }, StringSplitOptions.RemoveEmptyEntries);
+			Directory.Delete(dir, true);
+
+			Assert.Equal(3, replies.Length);   // quit ends the loop before the last request
+			var lines = Regex.Matches(replies[0], "\"text\":\"([^\"]*)\",\"score\":[0-9.E-]+,\"quad\":\\[([^\\]]*)\\]").Cast<Match>().ToList();
+			Assert.Equal(new[] { "Invoice number 2024", "Total amount 1,250 yen" }, lines.Select(m => m.Groups[1].Value));
+			double[] top = lines.Select(m => double.Parse(m.Groups[2].Value.Split(',')[1], CultureInfo.InvariantCulture)).ToArray();
+			Assert.InRange(top[0], 40, 70);
+			Assert.InRange(top[1], 140, 170);
+			Assert.StartsWith("{\"ok\":false,\"error\":", replies[1]);
+			Assert.Contains("\"bye\":\"1\"", replies[2]);
+		}
+	}
+}

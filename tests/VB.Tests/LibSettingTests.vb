@@ -1,0 +1,61 @@
+Imports eDocArrangement2Lib
+
+''' <summary>
+''' 007 の設定保存（TreeDBClass）、設定の入出力（ConfigManagerClass）、ライセンス確認（AppCommonClass）。
+''' </summary>
+Public Class LibSettingTests
+
+    Private Shared Function TempDb() As String
+        Return Path.Combine(Path.GetTempPath(), "vbtests_" & Guid.NewGuid().ToString("N") & ".db")
+    End Function
+
+    <Fact>
+    Public Sub TreeDBClass_SavesAndLoadsTree()
+        Dim file As String = TempDb()
+        Dim tree As New TreeDBClass(file, 65536)
+        With tree.CreateThread("Home")
+            .AddData("共通設定", "Text")
+            .CreateThread("B").AddData("2", "Value")
+            .CreateThread("A").AddData("1", "Value")
+        End With
+        tree.Disconnect()
+
+        Dim loaded As New TreeDBClass(file, 65536)
+        Assert.Equal("共通設定", loaded.Thread("Home").DataValue("Text"))
+        Assert.Equal({"Text", "B", "A"}, loaded.Thread("Home").Keys().ToArray())
+        Assert.Equal("1", loaded.ThreadOfPath("\Home\A\").DataValue("Value"))
+        loaded.Disconnect()
+    End Sub
+
+    <Fact>
+    Public Sub ConfigManagerClass_ExportThenImportBatch()
+        Dim tree As New TreeDBClass(TempDb(), 65536)
+        tree.CreateThread("Home").CreateThread("BatchList")
+        Dim manager As New ConfigManagerClass(tree)
+        manager.ImportBatch("{""version"":""1.0"",""tree"":{""text"":""Copy"",""tag"":""BatchType"",""children"":[" &
+                            "{""text"":""step1"",""tag"":""FileCopyType"",""controls"":{""txtMoveCopyFolderTo"":""/tmp/out""}}]}}", False)
+        Dim exported As String = manager.ExportBatch("Copy")
+        Assert.Contains("""txtMoveCopyFolderTo"": ""/tmp/out""", exported)
+
+        manager.RemoveBatch("Copy")
+        Assert.Empty(manager.ListBatches())
+        manager.ImportBatch(exported, False)
+        Assert.Equal(exported, manager.ExportBatch("Copy"))
+        Assert.Throws(Of ArgumentException)(Sub() manager.ImportBatch(exported, False))
+    End Sub
+
+    <Fact>
+    Public Sub CheckProductID_TrialExpiredAndInvalidID()
+        ModuleMain.gConfigCommon = New TreeDBClass(TempDb(), 65536)
+        Assert.StartsWith("試用期間中です。", AppCommonClass.CheckProductID())
+
+        ' 検査文字が合わないプロダクトIDは通らない
+        Dim product As New ProductIdForTreeDBClass(ModuleMain.gConfigCommon, "A2", "PRODUCT_KEY_SECRET_PLACEHOLDER", "PRODUCT_KEY_SALT_PLACEHOLDER")
+        product.ProductID = "A2AAA-AAAAA-AAAAA-AAAAA"
+        Assert.StartsWith("試用期間中です。", AppCommonClass.CheckProductID())
+
+        ModuleMain.gConfigCommon.Thread("ProductInfo").AddData(DateTime.Today.AddDays(-30).ToString("yyyy/MM/dd"), "FirstLaunchDate")
+        Assert.Equal("試用期限を過ぎています。", AppCommonClass.CheckProductID())
+    End Sub
+
+End Class
