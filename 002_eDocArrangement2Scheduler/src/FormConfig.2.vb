@@ -12,7 +12,7 @@ Partial Public Class FormConfig
 
     Private mControlList As DataClass = New DataClass
 
-    Private Property mClickedCloseButton As Boolean = False
+    Private _mClickedCloseButton As Boolean = False
 
     Dim mUnicodeYen As String = "¥"
     Dim mBackSlash As String = "\"

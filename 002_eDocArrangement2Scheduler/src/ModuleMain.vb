@@ -5,8 +5,6 @@ Module ModuleMain
     Public gFormMain As FormMain
     Public gFormConfig As FormConfig
 
-    Public gSchedule As eDocArrangement2Lib.ScheduleClass
-
     <STAThread>
     Sub Main()
 
@@ -146,18 +144,6 @@ Module ModuleMain
         'エラーメッセージを表示する
         MsgBox(msg, MsgBoxStyle.Exclamation)
     End Sub
-#End Region
-
-#Region "イベントログ出力"
-
-    Public Sub WriteEventLogError(ByVal ex As Exception)
-        EventLog.WriteEntry("eDocArrangement2Scheduler", ex.Message & Environment.NewLine & ex.StackTrace.ToString, EventLogEntryType.Error)
-    End Sub
-
-    Public Sub WriteEventLogError(ByVal vMsg As String)
-        EventLog.WriteEntry("eDocArrangement2Scheduler", vMsg, EventLogEntryType.Error)
-    End Sub
-
 #End Region
 
 End Module

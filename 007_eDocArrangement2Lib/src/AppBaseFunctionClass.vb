@@ -36,7 +36,7 @@ Public MustInherit Class AppBaseFunctionClass
       ' The current node must have a parent, whose Text becomes the step name.
       mProcName = mCurrent.Parent.DataValue("Text")
       ' Start time is recorded under the step name at construction.
-      mData.AddStringByName(mProcName, FormatEx(Now, "yyyy/MM/dd HH:mm:ss.fff"), AppDataManagerClass.enumObjectTypeByName.StartTime)
+      mData.AddStringByName(mProcName, CommonLibClass.FormatEx(Now, "yyyy/MM/dd HH:mm:ss.fff"), AppDataManagerClass.enumObjectTypeByName.StartTime)
    End Sub
 
    Public ReadOnly Property ProcName As String

@@ -162,7 +162,7 @@ Public Class AppXdwGetAnnotationClass
                 ' Captured texts are grouped by type position, and the key is that position plus
                 ' 1. Types other than String and StringArray are skipped, but their numbered group
                 ' thread has already been created.
-                For Each text In annotation.CapturedTexts.Enumerate(0)
+                For Each text As Object In annotation.CapturedTexts.Enumerate(0)
                     Dim typeIndex As Integer = text.Index
                     Dim textValue = text.Value
                     Select Case annotation.CapturedTypes(typeIndex)

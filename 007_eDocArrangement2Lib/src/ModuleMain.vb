@@ -17,6 +17,7 @@ Public Module ModuleMain
 	Public gConfigSchedule As TreeDBClass    ' スケジュールフォルダのルートノード
 	Public gConfigCommon As TreeDBClass    ' 設定内のような名称のフォルダのルートノード
 	Public gConfigTool As TreeDBClass    ' ツール設定のルートノード
+	Public gSchedule As ScheduleClass    ' スケジューラー・サービスの実行予定
 	Public gServiceMode As Boolean = False
 	Public gSeqNoSettingFileName As String
 	Public gSeqNoSetting As TreeDBClass
@@ -47,5 +48,17 @@ Public Module ModuleMain
 	''' プロセス間変数の集合
 	''' </summary>
 	Public ReadOnly gProcessScopeVariables As New Dictionary(Of String, String)
+#End Region
+#Region "イベントログ出力"
+	''' <summary>
+	''' スケジューラー・サービスのエラーを、実行中のプログラム名をソースにしてイベントログに書き込む。
+	''' </summary>
+	Public Sub WriteEventLogError(ByVal ex As Exception)
+		WriteEventLogError(ex.Message & Environment.NewLine & ex.StackTrace.ToString)
+	End Sub
+
+	Public Sub WriteEventLogError(ByVal vMsg As String)
+		EventLog.WriteEntry(System.IO.Path.GetFileNameWithoutExtension(Assembly.GetEntryAssembly().Location), vMsg, EventLogEntryType.Error)
+	End Sub
 #End Region
 End Module

@@ -45,7 +45,7 @@ Namespace Global.BelvoRo
         ''' <param name="aEndY">範囲 Y 終了（%）</param>
         ''' <param name="aMaxDetection">最大検出数（0 は無制限）</param>
         ''' <param name="aCharSet">文字コード</param>
-        Public Shared Function Decode(aPage As DocuWorksPage, aDpis As Integer(), aColor As Object,
+        Public Shared Function Decode(aPage As DocuWorksPage, aDpis As Integer(), aColor As DocuWorksAPI.XDW_PC,
                                       aStartX As Integer, aEndX As Integer, aStartY As Integer, aEndY As Integer,
                                       aMaxDetection As Integer, aCharSet As QrUtility.TextEncoding) As DecodeData()
             For Each dpi As Integer In aDpis

@@ -25,7 +25,7 @@ Namespace Global.BelvoRo.Excel
                            For Each key As String In mBooks.Keys
                                Dim info As DataClass = infos.CreateThread(key)
                                info.AddData(mBooks(key).FileName, "fileName")
-                               info.AddData(mBooks(key).Workbook.Worksheets.First(Function(s) s.TabActive).Name, "activeSheet")
+                               info.AddData(ActiveSheet(mBooks(key).Workbook).Name, "activeSheet")
                            Next
                        End Sub)
         End Function
@@ -220,10 +220,14 @@ Namespace Global.BelvoRo.Excel
         ''' <summary>シート名が空ならアクティブなシート</summary>
         Private Function GetSheet(aKey As String, aSheetName As String) As IXLWorksheet
             Dim wb As XLWorkbook = GetBook(aKey).Workbook
-            If String.IsNullOrEmpty(aSheetName) Then Return wb.Worksheets.First(Function(s) s.TabActive)
+            If String.IsNullOrEmpty(aSheetName) Then Return ActiveSheet(wb)
             Dim ws As IXLWorksheet = Nothing
             If Not wb.TryGetWorksheet(aSheetName, ws) Then Throw New WarningException($"シートが存在しません。 シート名: {aSheetName}")
             Return ws
+        End Function
+
+        Private Shared Function ActiveSheet(aWorkbook As XLWorkbook) As IXLWorksheet
+            Return If(aWorkbook.Worksheets.FirstOrDefault(Function(s) s.TabActive), aWorkbook.Worksheet(1))
         End Function
 
         Private Sub ForEachCell(aKey As String, aSheetName As String, aRange As String, aAction As Action(Of IXLCell))

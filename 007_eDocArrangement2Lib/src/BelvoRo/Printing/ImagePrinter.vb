@@ -23,12 +23,12 @@ Namespace Global.BelvoRo.Printing
         Public Shared Function Print(aFiles As IEnumerable(Of String), aPrinterName As String, aOptions As PrintOptions) As PrintResult
             Dim result As New PrintResult()
             Dim files As List(Of String) = aFiles.ToList()
+            If Not PrinterInfo.IsEnabled(aPrinterName) Then
+                result.Errors.Add($"プリンターが見つかりません。 {aPrinterName}")
+                Return result
+            End If
             Using document As New PrintDocument()
                 If Not String.IsNullOrEmpty(aPrinterName) Then document.PrinterSettings.PrinterName = aPrinterName
-                If Not document.PrinterSettings.IsValid Then
-                    result.Errors.Add($"プリンターが見つかりません。 {document.PrinterSettings.PrinterName}")
-                    Return result
-                End If
                 document.DocumentName = If(files.Count > 0, IO.Path.GetFileName(files(0)), "")
                 document.PrintController = New StandardPrintController()
                 Dim index As Integer = 0
@@ -63,8 +63,9 @@ Namespace Global.BelvoRo.Printing
             Return settings.IsValid
         End Function
 
-        ''' <summary>プリンターの待ち行列の印刷ジョブを全て取り消す</summary>
+        ''' <summary>プリンターの待ち行列の印刷ジョブを全て取り消す（登録されていないプリンターには何もしない）</summary>
         Public Shared Sub ClearAllPrintJobs(aPrinterName As String)
+            If Not IsEnabled(aPrinterName) Then Return
             Dim name As String = If(String.IsNullOrEmpty(aPrinterName), New PrinterSettings().PrinterName, aPrinterName)
             If Environment.OSVersion.Platform = PlatformID.Unix Then
                 Using p As Process = Process.Start(New ProcessStartInfo("cancel", "-a " & name) With {.UseShellExecute = False, .CreateNoWindow = True})
