@@ -434,8 +434,9 @@ Module ModuleMain
                         mAppExec = appExec
                         AppCommonClass.ManagingCancel.RegisterExecInfo(SettingName, "実行中")
                         ' The outcome of Exec is not read, so a batch run that finishes without an
-                        ' exception leaves the return code at 0.
-                        appExec.Exec(False)
+                        ' exception leaves the return code at 0. The -f files stay in the file list
+                        ' for the next -p.
+                        appExec.Exec(True)
                         AppCommonClass.ManagingCancel.RemoveExecInfo()
                     End Using
                 Next

@@ -445,6 +445,13 @@ Partial Public Class FormConfig
     End Sub
 
     ''' <summary>
+    ''' 円記号（U+00A5）をパス区切り文字の \ に置き換えた文字列を返す。
+    ''' </summary>
+    Private Function GetStringWithBackSlash(ByVal aText As String) As String
+        Return mReUnicodeYen.Replace(aText, mBackSlash)
+    End Function
+
+    ''' <summary>
     ''' For nodes whose CurrentPath matches mReTargetProcComboBox, a stored SelectedIndex of -1 is
     ''' removed when a non-empty SelectedValue is stored with it. The value is then the only
     ''' selection kept. Matching nodes are not descended into. Every other Path child is searched

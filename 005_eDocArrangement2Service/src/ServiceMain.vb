@@ -249,6 +249,8 @@ Public Class ServiceMain
             End If
         Catch ex As Exception
         End Try
+        mLockWatching.DoUnlock()
+        mLockWatching.Dispose()
     End Sub
     Private Sub SetSchedule()
         gSchedule = New ScheduleClass
@@ -421,7 +423,7 @@ Public Class ServiceMain
                             "設定データベースファイルが書き換えられた事を検出しました。",
                             "eDocArrangement2 Service を終了します。"
                         }))
-                        EndProc()
+                        ' Stop runs EndProc through OnStop.
                         Me.Stop()
                     Else
                         ' Only reached when the service is not stopping. It releases the databases
@@ -497,6 +499,12 @@ Public Class ServiceMain
             Catch ex As Exception
             End Try
         End Try
+    End Sub
+
+    Public Sub New()
+        MyBase.New()
+        ' この呼び出しはコンポーネント デザイナで必要です。
+        InitializeComponent()
     End Sub
 
     'UserService はコンポーネント コンポーネント一覧をクリーンアップするために dispose をオーバーライドします。

@@ -314,7 +314,7 @@ Public Class AppExecClass
             ' The full message of the original error is written even when the error macro ran.
             Try
                 Dim lMessage As String = GetErrorMessage(ex)
-                mMsg.MessageOut(lMessage, "エラー(AppExecClass.Exec)", "")
+                mMsg.MessageOut(lMessage, "エラー", "")
             Catch ex2 As Exception
                 Dim lMessage As String = GetErrorMessage(ex2)
                 ' Screen-only output is the fallback when writing under エラー itself failed.

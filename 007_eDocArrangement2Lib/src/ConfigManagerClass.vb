@@ -946,8 +946,8 @@ Public Class ConfigManagerClass
             Throw New InvalidOperationException("schema.jsonが読み込まれていません。Import実行にはschema.jsonが必要です。")
         End If
 
-        '  検証
-        Dim vValidation As ValidationResult = ValidateBatchJson(vJsonString, vForce)
+        '  検証（名前の重複は下の既存チェックで InvalidOperationException にする）
+        Dim vValidation As ValidationResult = ValidateBatchJson(vJsonString, True)
         If Not vValidation.IsValid Then
             Throw New ArgumentException("バリデーションエラー:" & vbCrLf & vValidation.ToMessage())
         End If

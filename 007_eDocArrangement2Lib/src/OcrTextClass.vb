@@ -85,9 +85,9 @@ Public Class OcrTextClass
         ' ReadOptions only stores "1", "0" or "Auto", so anything else falls back to Auto.
         Select Case aOptions.AreaOnly
             Case "1"
-                pageOptions.Area = OcrAreaMode.RecognizeText
+                pageOptions.Area = OcrAreaMode.AreaOnly
             Case "0"
-                pageOptions.Area = OcrAreaMode.NoRecognition
+                pageOptions.Area = OcrAreaMode.WholePage
             Case Else
                 pageOptions.Area = OcrAreaMode.Auto
         End Select

@@ -259,7 +259,7 @@ namespace BelvoRo.TextRecognition
             // them one by one would cost more.
             if (lRegions.Count == 0
                 || lOptions.Area == OcrAreaMode.WholePage
-                || (lOptions.Area == OcrAreaMode.Regions && ReadAreaTotal(lRegions, lPassed, aWidth, aHeight, lOptions.Margin) * 2 > aWidth * aHeight))
+                || (lOptions.Area == OcrAreaMode.Auto && ReadAreaTotal(lRegions, lPassed, aWidth, aHeight, lOptions.Margin) * 2 > aWidth * aHeight))
             {
                 OcrResult lRead = Read(lClient, aImagePath, null, lOptions);
                 OcrPageText lAll = OcrText.Compose(lRead, lScaleX, lScaleY, null, false, lBuild);

@@ -41,7 +41,7 @@ namespace BelvoRo
         {
             get
             {
-                return new XDW_ANNOTATION_INFO { AnnotationType = P.Get(Type), HorPos = P.GetMm(Xdw.I(E, "x")), VerPos = P.GetMm(Xdw.I(E, "y")),
+                return new XDW_ANNOTATION_INFO { AnnotationType = new DwProperty<int>(() => (int)Type, null) { Labels = typeof(XDW_ANNOTATION_TYPE) }, HorPos = P.GetMm(Xdw.I(E, "x")), VerPos = P.GetMm(Xdw.I(E, "y")),
                     Width = P.GetMm(Size(E).Width), Height = P.GetMm(Size(E).Height), ChildAnnotations = P.Get(E.Elements("ann").Count()) };
             }
         }
@@ -49,7 +49,6 @@ namespace BelvoRo
         /// <summary>Moves the annotation inside the page when set to True.</summary>
         public bool FitOnPage
         {
-            get { var s = Size(E); return Xdw.I(E, "x") >= 0 && Xdw.I(E, "y") >= 0 && Xdw.I(E, "x") + s.Width <= Xdw.I(Page.E, "w") && Xdw.I(E, "y") + s.Height <= Xdw.I(Page.E, "h"); }
             set
             {
                 if (!value) return;
@@ -363,7 +362,7 @@ namespace BelvoRo
                         float dpi = bmp.ImageDpiHandling.Value == XDW_BITMAP_DPI.Page ? Xdw.I(mPage.E, "hr")
                             : bmp.ImageDpiHandling.Value == XDW_BITMAP_DPI.Specified && bmp.ImageDpi.Value > 0 ? bmp.ImageDpi.Value
                             : img.HorizontalResolution > 1 ? img.HorizontalResolution : 96;
-                        Attrs(e, "w", Xdw.ToUnit(img.Width, dpi), "h", Xdw.ToUnit(img.Height, dpi * img.VerticalResolution / Math.Max(1, img.HorizontalResolution)),
+                        Attrs(e, "w", Xdw.ToUnit(img.Width, dpi), "h", Xdw.ToUnit(img.Height, img.HorizontalResolution > 1 && img.VerticalResolution > 1 ? dpi * img.VerticalResolution / img.HorizontalResolution : dpi),
                             "img", mPage.Doc.D.AddBlob(Xdw.Png(img), ".png"));
                     }
                     break;

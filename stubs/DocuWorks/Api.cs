@@ -15,8 +15,8 @@ namespace BelvoRo.DocuWorksAPI
         readonly Func<T> mGet;
         readonly Action<T> mSet;
         internal readonly int Scale;
+        internal Type Labels;
 
-        public DwProperty() : this(default(T)) { }
         internal DwProperty(T aValue, int aScale = 1) { T v = aValue; mGet = () => v; mSet = x => v = x; Scale = aScale; }
         internal DwProperty(Func<T> aGet, Action<T> aSet, int aScale = 1) { mGet = aGet; mSet = aSet; Scale = aScale; }
 
@@ -25,8 +25,10 @@ namespace BelvoRo.DocuWorksAPI
             get { return mGet(); }
             set { if (mSet == null) throw Err.Make("XDW_E_INVALID_OPERATION", "この値は変更できません。"); mSet(value); }
         }
-        public string Ja { get { return Names.Format(typeof(T), Value, Scale, true); } set { Value = (T)Names.Parse(typeof(T), value, Scale); } }
-        public string En { get { return Names.Format(typeof(T), Value, Scale, false); } set { Value = (T)Names.Parse(typeof(T), value, Scale); } }
+        Type Kind { get { return Labels ?? typeof(T); } }
+        object Typed(object v) { return Labels == null ? v : Convert.ChangeType(v, typeof(T)); }
+        public string Ja { get { return Names.Format(Kind, Labels == null ? (object)Value : Enum.ToObject(Labels, Value), Scale, true); } set { Value = (T)Typed(Names.Parse(Kind, value, Scale)); } }
+        public string En { get { return Names.Format(Kind, Labels == null ? (object)Value : Enum.ToObject(Labels, Value), Scale, false); } set { Value = (T)Typed(Names.Parse(Kind, value, Scale)); } }
         public object Any
         {
             get { return Value; }
@@ -40,7 +42,7 @@ namespace BelvoRo.DocuWorksAPI
         public bool IsDefined(string aText)
         {
             object v;
-            return Names.TryParse(typeof(T), aText, Scale, out v) && (!typeof(T).IsEnum || Enum.IsDefined(typeof(T), v));
+            return Names.TryParse(Kind, aText, Scale, out v) && (!Kind.IsEnum || Enum.IsDefined(Kind, v));
         }
         public override string ToString() { return Ja; }
     }
@@ -131,7 +133,7 @@ namespace BelvoRo.DocuWorksAPI
     public enum XDW_SA { [Ja("表示")] XDW_SA_SHOWN = 0, [Ja("非表示")] XDW_SA_HIDDEN = 1 }
     public enum XDW_SUCCESSION { XDW_SC_ANNOTATION = 1 }
     public enum XDW_PAPER_ORIENTATION { [Ja("縦")] XDW_PO_VERTICAL = 0, [Ja("横")] XDW_PO_HORIZONTAL = 1 }
-    public enum XDW_FOUND_RECT_STATUS { XDW_FOUND_RECT_STATUS_HIT = 0, XDW_FOUND_RECT_STATUS_NO_HIT = 1 }
+    public enum XDW_FOUND_RECT_STATUS { XDW_FOUND_RECT_STATUS_HIT = 0 }
     public enum XDW_GI { XDW_GI_INSTALLPATH = 2 }
     public enum XDW_AID { XDW_AID_LEFT = 0 }
     public enum XDW_CRTP { [Ja("文書変換完了")] XDW_CRTP_FINISHED = 8, [Ja("文書変換キャンセル")] XDW_CRTP_CANCELED = 9 }
@@ -143,7 +145,7 @@ namespace BelvoRo.DocuWorksAPI
     public enum XDW_AUTH { Normal = 0, XDW_AUTH_DEFAULT = 0, XDW_AUTH_NONE = 1, XDW_DISCLOSURE_KEY_NONE = 1 }
     public enum XDW_DT { [Ja("ドキュメント")] Document = 0, XDW_DT_DOCUMENT = 0, XDW_DT_XDW = 0, [Ja("バインダー")] XDW_DT_BINDER = 1, [Ja("コンテナ")] XDW_DT_CONTAINER = 2, [Ja("元データ")] Original_Data = 3, XDW_DT_ONEFILE = 3, [Ja("メッセージ")] Message = 4, XDW_DT_OLE_STORAGE = 4 }
     public enum XDW_ATYPE { INT = 0, XDW_ATYPE_INT = 0, STRING = 1, XDW_ATYPE_STRING = 1, XDW_AT_STRING = 1, DATE = 2, XDW_ATYPE_DATE = 2, BOOL = 3, XDW_ATYPE_BOOL = 3, OCTS = 4, XDW_ATYPE_OCTS = 4, OTHER = 999 }
-    public enum XDW_PGT { XDW_PGT_NULL = 0, [Ja("イメージ")] XDW_PGT_FROMIMAGE = 1, XDW_PGT_IMAGE = 1, [Ja("アプリケーション")] XDW_PGT_FROMAPPL = 2 }
+    public enum XDW_PGT { [Ja("イメージ")] XDW_PGT_FROMIMAGE = 1, XDW_PGT_IMAGE = 1 }
     public enum XDW_PC { [Ja("カラー")] XDW_PC_COLOR = 0, [Ja("白黒")] XDW_PC_BW = 1, [Ja("グレー")] XDW_PC_GRAY = 3 }
     public enum XDW_IMAGE_COLOR { [Ja("カラー")] Color = 0, XDW_COLOR_FULL = 0, RGB = 0, XDW_IMAGE_COLOR_24 = 0, XDW_IMAGE_COLOR_COLOR = 0, [Ja("白黒")] Mono = 1, XDW_COLOR_MONO = 1, [Ja("白黒高画質")] MonoHighQuality = 2, [Ja("グレー")] Gray = 3, GRAYSCALE = 3, XDW_COLOR_GRAY = 3 }
     public enum XDW_COMPRESS { NORMAL = 0, LOSSLESS = 1, HIGHQUALITY = 2, HIGHCOMPRESS = 3, NOCOMPRESS = 4, JPEG = 5, PACKBITS = 6, G4 = 7, MRC_NORMAL = 8, MRC_HIGHQUALITY = 9, MRC_HIGHCOMPRESS = 10 }
@@ -256,7 +258,8 @@ namespace BelvoRo.DocuWorksAPI
 
     public class XDW_ANNOTATION_INFO
     {
-        public DwProperty<XDW_ANNOTATION_TYPE> AnnotationType { get; internal set; }
+        /// <summary>The API's type id (XDW_ANNOTATION_TYPE values; Ja gives the Japanese name).</summary>
+        public DwProperty<int> AnnotationType { get; internal set; }
         public DwProperty<int> HorPos { get; internal set; }
         public DwProperty<int> VerPos { get; internal set; }
         public DwProperty<int> Width { get; internal set; }

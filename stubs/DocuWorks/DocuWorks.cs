@@ -80,7 +80,7 @@ namespace BelvoRo
                 if (n <= 1)
                 {
                     string dst = Path.Combine(aFolder, Path.GetFileName(aFileName));
-                    File.Copy(aFileName, dst, true);
+                    if (Path.GetFullPath(dst) != Path.GetFullPath(aFileName)) File.Copy(aFileName, dst, true);
                     return new[] { dst };
                 }
                 for (int i = 0; i < n; i++)

@@ -69,7 +69,7 @@ namespace BelvoRo
             try
             {
                 if (pdf != null) ImageFiles.SavePdf(bitmaps, aFileName, Quality(pdf.Compress.Value));
-                else if (tiff != null) ImageFiles.SaveTiff(bitmaps, aFileName, tiff.Compress.Value);
+                else if (tiff != null) ImageFiles.SaveTiff(bitmaps, aFileName);
                 else if (aFormatOption is XDW_IMAGE_OPTION_JPEG) ImageFiles.SaveJpeg(bitmaps[0], aFileName, Quality(((XDW_IMAGE_OPTION_JPEG)aFormatOption).Compress.Value));
                 else bitmaps[0].Save(aFileName, aFormatOption is XDW_IMAGE_OPTION_DIB ? ImageFormat.Bmp : ImageFiles.FormatOf(aFileName));
             }
@@ -271,19 +271,35 @@ namespace BelvoRo
             aBitmap.Save(aFileName, Codec(ImageFormat.Jpeg), p);
         }
 
-        internal static void SaveTiff(List<Bitmap> aPages, string aFileName, XDW_COMPRESS_TIFF aCompress)
+        /// <summary>A multi-page TIFF (baseline, uncompressed RGB: libgdiplus cannot add pages or choose compression).</summary>
+        internal static void SaveTiff(List<Bitmap> aPages, string aFileName)
         {
-            var c = aCompress == XDW_COMPRESS_TIFF.NOCOMPRESS ? EncoderValue.CompressionNone : aCompress == XDW_COMPRESS_TIFF.PACKBITS ? EncoderValue.CompressionRle : EncoderValue.CompressionLZW;
-            var p = new EncoderParameters(2);
-            p.Param[0] = new EncoderParameter(System.Drawing.Imaging.Encoder.Compression, (long)c);
-            p.Param[1] = new EncoderParameter(System.Drawing.Imaging.Encoder.SaveFlag, (long)EncoderValue.MultiFrame);
-            aPages[0].Save(aFileName, Codec(ImageFormat.Tiff), p);
-            p.Param[1] = new EncoderParameter(System.Drawing.Imaging.Encoder.SaveFlag, (long)EncoderValue.FrameDimensionPage);
-            foreach (var b in aPages.Skip(1)) aPages[0].SaveAdd(b, p);
-            if (aPages.Count > 1)
+            using (var w = new BinaryWriter(new FileStream(aFileName, FileMode.Create)))
             {
-                p.Param[1] = new EncoderParameter(System.Drawing.Imaging.Encoder.SaveFlag, (long)EncoderValue.Flush);
-                aPages[0].SaveAdd(p);
+                w.Write(new byte[] { 0x49, 0x49, 42, 0 });
+                long next = w.BaseStream.Position; w.Write(0);
+                foreach (var b in aPages)
+                {
+                    var data = b.LockBits(new Rectangle(0, 0, b.Width, b.Height), ImageLockMode.ReadOnly, PixelFormat.Format24bppRgb);
+                    var row = new byte[data.Stride];
+                    long strip = w.BaseStream.Position;
+                    for (int y = 0; y < b.Height; y++)
+                    {
+                        System.Runtime.InteropServices.Marshal.Copy(data.Scan0 + y * data.Stride, row, 0, data.Stride);
+                        for (int x = 0; x < b.Width; x++) { w.Write(row[x * 3 + 2]); w.Write(row[x * 3 + 1]); w.Write(row[x * 3]); }
+                    }
+                    b.UnlockBits(data);
+                    long extra = w.BaseStream.Position;
+                    w.Write((short)8); w.Write((short)8); w.Write((short)8); w.Write((int)b.HorizontalResolution); w.Write(1); w.Write((int)b.VerticalResolution); w.Write(1);
+                    long ifd = w.BaseStream.Position;
+                    w.BaseStream.Position = next; w.Write((int)ifd); w.BaseStream.Position = ifd;
+                    var tags = new[] { new[] { 256, 4, 1, b.Width }, new[] { 257, 4, 1, b.Height }, new[] { 258, 3, 3, (int)extra }, new[] { 259, 3, 1, 1 }, new[] { 262, 3, 1, 2 },
+                        new[] { 273, 4, 1, (int)strip }, new[] { 277, 3, 1, 3 }, new[] { 278, 4, 1, b.Height }, new[] { 279, 4, 1, b.Width * b.Height * 3 },
+                        new[] { 282, 5, 1, (int)extra + 6 }, new[] { 283, 5, 1, (int)extra + 14 }, new[] { 296, 3, 1, 2 } };
+                    w.Write((short)tags.Length);
+                    foreach (var t in tags) { w.Write((short)t[0]); w.Write((short)t[1]); w.Write(t[2]); w.Write(t[3]); }
+                    next = w.BaseStream.Position; w.Write(0);
+                }
             }
         }
 

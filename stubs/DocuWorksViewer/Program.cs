@@ -1,18 +1,15 @@
 // Stand-in for the DocuWorks Viewer (dwviewer.exe), only its print command as printToPdfFromDocuWorksFile starts it:
 //   dwviewer.exe "<document>" /spt "<printer>" ["<driver>" ["<port or output file>"]] /oopnocancel
 // It opens the document through the DocuWorks stand-in, puts a job in the printer's queue (the System.Printing
-// stand-in), renders the pages and, when the port is a file path, writes them as a PDF there (PDFsharp); any other
-// port prints nothing. The job reports spooling, printing and completion as a spooler would. No window is shown.
+// stand-in) and, when the port is a file path, writes the pages there as a PDF (the stand-in's page images); any
+// other port prints nothing. The job reports spooling, printing and completion as a spooler would. No window is shown.
 using System;
-using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Printing;
 using System.Reflection;
 using BelvoRo;
 using BelvoRo.DocuWorksAPI;
-using PdfSharp.Drawing;
-using PdfSharp.Pdf;
 
 namespace DocuWorksViewer
 {
@@ -22,10 +19,10 @@ namespace DocuWorksViewer
 
 		private static int Main(string[] args)
 		{
-			// The viewer lives in <DocuWorks>\bin and uses the host's assemblies one folder up.
+			// The viewer lives in <application>\DocuWorks\bin and uses the host's assemblies of the application folder.
 			AppDomain.CurrentDomain.AssemblyResolve += (sender, e) =>
 			{
-				var fileName = Path.Combine(Path.GetDirectoryName(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location)), new AssemblyName(e.Name).Name + ".dll");
+				var fileName = Path.Combine(Path.GetFullPath(Path.Combine(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), "..", "..")), new AssemblyName(e.Name).Name + ".dll");
 				return File.Exists(fileName) ? Assembly.LoadFrom(fileName) : null;
 			};
 			try
@@ -57,46 +54,18 @@ namespace DocuWorksViewer
 			using (var job = queue.AddJob(Path.GetFileName(documentFileName)))
 			{
 				var pageCount = document.Info.Pages.Value;
-				var pageImageFileNames = new List<string>();
-				var workFolderName = Path.Combine(Path.GetTempPath(), "dwviewer." + Guid.NewGuid().ToString("N"));
-				Directory.CreateDirectory(workFolderName);
 				try
 				{
-					// Spooling: each page is rendered to an image.
-					var option = new XDW_IMAGE_OPTION();
-					option.Dpi.Value = RenderDpi;
-					for (var index = 0; index < pageCount; index++)
-					{
-						var pageImageFileName = Path.Combine(workFolderName, $"{index + 1}.png");
-						using (var bitmap = document.Pages[index].ConvertToBitmap(option))
-						{
-							bitmap.Save(pageImageFileName, System.Drawing.Imaging.ImageFormat.Png);
-						}
-						pageImageFileNames.Add(pageImageFileName);
-						job.Report(PrintJobStatus.Spooling, index + 1, 0);
-					}
-
-					// Printing: a port that is a file path receives the pages as a PDF.
+					job.Report(PrintJobStatus.Spooling, pageCount, 0);
 					job.Report(PrintJobStatus.Printing, pageCount, 0);
+					// A port that is a file path receives the pages as a PDF.
 					if (Path.IsPathRooted(port))
 					{
-						var pdf = new PdfDocument();
-						foreach (var pageImageFileName in pageImageFileNames)
-						{
-							using (var image = XImage.FromFile(pageImageFileName))
-							{
-								var page = pdf.AddPage();
-								page.Width = XUnit.FromPoint(image.PixelWidth * 72.0 / RenderDpi);
-								page.Height = XUnit.FromPoint(image.PixelHeight * 72.0 / RenderDpi);
-								using (var graphics = XGraphics.FromPdfPage(page))
-								{
-									graphics.DrawImage(image, 0, 0, page.Width.Point, page.Height.Point);
-								}
-							}
-							job.Report(PrintJobStatus.Printing, pageCount, pdf.PageCount);
-						}
-						Directory.CreateDirectory(Path.GetDirectoryName(port));
-						pdf.Save(port);
+						var option = new XDW_IMAGE_OPTION();
+						option.Dpi.Value = RenderDpi;
+						var pdfOption = new XDW_IMAGE_OPTION_PDF();
+						pdfOption.EndOfMultiPages.Value = pageCount;
+						document.Pages[1].ConvertToImageFile(port, option, pdfOption);
 					}
 					job.Report(PrintJobStatus.Printed | PrintJobStatus.Completed, pageCount, pageCount);
 				}
@@ -113,10 +82,6 @@ namespace DocuWorksViewer
 					}
 					job.Report(job.JobStatus | PrintJobStatus.Error, job.NumberOfPages, job.NumberOfPagesPrinted);
 					throw;
-				}
-				finally
-				{
-					Directory.Delete(workFolderName, true);
 				}
 			}
 			return 0;

@@ -41,7 +41,7 @@ Public Class LibSettingTests
         Assert.Empty(manager.ListBatches())
         manager.ImportBatch(exported, False)
         Assert.Equal(exported, manager.ExportBatch("Copy"))
-        Assert.Throws(Of ArgumentException)(Sub() manager.ImportBatch(exported, False))
+        Assert.Throws(Of InvalidOperationException)(Sub() manager.ImportBatch(exported, False))
     End Sub
 
     <Fact>

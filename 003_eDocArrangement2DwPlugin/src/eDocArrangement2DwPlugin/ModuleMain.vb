@@ -39,7 +39,7 @@ Module ModuleMain
     Public Const GW_HWNDNEXT = 2
     Public Declare Function GetParent Lib "user32" (ByVal hwnd As Integer) As Integer
     Public Declare Function GetWindow Lib "user32.dll" (ByVal hwnd As Integer, ByVal wCmd As Integer) As Integer
-    Public Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
+    Public Declare Function FindWindow Lib "user32" Alias "FindWindowA" (<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpClassName As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpWindowName As String) As Integer
     Public Declare Function GetWindowThreadProcessId Lib "user32" (ByVal hwnd As Integer, ByRef lpdwprocessid As Integer) As Integer
     Public Declare Function IsWindowVisible Lib "user32.dll" (ByVal hwnd As Integer) As Integer
 

@@ -29,7 +29,7 @@ Namespace Global.BelvoRo.Printing
             End If
             Using document As New PrintDocument()
                 If Not String.IsNullOrEmpty(aPrinterName) Then document.PrinterSettings.PrinterName = aPrinterName
-                document.DocumentName = If(files.Count > 0, IO.Path.GetFileName(files(0)), "")
+                document.DocumentName = If(files.Count > 0, System.IO.Path.GetFileName(files(0)), "")
                 document.PrintController = New StandardPrintController()
                 Dim index As Integer = 0
                 AddHandler document.PrintPage,
