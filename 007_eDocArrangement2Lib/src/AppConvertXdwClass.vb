@@ -35,20 +35,20 @@ Public Class AppConvertXdwClass
     Try
       ' Cleared at the start so that, at the end, the user data holds only this run's output file
       ' name.
-      If mCurrent.Exists("chkConvertXdwSetFileNameToUserData") AndAlso mCurrent("chkConvertXdwSetFileNameToUserData").DataValue("Checked") = "True" Then
+      If mCurrent.Exists("chkConvertXdwSetFileNameToUserData") AndAlso mCurrent.Thread("chkConvertXdwSetFileNameToUserData").DataValue("Checked") = "True" Then
         'ユーザーデータをクリア
         mUserData.RemoveData(ProcName)
       End If
 
       ' Fields persist on the instance, so the option is reset on every run.
       mConvertXdwBeforePdfToImage = False
-      If mCurrent.Exists("chkConvertXdwBeforePdfToImage") AndAlso mCurrent("chkConvertXdwBeforePdfToImage").DataValue("Checked") = "True" Then
+      If mCurrent.Exists("chkConvertXdwBeforePdfToImage") AndAlso mCurrent.Thread("chkConvertXdwBeforePdfToImage").DataValue("Checked") = "True" Then
         mConvertXdwBeforePdfToImage = True
 
         mConvertXdwBeforePdfToImageDpi = 300.0F
 
-        If mCurrent.Exists("txtConvertXdwBeforePdfToImageDpi") AndAlso mCurrent("txtConvertXdwToFolder").Exists("Text") Then
-          Dim s As String = mCurrent("txtConvertXdwBeforePdfToImageDpi").DataValue("Text")
+        If mCurrent.Exists("txtConvertXdwBeforePdfToImageDpi") AndAlso mCurrent.Thread("txtConvertXdwBeforePdfToImageDpi").Exists("Text") Then
+          Dim s As String = mCurrent.Thread("txtConvertXdwBeforePdfToImageDpi").DataValue("Text")
           Dim value As Single = 0
           ' The range 10 to 600 is inclusive. A non-numeric or out-of-range value aborts the whole
           ' step rather than falling back to 300.
@@ -65,8 +65,8 @@ Public Class AppConvertXdwClass
         mConvertXdwBeforePdfToImageAntiAliasingPath = True
 
         ' A missing key or unparsable value keeps the default of True.
-        If (mCurrent.Exists("chkConvertXdwBeforePdfToImageAntiAliasingText") AndAlso mCurrent("chkConvertXdwBeforePdfToImageAntiAliasingText").Exists("Checked")) Then
-          Dim s As String = mCurrent("chkConvertXdwBeforePdfToImageAntiAliasingText").DataValue("Checked")
+        If (mCurrent.Exists("chkConvertXdwBeforePdfToImageAntiAliasingText") AndAlso mCurrent.Thread("chkConvertXdwBeforePdfToImageAntiAliasingText").Exists("Checked")) Then
+          Dim s As String = mCurrent.Thread("chkConvertXdwBeforePdfToImageAntiAliasingText").DataValue("Checked")
           Dim value As Boolean = True
 
           If Boolean.TryParse(s, value) Then
@@ -74,8 +74,8 @@ Public Class AppConvertXdwClass
           End If
         End If
 
-        If (mCurrent.Exists("chkConvertXdwBeforePdfToImageAntiAliasingImage") AndAlso mCurrent("chkConvertXdwBeforePdfToImageAntiAliasingImage").Exists("Checked")) Then
-          Dim s As String = mCurrent("chkConvertXdwBeforePdfToImageAntiAliasingImage").DataValue("Checked")
+        If (mCurrent.Exists("chkConvertXdwBeforePdfToImageAntiAliasingImage") AndAlso mCurrent.Thread("chkConvertXdwBeforePdfToImageAntiAliasingImage").Exists("Checked")) Then
+          Dim s As String = mCurrent.Thread("chkConvertXdwBeforePdfToImageAntiAliasingImage").DataValue("Checked")
           Dim value As Boolean = True
 
           If Boolean.TryParse(s, value) Then
@@ -83,8 +83,8 @@ Public Class AppConvertXdwClass
           End If
         End If
 
-        If (mCurrent.Exists("chkConvertXdwBeforePdfToImageAntiAliasingPath") AndAlso mCurrent("chkConvertXdwBeforePdfToImageAntiAliasingPath").Exists("Checked")) Then
-          Dim s As String = mCurrent("chkConvertXdwBeforePdfToImageAntiAliasingPath").DataValue("Checked")
+        If (mCurrent.Exists("chkConvertXdwBeforePdfToImageAntiAliasingPath") AndAlso mCurrent.Thread("chkConvertXdwBeforePdfToImageAntiAliasingPath").Exists("Checked")) Then
+          Dim s As String = mCurrent.Thread("chkConvertXdwBeforePdfToImageAntiAliasingPath").DataValue("Checked")
           Dim value As Boolean = True
 
           If Boolean.TryParse(s, value) Then
@@ -96,13 +96,13 @@ Public Class AppConvertXdwClass
       aTempFolder = AppCommonClass.CreateTempFolder(AppCommonClass.TempFolderName.convert_xdw_group)
       LoadPaperSetting(mPaperSizeInfo)
 
-      aMoveToFolder = ParseMacro(mCurrent("txtConvertXdwToFolder").DataValue("Text"))
+      aMoveToFolder = ParseMacro(mCurrent.Thread("txtConvertXdwToFolder").DataValue("Text"))
       aMoveToFolder = FileSystemClass.DeleteCanNotUseFilePath(aMoveToFolder)
 
       Using aWork As New DocuWorksIO.SafeWorkFolder(aTempFolder, "")
         'ファイル一つ単位に変換
 
-        Select Case mCurrent("cboConvertXdwTargetFile").DataValue("SelectedValue")
+        Select Case mCurrent.Thread("cboConvertXdwTargetFile").DataValue("SelectedValue")
           Case "GroupFiles"
             'グループ化されたファイルを全て結合
             copyFromFile = LoopGroupFiles(aWork.Path)
@@ -114,15 +114,15 @@ Public Class AppConvertXdwClass
 
         procName1 = "移動前処理"
         Dim aNewFileName As String = System.IO.Path.GetFileName(copyFromFile)
-        If mCurrent("chkConvertXdwRename").DataValue("Checked") = "True" Then
-          aNewFileName = ParseMacro(mCurrent("txtConvertXdwRename").DataValue("Text"))
+        If mCurrent.Thread("chkConvertXdwRename").DataValue("Checked") = "True" Then
+          aNewFileName = ParseMacro(mCurrent.Thread("txtConvertXdwRename").DataValue("Text"))
           aNewFileName = FileSystemClass.DeleteCanNotUseFileName(aNewFileName)
         End If
 
         ' Any value other than overwrite, compared case-insensitively, gets a sequence number on
         ' collision.
         Dim aOverlap As String = "SeqNo"
-        If mCurrent("cboConvertXdwOverlap").DataValue("SelectedValue").ToLower = "overwrite" Then
+        If mCurrent.Thread("cboConvertXdwOverlap").DataValue("SelectedValue").ToLower = "overwrite" Then
           aOverlap = "Overwrite"
         End If
 
@@ -145,7 +145,7 @@ Public Class AppConvertXdwClass
         mMsg.MessageOut(FormatMessage(String.Format("変換元=""{0}"" 変換先=""{1}""", s1, aDestFileName)), "正常", "")
 
         'ユーザーデータに保存（ユーザーデータには最後に出力されたファイル名が入っている')
-        If mCurrent.Exists("chkConvertXdwSetFileNameToUserData") AndAlso mCurrent("chkConvertXdwSetFileNameToUserData").DataValue("Checked") = "True" Then
+        If mCurrent.Exists("chkConvertXdwSetFileNameToUserData") AndAlso mCurrent.Thread("chkConvertXdwSetFileNameToUserData").DataValue("Checked") = "True" Then
           Dim aThread As Data.DataClass = mUserData.CreateThread(ProcName)
           aThread.AddData(aDestFileName, "")
         End If
@@ -255,7 +255,7 @@ Public Class AppConvertXdwClass
 
       ' Targets are "|"-separated after macro expansion. An empty text yields one empty entry,
       ' which ConvertXdw rejects by its missing extension.
-      Dim aInputFiles As String() = ParseMacro(mCurrent("txtConvertXdwTargetFile").DataValue("Text")).Split("|"c)
+      Dim aInputFiles As String() = ParseMacro(mCurrent.Thread("txtConvertXdwTargetFile").DataValue("Text")).Split("|"c)
 
       Dim aOutFileName As String = ""
       Dim aConvertFileList As New List(Of String)
@@ -443,8 +443,8 @@ Public Class AppConvertXdwClass
       ' The rename setting only affects the name inside tmp2, because the result is moved to
       ' aOutputFilePath.
       Dim aNewFileName As String = IO.Path.GetFileNameWithoutExtension(aFilePath) & ".xdw"
-      If mCurrent("chkConvertXdwRename").DataValue("Checked") = "True" Then
-        aNewFileName = ParseMacro(mCurrent("txtConvertXdwRename").DataValue("Text"))
+      If mCurrent.Thread("chkConvertXdwRename").DataValue("Checked") = "True" Then
+        aNewFileName = ParseMacro(mCurrent.Thread("txtConvertXdwRename").DataValue("Text"))
         aNewFileName = FileSystemClass.DeleteCanNotUseFileName(aNewFileName)
       End If
 
@@ -452,11 +452,11 @@ Public Class AppConvertXdwClass
 
       '変換オプション設定
       Dim createOpteion As New DocuWorksAPI.XDW_CREATE_OPTION_EX2
-      Dim sizePattern As String = mCurrent("cboConvertXdwSizePattern").DataValue("SelectedValue")
-      Dim sizeStandard As String = mCurrent("cboConvertXdwSizeSelect").DataValue("SelectedValue")
+      Dim sizePattern As String = mCurrent.Thread("cboConvertXdwSizePattern").DataValue("SelectedValue")
+      Dim sizeStandard As String = mCurrent.Thread("cboConvertXdwSizeSelect").DataValue("SelectedValue")
       Dim pdfConvertImage As Boolean = (cExtension = ".PDF") AndAlso mConvertXdwBeforePdfToImage
       With createOpteion
-        .Compress.En = mCurrent("cboConvertXdwCompress").DataValue("SelectedValue")
+        .Compress.En = mCurrent.Thread("cboConvertXdwCompress").DataValue("SelectedValue")
 
         ' createOpteion is reused for every page, so only the fit mode is set here.
         If pdfConvertImage Then
@@ -575,7 +575,7 @@ Public Class AppConvertXdwClass
       End If
 
       procName1 = "自動正立処理"
-      If mCurrent("chkConvertXdwAutoRotation").DataValue("Checked") = "True" Then RotatePageAuto(aTempFileName)
+      If mCurrent.Thread("chkConvertXdwAutoRotation").DataValue("Checked") = "True" Then RotatePageAuto(aTempFileName)
 
       procName1 = "移動前処理"
       procName1 = "移動処理"
@@ -738,13 +738,13 @@ Public Class AppConvertXdwClass
   Private Sub LoadPaperSetting(aPaperSize As BelvoRo.Data.DataClass)
     Dim aFilePath As String
     Dim mCurrent1 As TreeDBClass = mCurrent
-    Dim sizeSelect As String = mCurrent1("cboConvertXdwSizePattern").DataValue("SelectedValue")
+    Dim sizeSelect As String = mCurrent1.Thread("cboConvertXdwSizePattern").DataValue("SelectedValue")
     Select Case True
       Case sizeSelect = "NearSize", sizeSelect = "NearSizeFit", sizeSelect = "DefinitionSize"
         ' A custom size file is honored only for NearSize and NearSizeFit. DefinitionSize always
         ' reads PaperSize.ini next to the executing assembly.
-        If sizeSelect <> "DefinitionSize" AndAlso mCurrent1("chkConvertXdwSizeFile").DataValue("Checked") = "True" Then
-          aFilePath = mCurrent1("txtConvertXdwSizeFile").DataValue("Text")
+        If sizeSelect <> "DefinitionSize" AndAlso mCurrent1.Thread("chkConvertXdwSizeFile").DataValue("Checked") = "True" Then
+          aFilePath = mCurrent1.Thread("txtConvertXdwSizeFile").DataValue("Text")
         Else
           aFilePath = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location), "PaperSize.ini")
         End If
@@ -829,14 +829,14 @@ Public Class AppConvertXdwClass
       Throw New Exception("DocuWork文書変換はDocuWorks7.1以降で動作します。" & "インストールされているバージョン[" & DocuWorks.Version & "]")
     End If
 
-    If Trim(mCurrent("txtConvertXdwToFolder").DataValue("Text")) = "" Then
+    If Trim(mCurrent.Thread("txtConvertXdwToFolder").DataValue("Text")) = "" Then
       Throw New Exception("変換先フォルダパスが入力されていません。")
 
-    ElseIf mCurrent("chkConvertXdwRename").DataValue("Checked") = "True" AndAlso Trim(mCurrent("txtConvertXdwRename").DataValue("Text")) = "" Then
+    ElseIf mCurrent.Thread("chkConvertXdwRename").DataValue("Checked") = "True" AndAlso Trim(mCurrent.Thread("txtConvertXdwRename").DataValue("Text")) = "" Then
       Throw New Exception("ファイル名が入力されていません。")
 
-    ElseIf mCurrent("cboConvertXdwSizePattern").DataValue("SelectedValue") = "NearSize" _
-             AndAlso mCurrent("chkConvertXdwSizeFile").DataValue("Checked") = "True" AndAlso Trim(mCurrent("txtConvertXdwSizeFile").DataValue("Text")) = "" Then
+    ElseIf mCurrent.Thread("cboConvertXdwSizePattern").DataValue("SelectedValue") = "NearSize" _
+             AndAlso mCurrent.Thread("chkConvertXdwSizeFile").DataValue("Checked") = "True" AndAlso Trim(mCurrent.Thread("txtConvertXdwSizeFile").DataValue("Text")) = "" Then
       Throw New Exception("用紙サイズ定義ファイルが入力されていません。")
 
     End If

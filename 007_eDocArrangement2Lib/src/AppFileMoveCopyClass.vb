@@ -322,7 +322,7 @@ Public Class AppFileMoveCopyClass
             If mCurrent.Thread("chkMoveCopySetFileNameToUserData").DataValue("Checked") = "True" Then
                 ' Adds to the list that Exec cleared, giving one entry for each file
                 ' transferred in this run.
-                Dim ThreadData As TreeDBClass = mUserData.CreateThread(ProcName)
+                Dim ThreadData As DataClass = mUserData.CreateThread(ProcName)
                 ThreadData.AddData(toPath, "")
             End If
         End If

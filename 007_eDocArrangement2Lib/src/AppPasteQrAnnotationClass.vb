@@ -97,7 +97,7 @@ Public Class AppPasteQrAnnotationClass
                     Throw New AppException("QRコードのテキストが空文字です。") _
                         With {.TitleMessage = "DW " & PROC_TYPE & "処理でエラー", _
                               .DetailMessage = "マクロ置換前の値 [" _
-                                                 & .Thread("txtPasteAnnoQrText").DataValue("Text") _
+                                                 & mCurrent.Thread("txtPasteAnnoQrText").DataValue("Text") _
                                                  & "]"}
                 End If
 

@@ -25,20 +25,20 @@ Public Class AppPrintXdwClass
             ' The configured path is passed through ParseMacro before use.
             Dim targetFile As String = ParseMacro(mCurrent.Thread("txtPrintXdwInputFile").DataValue("Text"))
             DocuWorks.ReDocumentUsingMerge(targetFile)
-            mMsg.MessageOut(FormatMessage(targetFile))
+            mMsg.MessageOut(FormatMessage(targetFile), "正常")
             ' Success is recorded only after the document is regenerated and the completion
             ' message is logged.
-            mData.AddBooleanByName(ProcName, True)
+            mData.AddBooleanByName(ProcName, True, AppDataManagerClass.enumObjectTypeByName.ProcResult)
         Catch ex As DocuWorksException
-            mData.AddBooleanByName(ProcName, False)
+            mData.AddBooleanByName(ProcName, False, AppDataManagerClass.enumObjectTypeByName.ProcResult)
             ' Viewer API failures become an AppException whose DwApi field carries the API's
             ' own error message.
             Throw New AppException(ex.ErrorMessageSituation) With {.DwApi = ex.ErrorMessage}
         Catch ex As AppException
-            mData.AddBooleanByName(ProcName, False)
+            mData.AddBooleanByName(ProcName, False, AppDataManagerClass.enumObjectTypeByName.ProcResult)
             Throw ex
         Catch ex As Exception
-            mData.AddBooleanByName(ProcName, False)
+            mData.AddBooleanByName(ProcName, False, AppDataManagerClass.enumObjectTypeByName.ProcResult)
             Throw New AppException(ex.Message) With {.TitleMessage = "再DocuWorks化でエラー"}
         End Try
     End Sub

@@ -17,6 +17,27 @@ Partial Public Class FormMacroSelector
     Private WithEvents mCtrl As CtrlSaveLoadForTreeDBClass
     Private WithEvents mTreeCtrl As TreeAndPanelContorlForTreeDBClass
 
+    Public WriteOnly Property SettingData As TreeDBClass
+        Set(value As TreeDBClass)
+            mSettingData = value
+        End Set
+    End Property
+    Public WriteOnly Property Form As Form
+        Set(value As Form)
+            mForm = value
+        End Set
+    End Property
+    Public WriteOnly Property TreeCtrl As TreeAndPanelContorlForTreeDBClass
+        Set(value As TreeAndPanelContorlForTreeDBClass)
+            mTreeCtrl = value
+        End Set
+    End Property
+    Public WriteOnly Property Node As TreeNode
+        Set(value As TreeNode)
+            mNode = value
+        End Set
+    End Property
+
 
     Private Sub FormMacroSelector_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' LoadFormSetting and SaveFormSetting both use this instance, so it has to exist before

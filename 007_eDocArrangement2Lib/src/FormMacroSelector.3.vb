@@ -10,6 +10,16 @@ Partial Public Class FormMacroSelector
     Private mResult As String
     Private mDialogResult As enumDialogResult
     Private mMacroSelectorContextMenu As AppMacroSelectorMenuClass
+    Public ReadOnly Property MyDialogResult As enumDialogResult
+        Get
+            Return mDialogResult
+        End Get
+    End Property
+    Public ReadOnly Property Result As String
+        Get
+            Return mResult
+        End Get
+    End Property
 
     ''' <summary>
     ''' Each line is one SET_U call on LinkAnnoSet, returned as a single block with a line break

@@ -68,6 +68,9 @@ namespace DocuWorksViewer
 						document.Pages[1].ConvertToImageFile(port, option, pdfOption);
 					}
 					job.Report(PrintJobStatus.Printed | PrintJobStatus.Completed, pageCount, pageCount);
+					// The viewer stays open a moment after its job is done, within the time the queue still lists the
+					// finished job, so whoever watches the queue while the viewer runs sees the job and its end.
+					System.Threading.Thread.Sleep(1000);
 				}
 				catch
 				{

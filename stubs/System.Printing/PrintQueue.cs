@@ -53,7 +53,7 @@ namespace System.Printing
 	public class PrintQueue : IDisposable
 	{
 		/// <summary>How long a finished job stays in the queue.</summary>
-		private static readonly TimeSpan FinishedJobLifetime = TimeSpan.FromSeconds(2);
+		private static readonly TimeSpan FinishedJobLifetime = TimeSpan.FromSeconds(3);
 
 		internal PrintQueue(string name)
 		{

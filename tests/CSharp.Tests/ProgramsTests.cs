@@ -12,7 +12,7 @@ namespace CSharp.Tests
 	// entry, worker and runner processes meet through the file-backed shared memory, on the DocuWorks, printer and viewer stand-ins.
 	public class ProgramsTests
 	{
-		private static readonly string Out = Path.GetDirectoryName(typeof(ProgramsTests).Assembly.Location);
+		private static readonly string Out = AppDomain.CurrentDomain.BaseDirectory;
 
 		private static int Run(string exe, string arguments)
 		{
@@ -20,7 +20,10 @@ namespace CSharp.Tests
 			startInfo.EnvironmentVariables["MONO_IOMAP"] = "all";
 			using (var process = Process.Start(startInfo))
 			{
-				Assert.True(process.WaitForExit(120000));
+				var exited = process.WaitForExit(120000);
+				if (!exited)
+					process.Kill();
+				Assert.True(exited);
 				return process.ExitCode;
 			}
 		}
@@ -70,7 +73,7 @@ namespace CSharp.Tests
 			var folder = NewFolder();
 			var document = CreateDocument(folder);
 			var pdf = Path.Combine(folder, "a.pdf");
-			Assert.Equal(0, Run("printToPdfFromDocuWorksFile.exe", $"-i \"{document}\" -p \"DocuWorks PDF\" -o \"{pdf}\" -wf \"{folder}\""));
+			Assert.Equal(0, Run("printToPdfFromDocuWorksFile.exe", $"-i \"{document}\" -p \"DocuWorks PDF\" -o \"{pdf}\" -wf \"{Path.Combine(folder, "print")}\""));
 			Assert.Single(Regex.Matches(File.ReadAllText(pdf), @"/Type\s*/Page\b(?!s)"));
 		}
 

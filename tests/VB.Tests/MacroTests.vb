@@ -63,17 +63,25 @@ Public Class MacroTests
     End Sub
 
     <Fact>
-    Public Sub ExcelMacros_RoundTripACellInARealBook()
+    Public Sub ExcelMacros_RoundTripACellInARealBookInABatch()
         Dim file As String = TempFile(".xlsx")
         Using book As New XLWorkbook()
             book.AddWorksheet("Sheet1")
             book.SaveAs(file)
         End Using
-        Parse("{%EXCEL_OPEN_BOOK(" & file & ")}{%EXCEL_SET_CELL_VALUES(Sheet1,B2,42)}{%EXCEL_CLOSE_BOOK()}")
+        Dim tree As New TreeDBClass(TempFile(".db"), 65536)
+        tree.CreateThread("Home").CreateThread("BatchList")
+        Dim macro As String = "{%EXCEL_OPEN_BOOK(" & file & ")}{%EXCEL_SET_CELL_VALUES(Sheet1,B2,42)}" &
+                              "{%EXCEL_GET_CELL_VALUES(Sheet1,B2,そのまま,v)}{%EXCEL_SET_CELL_VALUES(Sheet1,C2,{%GET_USER_DATA(v,1,1)}0)}{%EXCEL_CLOSE_BOOK()}"
+        Call New ConfigManagerClass(tree).ImportBatch("{""version"":""1.0"",""tree"":{""text"":""Excel"",""tag"":""BatchType"",""children"":[" &
+                                                      "{""text"":""m"",""tag"":""MacroType"",""controls"":{""txtMacroSource"":""" & macro & """}}]}}", False)
+        Using exec As New AppExecClass("Excel", "", New MessageControlClass(), TempFile(".db"), tree, New AppIniFileClass(), True, "")
+            exec.Exec()
+        End Using
         Using book As New XLWorkbook(file)
             Assert.Equal(42.0, book.Worksheet("Sheet1").Cell("B2").GetDouble())
+            Assert.Equal(420.0, book.Worksheet("Sheet1").Cell("C2").GetDouble())
         End Using
-        Assert.EndsWith("42", Parse("{%EXCEL_OPEN_BOOK(" & file & ")}{%EXCEL_GET_CELL_VALUES(Sheet1,B2,そのまま,v)}{%GET_USER_DATA(v,1,1)}"))
     End Sub
 
 End Class

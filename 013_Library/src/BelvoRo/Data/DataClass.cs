@@ -21,13 +21,13 @@ namespace BelvoRo.Data
     {
         public enum eDataType : int
         {
-            None = 0,
-            Data = 1,
-            StringData = 1,
-            String = 1,
-            Str = 1,
-            Value = 1,
-            eData = 1,
+            None = -1,
+            Data = 0,
+            StringData = 0,
+            String = 0,
+            Str = 0,
+            Value = 0,
+            eData = 0,
             Thread = 2,
             eThread = 2,
             Array = 2,
