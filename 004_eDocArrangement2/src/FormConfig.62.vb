@@ -49,7 +49,7 @@ Partial Public Class FormConfig
             ' its restore snapshot with the same steps, so both use the same text format.
             Dim d As New DataClass
             targetSetting.ThreadOfDataClass(d.CreateThread(targetSetting.Name))
-            d.ReStructure(1)
+            d.ReStructure(InstanceCode.InstMaster)
 
             Dim dsl As New DataSaveLoadClass
             ' The name passed here has to match the name the import passes to InsertLoadString, or
@@ -110,7 +110,7 @@ Partial Public Class FormConfig
             ' restored rather than left empty. Moving this below the removal would lose that copy.
             Dim d As New DataClass
             sequentialNumberSetting.ThreadOfDataClass(d.CreateThread(sequentialNumberSetting.Name))
-            d.ReStructure(1)
+            d.ReStructure(InstanceCode.InstMaster)
             Dim dsl1 As New DataSaveLoadClass
             Dim createString As String = dsl1.GetSaveString(d, mSequentialNumberImportExportName)
 

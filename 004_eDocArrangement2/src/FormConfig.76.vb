@@ -23,54 +23,54 @@ Partial Public Class FormConfig
         For Each CurrentKey As String In aData.Keys
             If aData.DataType(CurrentKey) = TreeDBClass.eDataType.StringData Then
                 If CurrentKey = "Type" AndAlso aData.DataValue(CurrentKey) = "TextBox" Then
-                    aData.DataValue("Text") = aData.DataValue("Text").Replace("\u00a5", "¥")
+                    aData.AddData(aData.DataValue("Text").Replace("\u00a5", "¥"), "Text")
                 End If
                 ' Applies to row Text two levels below the archive list, excluding column headers.
                 ' The same depth rule is used for the other lists below.
                 If CurrentKey = "Text" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Name = livArchiveTarget.Name AndAlso aData.Parent.Name <> "ColumnHeader" Then
-                    aData.DataValue(CurrentKey) = aData.DataValue(CurrentKey).Replace("\u00a5", "¥")
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
                 End If
                 If CurrentKey = "File" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent.Name = livArchiveTarget.Name Then
-                    aData.DataValue(CurrentKey) = aData.DataValue(CurrentKey).Replace("\u00a5", "¥")
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
                 End If
                 If CurrentKey = "Text" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Name = livOcrAreaRectsList.Name AndAlso aData.Parent.Name <> "ColumnHeader" Then
-                    aData.DataValue(CurrentKey) = aData.DataValue(CurrentKey).Replace("\u00a5", "¥")
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
                 End If
                 ' These keys sit three levels below the OCR area list, one level deeper than the
                 ' row Text.
                 If CurrentKey = "Y" OrElse CurrentKey = "Height" OrElse CurrentKey = "Width" Then
                     If aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent.Name = livOcrAreaRectsList.Name Then
-                        aData.DataValue(CurrentKey) = aData.DataValue(CurrentKey).Replace("\u00a5", "¥")
+                        aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
                     End If
                 End If
                 If CurrentKey = "Text" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Name = livReadTextSkipList.Name AndAlso aData.Parent.Name <> "ColumnHeader" Then
-                    aData.DataValue(CurrentKey) = aData.DataValue(CurrentKey).Replace("\u00a5", "¥")
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
                 End If
                 If CurrentKey = "Value" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent.Name = livReadTextSkipList.Name Then
-                    aData.DataValue(CurrentKey) = aData.DataValue(CurrentKey).Replace("\u00a5", "¥")
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
                 End If
                 If CurrentKey = "Text" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Name = livSearchFileFolderList.Name AndAlso aData.Parent.Name <> "ColumnHeader" Then
-                    aData.DataValue(CurrentKey) = aData.DataValue(CurrentKey).Replace("\u00a5", "¥")
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
                 End If
                 If CurrentKey = "File" OrElse CurrentKey = "FolderRegexp" Then
                     If aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent.Name = livSearchFileFolderList.Name Then
-                        aData.DataValue(CurrentKey) = aData.DataValue(CurrentKey).Replace("\u00a5", "¥")
+                        aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
                     End If
                 End If
                 If CurrentKey = "Value" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent.Name = livXdwGetAnnotationList.Name Then
-                    aData.DataValue(CurrentKey) = aData.DataValue(CurrentKey).Replace("\u00a5", "¥")
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
                 End If
                 If CurrentKey = "Text" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Name = livGlobalDataList.Name AndAlso aData.Parent.Name <> "ColumnHeader" Then
-                    aData.DataValue(CurrentKey) = aData.DataValue(CurrentKey).Replace("\u00a5", "¥")
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
                 End If
                 If CurrentKey = "String" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent.Name = livGlobalDataList.Name Then
-                    aData.DataValue(CurrentKey) = aData.DataValue(CurrentKey).Replace("\u00a5", "¥")
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
                 End If
                 If CurrentKey = "Text" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Name = livLocalDataList.Name AndAlso aData.Parent.Name <> "ColumnHeader" Then
-                    aData.DataValue(CurrentKey) = aData.DataValue(CurrentKey).Replace("\u00a5", "¥")
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
                 End If
                 If CurrentKey = "String" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent.Name = livLocalDataList.Name Then
-                    aData.DataValue(CurrentKey) = aData.DataValue(CurrentKey).Replace("\u00a5", "¥")
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
                 End If
             ElseIf aData.DataType(CurrentKey) = TreeDBClass.eDataType.Thread Then
                 'スレッドならその子もチェックする
