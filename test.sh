@@ -7,7 +7,7 @@ export MONO_IOMAP=all
 XUNIT="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 TESTS=$(ls out/CSharp.Tests.dll out/VB.Tests.dll 2>/dev/null || true)
 set +e
-mono "$XUNIT" $TESTS -xml out/test-results.xml -noshadow
+mono "$XUNIT" $TESTS -xml out/test-results.xml -noshadow -parallel none
 rc=$?
 set -e
 python3 - <<'PY'

@@ -12,8 +12,6 @@ Partial Public Class FormConfig
 
     Private mControlList As DataClass = New DataClass
 
-    Private _mClickedCloseButton As Boolean = False
-
     Dim mUnicodeYen As String = "¥"
     Dim mBackSlash As String = "\"
     ''' <summary>

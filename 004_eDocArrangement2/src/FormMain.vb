@@ -363,6 +363,8 @@ Public Class FormMain
                 Return
             End If
             Try
+                ' 保存後のファイルを開き直してから設定画面を出す
+                SetIniFile(False, False)
                 gFormConfig = New FormConfig With {.AllowSaveSetting = True}
                 gFormConfig.ShowDialog(Me)
             Finally

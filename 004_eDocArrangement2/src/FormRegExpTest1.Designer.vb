@@ -56,6 +56,7 @@ Partial Class FormRegExpTest1
         '
         Me.txtTestString.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.txtTestString.Location = New System.Drawing.Point(12, 84)
+        Me.txtTestString.AcceptsReturn = True
         Me.txtTestString.Multiline = True
         Me.txtTestString.Name = "txtTestString"
         Me.txtTestString.ScrollBars = System.Windows.Forms.ScrollBars.Both

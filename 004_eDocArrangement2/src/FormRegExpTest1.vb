@@ -47,11 +47,11 @@ Public Class FormRegExpTest1
 
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         Cancel = False
-        Me.Hide()
+        Me.DialogResult = DialogResult.OK
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         Cancel = True
-        Me.Hide()
+        Me.DialogResult = DialogResult.Cancel
     End Sub
 End Class

@@ -512,9 +512,7 @@ Public Class AppExecClass
                                         lLoopXdwPageCls.Exec()
 
                                     Case "LoopXdwAnnotationType"
-                                        ' Unlike the other cases, this one passes the node thread
-                                        ' itself, not its subthread named after the tag.
-                                        Dim lLoopXdwAnnotationfCls As New AppLoopXdwAnnotationClass(Me, mBatchKey, vCurrent.Thread(lKey), mDataManager, mFileList, mMsg, vProcLevel, vParent)
+                                        Dim lLoopXdwAnnotationfCls As New AppLoopXdwAnnotationClass(Me, mBatchKey, vCurrent.Thread(lKey).Thread(.DataValue("Tag")), mDataManager, mFileList, mMsg, vProcLevel, vParent)
                                         mCurrentProcObject = lLoopXdwAnnotationfCls
                                         lLoopXdwAnnotationfCls.Exec()
 

@@ -47,7 +47,7 @@ Public Class AppLoopXdwAnnotationClass
         ' This local is the 1-based index into the collection. The field of the same name only
         ' copies it at the start of each iteration.
         Dim mLoopCount As Integer = 1
-        Dim mAnnotationSearchResultName As String = Me.mCurrent.Thread("LoopXdwAnnotationType").Thread("cboLoopXdwAnnotationAnnotationReference").DataValue("SelectedValue")
+        Dim mAnnotationSearchResultName As String = Me.mCurrent.Thread("cboLoopXdwAnnotationAnnotationReference").DataValue("SelectedValue")
         Dim mParentName As String = Me.mCurrent.Parent.DataValue("Text")
         Dim mLoopErrCatch As Boolean
         Dim mStart As Integer
@@ -56,7 +56,7 @@ Public Class AppLoopXdwAnnotationClass
         Dim mAnnotation As DocuWorksAnnotation
         Dim mAnnotationNothing As DocuWorksAnnotation = Nothing
 
-        Dim mLoopXdwAnnotation As TreeDBClass = Me.mCurrent.Thread("LoopXdwAnnotationType")
+        Dim mLoopXdwAnnotation As TreeDBClass = Me.mCurrent
 
         If mLoopXdwAnnotation.Thread("chkLoopXdwAnnotationErrCatch").DataValue("Checked") = "True" Then
             mLoopErrCatch = True
@@ -82,7 +82,7 @@ Public Class AppLoopXdwAnnotationClass
             mLast = mLoopCount
         End If
 
-        Dim mUntil As String = Me.mCurrent.Thread("LoopXdwAnnotationType").Thread("txtLoopXdwAnnotationUntil").DataValue("Text")
+        Dim mUntil As String = Me.mCurrent.Thread("txtLoopXdwAnnotationUntil").DataValue("Text")
 
         Do While mStart <= mLast
             Try
@@ -103,8 +103,7 @@ Public Class AppLoopXdwAnnotationClass
                 mAnnotation = mAnnotationSearchResultCollection.Item(mLoopCount)
                 Me.mData.AddObjectByName(mAnnotationSearchResultName, mAnnotation, AppDataManagerClass.enumObjectTypeByName.DwAnnotation)
 
-                ' Child steps run from the current node, not from its parent.
-                Me.mAppExec.ExcProc(Me.mCurrent, Me.mProcLevel + 1, Me)
+                Me.mAppExec.ExcProc(Me.mCurrent.Parent, Me.mProcLevel + 1, Me)
 
             Catch ex As Exception
                 Call Me.LoopErrProc("txtLoopXdwAnnotationErrorProc", "XDW文書のアノテーションの繰り返しのエラー処理でエラー", mLoopErrCatch, ex)

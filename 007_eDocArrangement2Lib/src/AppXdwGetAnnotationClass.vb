@@ -162,7 +162,7 @@ Public Class AppXdwGetAnnotationClass
                 ' Captured texts are grouped by type position, and the key is that position plus
                 ' 1. Types other than String and StringArray are skipped, but their numbered group
                 ' thread has already been created.
-                For Each text As Object In annotation.CapturedTexts.Enumerate(0)
+                For Each text As Object In Enumerate(annotation.CapturedTexts, 0)
                     Dim typeIndex As Integer = text.Index
                     Dim textValue = text.Value
                     Select Case annotation.CapturedTypes(typeIndex)
@@ -172,7 +172,7 @@ Public Class AppXdwGetAnnotationClass
                             ' and the others keep their own index as the key. For {"a","b","c"},
                             ' "b" is stored under "1" and "c" under "2".
                             If 0 < textValue.Length Then
-                                For Each value In textValue(0).Enumerate(0)
+                                For Each value In Enumerate(Of String)(textValue(0), 0)
                                     Dim index As Integer = value.Index
                                     Dim data As String = value.Value
                                     If 0 < index Then
@@ -186,11 +186,11 @@ Public Class AppXdwGetAnnotationClass
                         ' case, element 0 of each inner array is skipped.
                         Case DocuWorksAnnotation.CAPTURED_TYPE.StringArray
                             Dim subDate = capText.CreateThread((typeIndex + 1).ToString())
-                            For Each value In textValue.Enumerate(0)
+                            For Each value In Enumerate(Of String())(textValue, 0)
                                 Dim index As Integer = value.Index
                                 Dim data As String() = value.Value
                                 Dim subSubData = subDate.CreateThread((index + 1).ToString())
-                                For Each value2 In data.Enumerate(0)
+                                For Each value2 In Enumerate(data, 0)
                                     Dim index2 As Integer = value2.Index
                                     Dim data2 As String = value2.Value
                                     If 0 < index2 Then

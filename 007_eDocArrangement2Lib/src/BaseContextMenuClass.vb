@@ -209,8 +209,9 @@ Public MustInherit Class BaseContextMenuClass
     ''' handler runs.
     ''' </summary>
     Private Sub mContextMenuStrip_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles mContextMenuStrip.Opening
+        ' Mono leaves SourceControl empty for a menu opened with Show(control, position).
         If sender.GetType.Name = "ContextMenuStrip" Then
-            DirectCast(sender, ContextMenuStrip).SourceControl.Focus()
+            DirectCast(sender, ContextMenuStrip).SourceControl?.Focus()
         End If
     End Sub
     Private Sub mUndo_Click(sender As Object, e As EventArgs) Handles mUndo.Click

@@ -140,7 +140,7 @@ Public Class TreeDBClass
         End Get
     End Property
     'データ内容をキーから取得
-    Public ReadOnly Property DataValue(ByVal aKey As String) As String
+    Public Property DataValue(ByVal aKey As String) As String
         Get
             Try
                 With Me
@@ -170,6 +170,10 @@ Public Class TreeDBClass
                 Throw New System.Exception("DataValue:" + e.Message + "Key:" + aKey + " CurrentPath:" + mCurrentPath)
             End Try
         End Get
+        ' 値の書き換え（キーが無ければ追加）
+        Set(ByVal value As String)
+            AddData(value, aKey)
+        End Set
     End Property
     'データ内容をフルパスから取得
     Public ReadOnly Property DataValueOfPath(ByVal aPath As String) As String

@@ -1,16 +1,17 @@
 Imports eDocArrangement2Lib
 
 ''' <summary>
-''' 001 eDocArrangement2Command をプロセスとして起動する。設定は試験ごとの新しい HOME に置く。
+''' 001 eDocArrangement2Command をプロセスとして起動する。HOME は試験ごとに新しいフォルダー、設定ファイルは -db で渡す
+''' （-db 指定時はサービス・スケジューラーとの共有ロックを取らないので、並行する試験に左右されない）。
 ''' </summary>
 <Collection("Programs")>
 Public Class CommandTests
 
     Private ReadOnly mHome As String = Path.Combine(Path.GetTempPath(), "cmdtests_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly mDb As String = Path.Combine(mHome, "settings.db")
 
-    ''' <summary>HOME に Home ノードだけの設定ファイルを作り、そのパスを返す。</summary>
-    Friend Shared Function CreateSettings(ByVal home As String) As String
-        Dim file As String = Path.Combine(home, ".config", "BelvoRo", "eDocArrangement2", "eDocArrangement2.db")
+    ''' <summary>Home ノードだけの設定ファイルを作る。</summary>
+    Friend Shared Function CreateSettings(ByVal file As String) As String
         Directory.CreateDirectory(Path.GetDirectoryName(file))
         Dim tree As New TreeDBClass(file, 65536)
         tree.CreateThread("Home").CreateThread("BatchList")
@@ -18,67 +19,66 @@ Public Class CommandTests
         Return file
     End Function
 
-    ''' <summary>ファイルを toFolder にコピー（移動）するバッチの JSON。</summary>
+    ''' <summary>ファイルを toFolder にコピー（移動）するバッチの JSON。パスは円記号区切りで書く。</summary>
     Friend Shared Function BatchJson(ByVal name As String, ByVal stepTag As String, ByVal toFolder As String) As String
         Return "{""version"":""1.0"",""tree"":{""text"":""" & name & """,""tag"":""BatchType"",""children"":[" &
                "{""text"":""loop"",""tag"":""LoopFileType"",""children"":[" &
-               "{""text"":""step"",""tag"":""" & stepTag & """,""controls"":{""txtMoveCopyFolderTo"":""" & toFolder & """}}]}]}}"
+               "{""text"":""step"",""tag"":""" & stepTag & """,""controls"":{""txtMoveCopyFolderTo"":""" & toFolder.Replace("/", "\\") & """}}]}]}}"
     End Function
 
-    Friend Shared Function Run(ByVal home As String, ByVal exe As String, ByVal args As String, Optional ByRef output As String = Nothing) As Integer
-        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, exe) & """ -utf8 " & args) With {
+    Private Function Run(ByVal args As String, Optional ByRef output As String = Nothing) As Integer
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "eDocArrangement2Command.exe") & """ -utf8 " & args) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .StandardOutputEncoding = Text.Encoding.UTF8}
-        info.EnvironmentVariables("HOME") = home
-        info.EnvironmentVariables("XDG_CONFIG_HOME") = Path.Combine(home, ".config")
+        info.EnvironmentVariables("HOME") = mHome
+        info.EnvironmentVariables("XDG_CONFIG_HOME") = Path.Combine(mHome, ".config")
         info.EnvironmentVariables("MONO_IOMAP") = "all"
         Using p As Process = Process.Start(info)
             output = p.StandardOutput.ReadToEnd()
             p.WaitForExit()
-            Return p.ExitCode
+            ' 終了コードは 8 ビットで返るので、符号付きに戻す（255 → -1）
+            Return If(p.ExitCode > 127, p.ExitCode - 256, p.ExitCode)
         End Using
     End Function
 
     <Fact>
     Public Sub Help_ReturnsZero()
         Dim output As String = Nothing
-        Assert.Equal(0, Run(mHome, "eDocArrangement2Command.exe", "-?", output))
+        Assert.Equal(0, Run("-?", output))
         Assert.Contains("リターンコード", output)
     End Sub
 
     <Fact>
     Public Sub BatchRun_WithoutOrUnknownP_ReturnsErrorCodes()
-        CreateSettings(mHome)
-        Assert.Equal(-1, Run(mHome, "eDocArrangement2Command.exe", ""))
-        Assert.Equal(-2, Run(mHome, "eDocArrangement2Command.exe", "-p nosuch"))
+        CreateSettings(mDb)
+        Assert.Equal(-1, Run("-db " & mDb))
+        Assert.Equal(-2, Run("-db " & mDb & " -p nosuch"))
     End Sub
 
     <Fact>
-    Public Sub ConfigBatch_ImportListExportRemove()
-        CreateSettings(mHome)
+    Public Sub ConfigBatch_ImportExportRemoveRoundTrip()
+        CreateSettings(mDb)
         Dim json As String = Path.Combine(mHome, "b.json")
+        Dim exported As String = Path.Combine(mHome, "e.json")
         File.WriteAllText(json, BatchJson("Copy", "FileCopyType", "/tmp/out"))
         Dim output As String = Nothing
 
-        Assert.Equal(0, Run(mHome, "eDocArrangement2Command.exe", "-config batch import -json " & json))
-        Assert.Equal(-14, Run(mHome, "eDocArrangement2Command.exe", "-config batch import -json " & json))
-        Run(mHome, "eDocArrangement2Command.exe", "-config batch list", output)
+        Assert.Equal(0, Run("-db " & mDb & " -config batch import -json " & json))
+        Assert.Equal(-14, Run("-db " & mDb & " -config batch import -json " & json))
+        Run("-db " & mDb & " -config batch list", output)
         Assert.Contains("Copy", output)
-        Assert.Equal(0, Run(mHome, "eDocArrangement2Command.exe", "-config batch export -name Copy", output))
-        Assert.Contains("""txtMoveCopyFolderTo"": ""/tmp/out""", output)
+        Assert.Equal(0, Run("-db " & mDb & " -config batch export -name Copy -json " & exported))
+        Assert.Contains("""txtMoveCopyFolderTo"": ""\\tmp\\out""", File.ReadAllText(exported))
 
-        File.WriteAllText(json, output)
-        Assert.Equal(0, Run(mHome, "eDocArrangement2Command.exe", "-config batch import -force -json " & json))
-        Dim again As String = Nothing
-        Run(mHome, "eDocArrangement2Command.exe", "-config batch export -name Copy", again)
-        Assert.Equal(output, again)
-
-        Assert.Equal(0, Run(mHome, "eDocArrangement2Command.exe", "-config batch remove -name Copy"))
-        Assert.Equal(-13, Run(mHome, "eDocArrangement2Command.exe", "-config batch export -name Copy"))
+        Assert.Equal(0, Run("-db " & mDb & " -config batch remove -name Copy"))
+        Assert.Equal(-13, Run("-db " & mDb & " -config batch export -name Copy"))
+        Assert.Equal(0, Run("-db " & mDb & " -config batch import -json " & exported))
+        Assert.Equal(0, Run("-db " & mDb & " -config batch export -name Copy -json " & json))
+        Assert.Equal(File.ReadAllText(exported), File.ReadAllText(json))
     End Sub
 
     <Fact>
     Public Sub BatchRun_EachPSeesTheFiles()
-        Dim settings As New TreeDBClass(CreateSettings(mHome), 65536)
+        Dim settings As New TreeDBClass(CreateSettings(mDb), 65536)
         Dim manager As New ConfigManagerClass(settings)
         Dim inFolder As String = Path.Combine(mHome, "in")
         Directory.CreateDirectory(inFolder)
@@ -91,7 +91,7 @@ Public Class CommandTests
         settings.Disconnect()
 
         Dim output As String = Nothing
-        Assert.Equal(0, Run(mHome, "eDocArrangement2Command.exe", "-p Copy1 -p Copy2 -f " & Path.Combine(inFolder, "*.txt"), output))
+        Assert.Equal(0, Run("-db " & mDb & " -p Copy1 -p Copy2 -f " & Path.Combine(inFolder, "*.txt"), output))
         Assert.Contains("正常", output)
         For Each name As String In {"Copy1", "Copy2"}
             Assert.Equal({"a.txt", "b.txt"}, Directory.GetFiles(Path.Combine(mHome, name)).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())

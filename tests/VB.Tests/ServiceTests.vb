@@ -15,11 +15,12 @@ Public Class ServiceTests
         Directory.CreateDirectory(inFolder)
         Directory.CreateDirectory(outFolder)
 
-        Dim settings As New TreeDBClass(CommandTests.CreateSettings(home), 65536)
+        Dim config As String = Path.Combine(home, ".config", "BelvoRo", "eDocArrangement2")
+        Dim settings As New TreeDBClass(CommandTests.CreateSettings(Path.Combine(config, "eDocArrangement2.db")), 65536)
         Call New ConfigManagerClass(settings).ImportBatch(CommandTests.BatchJson("Move", "FileMoveType", outFolder), False)
         settings.Disconnect()
 
-        Dim schedule As New TreeDBClass(Path.Combine(home, ".config", "BelvoRo", "eDocArrangement2", "eDocArrangement2Schedule.db"), 65536)
+        Dim schedule As New TreeDBClass(Path.Combine(config, "eDocArrangement2Schedule.db"), 65536)
         schedule.CreateThread("Home")
         Dim manager As New ConfigManagerClass(schedule)
         manager.LoadScheduleSchema()

@@ -26,7 +26,7 @@ Public Class IniFile
         If encording IsNot Nothing Then _encording = encording
         ' A missing file leaves the loaded data untouched. Data is cleared only once the file
         ' opens.
-        If _fileName Is Nothing OrElse Not File.Exists(_fileName) Then Return
+        If _fileName Is Nothing OrElse Not System.IO.File.Exists(_fileName) Then Return
         Using sr As New StreamReader(_fileName, _encording)
             data.Clear()
             ' Keys before any section header go into the section named "". Lines matching neither
