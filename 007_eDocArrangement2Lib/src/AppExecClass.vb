@@ -239,6 +239,8 @@ Public Class AppExecClass
     ''' 実行開始
     ''' </summary>
     Public Sub Exec(Optional ByVal aNotClearFileList As Boolean = False)
+        ' Disposed by AppExecScheduleClass.BeforeExecProc when the exec condition is False.
+        If disposedValue Then Exit Sub
 
         ' Runs the batch once. Whether or not a step fails, the Finally block commits the
         ' file-list transaction, clears and disconnects the list, and closes the logs.
