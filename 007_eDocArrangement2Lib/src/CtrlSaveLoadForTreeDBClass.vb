@@ -722,7 +722,8 @@ Public Class CtrlSaveLoadForTreeDBClass
                     tItemData.AddData(tItem.Text, "Text")
                     tItemData.AddData(CStr(tItem.Checked), "Checked")
                     For Each tSubItem As ListViewItem.ListViewSubItem In tItem.SubItems
-                        tData.Thread("ListViewItem").Thread(tItem.Name).CreateThread("SubItem").AddData(tSubItem.Text, tSubItem.Name)
+                        ' The first subitem is keyed by the item's Name, which .NET keeps in it and Mono keeps apart.
+                        tData.Thread("ListViewItem").Thread(tItem.Name).CreateThread("SubItem").AddData(tSubItem.Text, If(tSubItem Is tItem.SubItems(0), tItem.Name, tSubItem.Name))
                     Next
                 Next
             End If

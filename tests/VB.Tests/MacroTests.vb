@@ -4,7 +4,7 @@ Imports eDocArrangement2Lib
 Public Class MacroTests
 
     ''' <summary>AppExecClass の作るのと同じ組（トークナイザ・AppMacroClass・パーサー）でマクロ文を展開する</summary>
-    Private Shared Function Parse(text As String) As String
+    Friend Shared Function Parse(text As String) As String
         Dim exec As New AppExecClass()
         Dim tokens As New StringTokenizerOfeDocArrangementClass()
         Dim macro As New AppMacroClass(tokens, New MessageControlClass(), False, exec, exec.DataManager, Nothing, exec.UserData, "", "", Nothing)
