@@ -24,18 +24,11 @@ namespace CSharp.Tests
 			return output;
 		}
 
-		[Fact]
-		public void Version_ReportsRuntimeAndModelsAvailable()
+		static string TwoLines(out string aDir)
 		{
-			Assert.Contains("\"available\":true", Module("", "{\"cmd\":\"version\"}"));
-		}
-
-		[Fact]
-		public void Serve_ReadsPrintedLinesWithBoxes_AndRefusesMissingImage()
-		{
-			string dir = Path.Combine(Path.GetTempPath(), "ocr-" + Guid.NewGuid().ToString("N"));
-			Directory.CreateDirectory(dir);
-			string png = Path.Combine(dir, "two.png");
+			aDir = Path.Combine(Path.GetTempPath(), "ocr-" + Guid.NewGuid().ToString("N"));
+			Directory.CreateDirectory(aDir);
+			string png = Path.Combine(aDir, "two.png");
 			using (var bmp = new Bitmap(900, 260))
 			using (var g = Graphics.FromImage(bmp))
 			using (var font = new Font("DejaVu Sans", 36, GraphicsUnit.Pixel))
@@ -45,6 +38,32 @@ namespace CSharp.Tests
 				g.DrawString("Total amount 1,250 yen", font, Brushes.Black, 40, 150);
 				bmp.Save(png, ImageFormat.Png);
 			}
+			return png;
+		}
+
+		// 012's TextRecognizer reads the same page through OcrClient, which starts the module from <app>/BelvoRo.Ocr/.
+		[Fact]
+		public void TextRecognizer_Ocr_ReturnsThePrintedLines()
+		{
+			string png = TwoLines(out string dir);
+			using (var recognizer = new BelvoRo.TextRecognition.TextRecognizer(null))
+			{
+				var page = recognizer.Ocr(png, 900, 260);
+				Assert.Equal(new[] { "Invoice number 2024", "Total amount 1,250 yen" }, page.Blocks.Select(b => b.Text));
+			}
+			Directory.Delete(dir, true);
+		}
+
+		[Fact]
+		public void Version_ReportsRuntimeAndModelsAvailable()
+		{
+			Assert.Contains("\"available\":true", Module("", "{\"cmd\":\"version\"}"));
+		}
+
+		[Fact]
+		public void Serve_ReadsPrintedLinesWithBoxes_AndRefusesMissingImage()
+		{
+			string png = TwoLines(out string dir);
 			string[] replies = Module("--serve", "{\"cmd\":\"ocr\",\"image\":\"" + png + "\"}\n{\"cmd\":\"ocr\",\"image\":\"" + Path.Combine(dir, "none.png")
 				+ "\"}\n{\"cmd\":\"quit\"}\n{\"cmd\":\"version\"}\n").Split(new[] { '\n' }, StringSplitOptions.RemoveEmptyEntries);
 			Directory.Delete(dir, true);
