@@ -96,6 +96,8 @@ Public Class CommandTests
         For Each name As String In {"Copy1", "Copy2"}
             Assert.Equal({"a.txt", "b.txt"}, Directory.GetFiles(Path.Combine(mHome, name)).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
         Next
+        ' -g is compiled with -r; a bad pattern ends the run with -5
+        Assert.Equal(-5, Run("-db " & mDb & " -p Copy1 -r -g ( -f " & Path.Combine(inFolder, "*.txt")))
     End Sub
 
 End Class
