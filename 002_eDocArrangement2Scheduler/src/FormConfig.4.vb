@@ -211,13 +211,13 @@ Partial Public Class FormConfig
                         ' The stored data is removed first because its key path is built from the
                         ' node's parents, which are gone once the node leaves the tree.
                         .RemovePanel(mSetting, .GetFullPathOfKey(mContextMenu.TreeNode))
-                        Me.TreeView1.Nodes.Remove(mContextMenu.TreeNode)
+                        mContextMenu.TreeNode.Remove()
                     End With
 
                 Case "DeleteToolReplace", "DeleteToolFolder"
                     With mTreeCtrlOfTool
                         .RemovePanel(mSettingTool, .GetFullPathOfKey(mContextMenu.TreeNode))
-                        Me.TreeView1.Nodes.Remove(mContextMenu.TreeNode)
+                        mContextMenu.TreeNode.Remove()
                     End With
                 Case "RenameSchedule", "RenameToolFolder", "RenameToolReplace"
                     '選択中のノードの名前を変更
@@ -289,7 +289,7 @@ Partial Public Class FormConfig
                     If sender.tag.ToString.StartsWith("Cut") Then
                         With mTreeCtrlOfTool
                             .RemovePanel(mSettingTool, .GetFullPathOfKey(mContextMenu.TreeNode))
-                            Me.TreeView1.Nodes.Remove(mContextMenu.TreeNode)
+                            mContextMenu.TreeNode.Remove()
                         End With
                     End If
                 Case "UpSchedule"

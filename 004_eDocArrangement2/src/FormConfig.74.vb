@@ -636,7 +636,7 @@ Partial Public Class FormConfig
             lT = vData.Thread("ArchiveType").CreateThread("txtArchivePassword")
 
             txtArchivePassword.Text = _
-                               CryptRc4Class.DecryptString(lT.DataValue("Text"), "<ZIP_PASSWORD_KEY>")
+                               CryptRc4Class.DecryptString(lT.DataValue("Text"), AppArchiveClass.ZIP_PASS)
 
         End If
 
@@ -665,7 +665,7 @@ Partial Public Class FormConfig
             lT = vData.Thread("ArchiveType").CreateThread("txtArchivePassword")
             lT.AddData("TextBox", "Type")
             lT.AddData(CryptRc4Class.CryptString( _
-                txtArchivePassword.Text, "<ZIP_PASSWORD_KEY>"), "Text")
+                txtArchivePassword.Text, AppArchiveClass.ZIP_PASS), "Text")
 
         End If
 

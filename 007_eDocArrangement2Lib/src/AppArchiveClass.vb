@@ -662,6 +662,7 @@ Public Class AppArchiveClass
         Dim lCount As Integer
         With New SqlCreateClass(New SqlModuleSQLite, mSQL)
             .AddTable("FileList")
+            .AddItemOfCheckItemList("count(*) as count", "")
             .PushItem("count(*) as count")
             With .Block("and", "条件")
                 .AddOperator("FullPath", "=", vFullPath)
@@ -689,6 +690,7 @@ Public Class AppArchiveClass
             .AddTable("FileList")
             ' distinct avoids listing the same folder twice when it was reached from several
             ' targets.
+            .AddItemOfCheckItemList("distinct RelativePath, FullPath", "")
             .PushItem("distinct RelativePath, FullPath")
             With .Block("and", "条件")
                 .AddOperator("FileOrFolder", "=", "1")

@@ -68,7 +68,7 @@ Public Class MacroMethod_ResetSeqNo
             seqNoSetType = Nothing
 
             'リセット実行後、クリアと再採番を行う可能性があるため、ここでコミットを行う
-            Me.mMacroClass.AppExec.Config.Commit()
+            sequenceSettings.Commit()
 
             Me.mMacroClass.Msg.MessageOut(String.Format("連番設定「{0}」を初期化しました。", seqNoName), "正常", "")
 

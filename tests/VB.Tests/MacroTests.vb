@@ -4,10 +4,10 @@ Imports eDocArrangement2Lib
 Public Class MacroTests
 
     ''' <summary>AppExecClass の作るのと同じ組（トークナイザ・AppMacroClass・パーサー）でマクロ文を展開する</summary>
-    Friend Shared Function Parse(text As String) As String
+    Friend Shared Function Parse(text As String, Optional serviceMode As Boolean = False) As String
         Dim exec As New AppExecClass()
         Dim tokens As New StringTokenizerOfeDocArrangementClass()
-        Dim macro As New AppMacroClass(tokens, New MessageControlClass(), False, exec, exec.DataManager, Nothing, exec.UserData, "", "", Nothing)
+        Dim macro As New AppMacroClass(tokens, New MessageControlClass(), serviceMode, exec, exec.DataManager, Nothing, exec.UserData, "", "", Nothing)
         Dim parser As New ParseOfeDocArrangementClass(tokens, macro.pMacro)
         parser.OnFileLoopExecute = AddressOf macro.ExecuteFileLoop
         tokens.Text = text
@@ -81,6 +81,164 @@ Public Class MacroTests
         Using book As New XLWorkbook(file)
             Assert.Equal(42.0, book.Worksheet("Sheet1").Cell("B2").GetDouble())
             Assert.Equal(420.0, book.Worksheet("Sheet1").Cell("C2").GetDouble())
+        End Using
+    End Sub
+
+    ''' <summary>設定ツリーにマクロ一つのバッチを取り込み、AppExecClass で実行する</summary>
+    Private Shared Sub RunBatch(tree As TreeDBClass, macro As String)
+        tree.CreateThread("Home").CreateThread("BatchList")
+        Call New ConfigManagerClass(tree).ImportBatch("{""version"":""1.0"",""tree"":{""text"":""B"",""tag"":""BatchType"",""children"":[" &
+                                                      "{""text"":""m"",""tag"":""MacroType"",""controls"":{""txtMacroSource"":""" & macro & """}}]}}", False)
+        Using exec As New AppExecClass("B", "", New MessageControlClass(), TempFile(".db"), tree, New AppIniFileClass(), True, "")
+            exec.Exec()
+        End Using
+    End Sub
+
+    ''' <summary>stubs/ の代役サーバーを空きポートで起動し、"listening" を待つ</summary>
+    Private Shared Function StartStub(exe As String, ByRef port As Integer, ParamArray args() As String) As Process
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        port = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, exe) & """ " & port & " " & String.Join(" ", args)) With {
+            .UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim p As Process = Process.Start(info)
+        Assert.StartsWith("listening", p.StandardOutput.ReadLine())
+        Return p
+    End Function
+
+    <Fact>
+    Public Sub DateMacros()
+        Dim wareki As String = TempFile(".ini")
+        IO.File.WriteAllText(wareki, "2019/05/01,令和,R" & vbCrLf & "1989/01/08,平成,H" & vbCrLf, Text.Encoding.GetEncoding("shift_jis"))
+        Assert.Equal("2024/02/29", Parse("{%DATE_ADD(2024/01/31,yyyy/MM/dd,+1M)}"))
+        Assert.Equal("1.5 False", Parse("{%DATE_DIFF(2024/01/02 12:00,2024/01/01,d)} {%IS_DATE(2024/02/30)}"))
+        Assert.Equal("2024/01/09", Parse("{%SET_USER_DATA(hol,2024/1/8,x)}{%SET_USER_DATA(wk,土,x)}{%SET_USER_DATA(wk,日,x)}{%BUSINESS_DATE(2024/01/05,1,hol,wk)}"))
+        Assert.Equal("令和6", Parse("{%CALENDAR_JP(2024/05/01,j," & wareki & ")}{%GET_USER_DATA(j,元号)}{%GET_USER_DATA(j,年)}"))
+    End Sub
+
+    <Fact>
+    Public Sub FileAndFolderMacros()
+        Dim folder As String = TempFile(""), source As String = TempFile(".txt")
+        IO.File.WriteAllText(source, "12345")
+        Assert.Equal("True True 5 False True", Parse("{%NULL({%CREATE_FOLDER(" & folder & "/a)})}{%IS_FOLDER_EMPTY(" & folder & "/a)} " &
+            "{%NULL({%COPY_FILE(" & source & "," & folder & "/a/x.txt)})}{%EXISTS_FILE(" & folder & "/a/x.txt)} {%GET_FILE_SIZE(" & folder & "/a/x.txt)} " &
+            "{%NULL({%MOVE_FILE(" & folder & "/a/x.txt," & folder & "/y.txt)})}{%EXISTS_FILE(" & folder & "/a/x.txt)} {%EXISTS_FILE(" & folder & "/y.txt)}"))
+        Assert.Equal("2020/01/02 03:04:05", Parse("{%CHANGE_LAST_WRITE_TIME(" & folder & "/y.txt,2020/01/02 03:04:05)}{%GET_LAST_WRITE_TIME(" & folder & "/y.txt)}"))
+        Parse("{%DELETE_FILE(" & folder & "/y.txt)}{%DELETE_FOLDER(" & folder & "/a)}{%DELETE_FOLDER(" & folder & ")}")
+        Assert.False(Directory.Exists(folder))
+    End Sub
+
+    <Fact>
+    Public Sub UserDataMacros_SortSaveAndLoad()
+        Dim file As String = TempFile(".txt")
+        Assert.Equal("2 a10", Parse("{%SET_USER_DATA(s,b,2)}{%SET_USER_DATA(s,a,10)}{%GET_USER_DATA_COUNT(s)} " &
+                                   "{%SORT_USER_DATA(s,asc,key,natural)}{%GET_USER_DATA_KEY_BY_NUMBER(s,1)}{%GET_USER_DATA_BY_NUMBER(s,1)}"))
+        Assert.Equal("False 1 2", Parse("{%SET_USER_DATA(s,a,1)}{%SET_USER_DATA(s,b,c,2)}{%NULL({%SAVE_USER_DATA(" & file & ",s,UTF-8)})}{%DELETE_USER_DATA(s)}" &
+                                        "{%EXISTS_USER_DATA(s)} {%NULL({%LOAD_USER_DATA(" & file & ",s,,UTF-8)})}{%GET_USER_DATA(s,a)} {%GET_USER_DATA(s,b,c)}"))
+    End Sub
+
+    <Fact>
+    Public Sub SequenceNumberMacros_CountUpAndReset()
+        ModuleMain.gConfig = New TreeDBClass(TempFile(".db"), 65536)
+        Assert.Equal("TrueTrue 1 2 2 1 TrueFalse", Parse("{%CREATE_SEQ_NO_SETTING(n)}{%EXISTS_SEQ_NO_SETTING(n)} {%GET_SEQ_NO_AND_COUNT_UP(n)} {%GET_SEQ_NO_AND_COUNT_UP(n)} " &
+                                                 "{%GET_LAST_SEQ_NO(n)} {%RESET_SEQ_NO(n)}{%GET_SEQ_NO_AND_COUNT_UP(n)} {%DELETE_SEQ_NO_SETTING(n)}{%EXISTS_SEQ_NO_SETTING(n)}"))
+    End Sub
+
+    <Fact>
+    Public Sub LockMacros_SecondLockWaitsAndFails()
+        Dim file As String = TempFile(".lock")
+        Assert.Equal("True False True", Parse("{%LOCK(" & file & ",1)} {%LOCK(" & file & ",1)} {%UNLOCK(" & file & ")}{%LOCK(" & file & ",1)}{%UNLOCK(" & file & ")}"))
+    End Sub
+
+    <Fact>
+    Public Sub ProcessMacros()
+        Assert.Equal(Process.GetCurrentProcess().Id.ToString() & " 3", Parse("{%GET_PROCESS_ID()} {%COMMAND(/bin/sh,-c ""exit 3"")}"))
+    End Sub
+
+    <Fact>
+    Public Sub WindowMacros_AreSkippedInServiceMode()
+        Assert.Equal("", Parse("{%MSGBOX(hi)}{%INPUTBOX(hi)}{%SET_CLIPBOARD_TEXT(abc)}{%GET_CLIPBOARD_TEXT()}", True))
+    End Sub
+
+    <Fact>
+    Public Sub SendMail_ReachesTheSmtpStandInWithCramMd5()
+        Dim mails As String = TempFile(""), port As Integer
+        Using server As Process = StartStub("SmtpServer.exe", port, mails, "user", "secret")
+            Try
+                Dim tree As New TreeDBClass(TempFile(".db"), 65536)
+                Dim setting As TreeDBClass = tree.CreateThread("Home").CreateThread("MailServerList").CreateThread("1")
+                setting.AddData("local", "Text")
+                With setting.CreateThread("MailServerType")
+                    .CreateThread("txtMailServerSmtpPort").AddData(port.ToString(), "Text")
+                    .CreateThread("cboMailServerSecureType").AddData("", "SelectedValue")
+                    .CreateThread("txtMailServerSmtpServer").AddData("127.0.0.1", "Text")
+                    .CreateThread("chkMailServerSmtpAuth").AddData("True", "Checked")
+                    .CreateThread("cboMailServerSmtpAuthMode").AddData("CramMd5", "SelectedValue")
+                    .CreateThread("txtMailServerSmtpAuthUser").AddData("user", "Text")
+                    .CreateThread("txtMailServerSmtpAuthPassword").AddData(CryptRc4Class.CryptString("secret", MacroMethod_SendMail.SMTP_PASS), "Text")
+                End With
+                RunBatch(tree, "{%SET_USER_DATA(to,1,b@example.com)}{%SEND_MAIL(local,to,a@example.com,,,Hello,Body text)}")
+                Dim mail As String = IO.File.ReadAllText(Path.Combine(mails, "1.eml"))
+                Assert.Contains("X-Envelope-To: <b@example.com>", mail)
+                Assert.Contains("Subject: Hello", mail)
+            Finally
+                server.Kill()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DownloadMacros_FetchFromALocalListener()
+        Dim listener As New Net.HttpListener(), port As Integer
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start() : port = CType(probe.LocalEndpoint, Net.IPEndPoint).Port : probe.Stop()
+        listener.Prefixes.Add("http://127.0.0.1:" & port & "/")
+        listener.Start()
+        Dim serve = Task.Run(Sub()
+                                 For i As Integer = 1 To 2
+                                     Dim context As Net.HttpListenerContext = listener.GetContext()
+                                     Dim bytes As Byte() = Text.Encoding.UTF8.GetBytes("本文" & context.Request.Url.AbsolutePath)
+                                     context.Response.OutputStream.Write(bytes, 0, bytes.Length)
+                                     context.Response.Close()
+                                 Next
+                             End Sub)
+        Dim file As String = TempFile(".txt")
+        Assert.Equal("0本文/a 0", Parse("{%DOWNLOAD_DATA(http://127.0.0.1:" & port & "/a,UTF8,d)}{%GET_USER_DATA(d,Data)} {%DOWNLOAD_FILE(http://127.0.0.1:" & port & "/b," & file & ",f)}"))
+        Assert.Equal("本文/b", IO.File.ReadAllText(file))
+        serve.Wait(5000)
+        listener.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AiMacros_AnswerFromTheImageSentToTheStandIn()
+        Dim config As String = TempFile(""), image As String = TempFile(".png"), port As Integer
+        Using bitmap As New Drawing.Bitmap(4, 3)
+            Using g As Drawing.Graphics = Drawing.Graphics.FromImage(bitmap)
+                g.Clear(Drawing.Color.FromArgb(200, 10, 10))
+            End Using
+            bitmap.Save(image, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Dim oldConfig As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Using server As Process = StartStub("AiServer.exe", port, TempFile(""), "k1")
+            Try
+                Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config)
+                Directory.CreateDirectory(Path.Combine(config, "BelvoRo", "eDocAIServer"))
+                Dim settings As New TreeDBClass(Path.Combine(config, "BelvoRo", "eDocAIServer", "eDocAIServer.db"), 65536)
+                With settings.CreateThread("Client")
+                    .CreateThread("host").AddData("127.0.0.1", "")
+                    .CreateThread("port").AddData(port.ToString(), "")
+                    .CreateThread("api_key").AddData("k1", "")
+                End With
+                settings.Disconnect()
+                Assert.Equal("ok ok 4x3 #c80a0a dark", Parse("{%AI_HEALTH()} {%AI_ANALYZE_IMAGE(" & image & ",p,r)} {%GET_USER_DATA(r,width)}x{%GET_USER_DATA(r,height)} " &
+                                                          "{%GET_USER_DATA(r,mean_color)} {%GET_USER_DATA(r,brightness)}"))
+                Assert.Equal("ok 24 32", Parse("{%ADD_USER_DATA(l,1," & image & ")}{%ADD_USER_DATA(l,2," & image & ")}{%AI_ANALYZE_IMAGES(l,p,t,together)} " &
+                                               "{%GET_USER_DATA(t,total_pixels)} {%LEN({%AI_ANALYZE_IMAGES_ASYNC(l,p,t,e,client,each)})}"))
+            Finally
+                Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", oldConfig)
+                server.Kill()
+            End Try
         End Using
     End Sub
 

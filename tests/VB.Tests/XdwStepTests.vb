@@ -23,7 +23,7 @@ Public Class XdwStepTests
             bmp.SetResolution(200, 200)
             g.Clear(Color.White)
             g.DrawString(text, f, Brushes.Black, 20, 80)
-            bmp.Save(file, Imaging.ImageFormat.Png)
+            bmp.Save(file, If(name.EndsWith(".png"), Imaging.ImageFormat.Png, Imaging.ImageFormat.Bmp))
         End Using
         Return file
     End Function
@@ -53,15 +53,20 @@ Public Class XdwStepTests
             fileList.AddFileList("InputFileList", Path.GetDirectoryName(file), Path.GetFileName(file), Nothing)
         Next
         fileList.DisConnect()
-        Using exec As New AppExecClass("B", "", New MessageControlClass(), listDb, tree, New AppIniFileClass(), True, "")
+        Dim msg As New MessageControlClass(), errors As New List(Of String)
+        msg.RegisterObject("正常", "Console", Nothing)
+        msg.RegisterObject("エラー", "Console", Nothing)
+        AddHandler msg.eMessageOut, Sub(name, subName, text) If name <> "正常" Then errors.Add(text)
+        Using exec As New AppExecClass("B", "", msg, listDb, tree, New AppIniFileClass(), True, "")
             exec.Exec(True)
         End Using
         tree.Disconnect()
+        Assert.True(errors.Count = 0, String.Join(vbLf, errors))
     End Sub
 
     <Fact>
-    Public Sub ConvertXdw_OfTwoImages_ThenConvertPdf_GivesTwoPagePdf()
-        Dim files As String() = {MakeImage("a.png", "One"), MakeImage("b.png", "Two")}
+    Public Sub ConvertXdw_OfTwoBitmaps_ThenConvertPdf_GivesTwoPagePdf()
+        Dim files As String() = {MakeImage("a.bmp", "One"), MakeImage("b.bmp", "Two")}
         Dim xdw As String = Folder("xdw"), pdf As String = Folder("pdf")
         RunBatch(files, StepJson("loop", "LoopFileType", {"cboLoopFileGroup", "Folder"},
                      StepJson("toXdw", "ConvertXdwType", {"cboConvertXdwTargetFile", "GroupFiles", "txtConvertXdwToFolder", xdw, "chkConvertXdwRename", "False"}),
@@ -69,6 +74,62 @@ Public Class XdwStepTests
         Assert.True(File.Exists(Path.Combine(xdw, "a.xdw")))
         Dim pdfText As String = System.Text.Encoding.ASCII.GetString(File.ReadAllBytes(Path.Combine(pdf, "a.pdf")))
         Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(pdfText, "/Type\s*/Page\b").Count)
+    End Sub
+
+    ''' <summary>マクロ文を展開した値をユーザーデータに足してファイルに書き出す手順。</summary>
+    Private Shared Function WriteOut(name As String, file As String, macro As String) As String
+        Return StepJson(name, "MacroType", {"txtMacroSource", "{%ADD_USER_DATA(" & name & "," & macro & ")}{%WRITE_FILE(" & file & "," & name & ",UTF-8)}"})
+    End Function
+
+    ''' <summary>xdw\a.xdw を doc という名前で開き、手順を実行して閉じる。</summary>
+    Private Function InXdw(doc As String, mode As String, ParamArray steps As String()) As String
+        Return StepJson(doc, "OpenXdwType", {"txtOpenXdwInputFile", Path.Combine(mHome, "xdw", "a.xdw"), "cboOpenXdwOpenMode", mode, "cboOpenXdwOpenBinderSize", "3", "cboOpenXdwOpenBinderColor", "0"}, steps.Concat(
+                        {StepJson("close" & doc, "CloseXdwType", {"cboCloseXdwOpenReference", doc, "cboCloseXdwSaveFile", If(mode = "ReadWrite", "Save", "NotSave")})}).ToArray())
+    End Function
+
+    ''' <summary>処理中のファイルを xdw フォルダーの文書にする手順。</summary>
+    Private Function ToXdw() As String
+        Return StepJson("toXdw", "ConvertXdwType", {"cboConvertXdwTargetFile", "FileName", "txtConvertXdwToFolder", Folder("xdw"), "chkConvertXdwRename", "False", "cboConvertXdwOverlap", "OverWrite"})
+    End Function
+
+    <Fact>
+    Public Sub PastedAnnotations_AreSavedAndReadBackByGetAnnotationAndLoop()
+        Dim out As String = Path.Combine(mHome, "out.txt"), text As String = Path.Combine(mHome, "text.txt")
+        RunBatch({MakeImage("a.bmp", "One")}, StepJson("loop", "LoopFileType", {}, ToXdw(),
+            InXdw("doc", "ReadWrite", StepJson("pages", "LoopXdwPageType", {"cboLoopXdwPageOpenReference", "doc"},
+                StepJson("text", "PasteAnnoTextType", {"cboPasteAnnoTextOpenReference", "doc", "txtPasteAnnoTextFormat", "Hello {%DW_GET(PageLoopCount)}", "txtPasteAnnoTextX", "10", "txtPasteAnnoTextY", "10", "cboPasteAnnoTextForeColor", "0", "cboPasteAnnoTextBackColor", "65793", "cboPasteAnnoTextDirection", "0", "txtPasteAnnoTextOrientation", "0", "txtPasteAnnoTextSpacing", "0", "txtPasteAnnoTextLineSpace", "1", "txtPasteAnnoTextTopMargin", "0", "txtPasteAnnoTextRightMargin", "0", "txtPasteAnnoTextBottomMargin", "0", "txtPasteAnnoTextLeftMargin", "0"}),
+                StepJson("rect", "PasteAnnoRectType", {"cboPasteAnnoRectOpenReference", "doc", "txtPasteAnnoRectX", "20", "txtPasteAnnoRectY", "20", "txtPasteAnnoRectWidth", "30", "txtPasteAnnoRectHeight", "10", "chkPasteAnnoRectBorder", "True", "cboPasteAnnoRectBorderColor", "255", "txtPasteAnnoRectBorderWidth", "1"}),
+                StepJson("line", "PasteAnnoStraightLineType", {"cboPasteAnnoStraightLineOpenReference", "doc", "txtPasteAnnoStraightLineX", "5", "txtPasteAnnoStraightLineY", "40", "txtPasteAnnoStraightLineHorVec", "50", "txtPasteAnnoStraightLineVerVec", "0", "txtPasteAnnoStraightLineBorderWidth", "1", "cboPasteAnnoStraightLineBorderColor", "0", "cboPasteAnnoStraightLineBorderType", "0", "cboPasteAnnoStraightLineArrowheadType", "0", "cboPasteAnnoStraightLineArrowheadStyle", "0"}),
+                StepJson("image", "PasteAnnoImageType", {"cboPasteAnnoImageOpenReference", "doc", "txtPasteAnnoImageFile", MakeImage("stamp.bmp", "S"), "txtPasteAnnoImageX", "60", "txtPasteAnnoImageY", "5"})))),
+            InXdw("doc2", "ReadOnly", StepJson("get", "XdwGetAnnotationType", {"cboXdwGetAnnotationOpenReference", "doc2", "txtXdwGetAnnotationPage", "1", "cboXdwGetAnnotationType", "ALL"},
+                StepJson("each", "LoopXdwAnnotationType", {"cboLoopXdwAnnotationAnnotationReference", "get"},
+                    WriteOut("types", out, "{%DW_GET(AnnotationLoopCount)}={%GET_USER_DATA(get,{%DW_GET(AnnotationLoopCount)},AnnotationType)}")),
+                WriteOut("textOut", text, "{%GET_USER_DATA(get,1,Text)}"))))
+        Assert.Equal({"1=テキスト", "2=矩形", "3=直線", "4=ビットマップ"}, File.ReadAllLines(out))
+        Assert.Equal({"Hello 1"}, File.ReadAllLines(text))
+    End Sub
+
+    <Fact>
+    Public Sub PastedQr_IsReadBackByDecodeQrAndDecodeQr2()
+        Dim out As String = Path.Combine(mHome, "out.txt")
+        RunBatch({MakeImage("a.bmp", "One")}, StepJson("loop", "LoopFileType", {}, ToXdw(),
+            InXdw("doc", "ReadWrite", StepJson("qr", "PasteAnnoQrType", {"cboPasteAnnoQrOpenReference", "doc", "txtPasteAnnoQrPage", "1", "txtPasteAnnoQrText", "QR-123 テスト", "txtPasteAnnoQrX", "10", "txtPasteAnnoQrY", "5", "txtPasteAnnoQrCellSize", "4"})),
+            InXdw("doc2", "ReadOnly", StepJson("dec2", "DecodeQr2Type", {"cboDecodeQr2OpenReference", "doc2", "txtDecodeQr2Page", "1", "cboDecodeQr2CharSet", "0"}),
+                StepJson("dec", "DecodeQrType", {"cboDecodeQrOpenReference", "doc2", "txtDecodeQrPage", "1", "cboDecodeCharSet", "0"}),
+                WriteOut("result", out, "{%GET_USER_DATA(dec2,1,Data)}/{%GET_USER_DATA(dec,1,Data)}"))))
+        Assert.Equal({"QR-123 テスト/QR-123 テスト"}, File.ReadAllLines(out))
+    End Sub
+
+    <Fact>
+    Public Sub ImagingXdw_BurnsAnnotationsIntoPageImage_AndPrintXdwKeepsPages()
+        Dim out As String = Path.Combine(mHome, "out.txt")
+        RunBatch({MakeImage("a.bmp", "One")}, StepJson("loop", "LoopFileType", {}, ToXdw(),
+            InXdw("doc", "ReadWrite", StepJson("rect", "PasteAnnoRectType", {"cboPasteAnnoRectOpenReference", "doc", "txtPasteAnnoRectPage", "1", "txtPasteAnnoRectWidth", "30", "txtPasteAnnoRectHeight", "10", "chkPasteAnnoRectFill", "True", "cboPasteAnnoRectFillColor", "0"})),
+            StepJson("imaging", "ImagingXdwType", {"txtImagingXdwInputFile", Path.Combine(mHome, "xdw", "a.xdw"), "cboImagingXdwDpiTypeForImageXdw", "指定する", "txtImagingXdwDpiForImageXdw", "100", "cboImagingXdwColorForImageXdw", "1"}),
+            StepJson("print", "PrintXdwType", {"txtPrintXdwInputFile", Path.Combine(mHome, "xdw", "a.xdw")}),
+            InXdw("doc2", "ReadOnly", StepJson("get", "XdwGetAnnotationType", {"cboXdwGetAnnotationOpenReference", "doc2", "txtXdwGetAnnotationPage", "1", "cboXdwGetAnnotationType", "ALL"}),
+                WriteOut("result", out, "{%DW_GET(PageCount)}/{%GET_USER_DATA(get)}"))))
+        Assert.Equal({"1/"}, File.ReadAllLines(out))
     End Sub
 
 End Class
