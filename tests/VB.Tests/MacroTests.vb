@@ -226,14 +226,14 @@ Public Class MacroTests
                 Directory.CreateDirectory(Path.Combine(config, "BelvoRo", "eDocAIServer"))
                 Dim settings As New TreeDBClass(Path.Combine(config, "BelvoRo", "eDocAIServer", "eDocAIServer.db"), 65536)
                 With settings.CreateThread("Client")
-                    .CreateThread("host").AddData("127.0.0.1", "")
-                    .CreateThread("port").AddData(port.ToString(), "")
-                    .CreateThread("api_key").AddData("k1", "")
+                    .AddData("127.0.0.1", "host")
+                    .AddData(port.ToString(), "port")
+                    .AddData("k1", "api_key")
                 End With
                 settings.Disconnect()
                 Assert.Equal("ok ok 4x3 #c80a0a dark", Parse("{%AI_HEALTH()} {%AI_ANALYZE_IMAGE(" & image & ",p,r)} {%GET_USER_DATA(r,width)}x{%GET_USER_DATA(r,height)} " &
                                                           "{%GET_USER_DATA(r,mean_color)} {%GET_USER_DATA(r,brightness)}"))
-                Assert.Equal("ok 24 32", Parse("{%ADD_USER_DATA(l,1," & image & ")}{%ADD_USER_DATA(l,2," & image & ")}{%AI_ANALYZE_IMAGES(l,p,t,together)} " &
+                Assert.Equal("ok 24 32", Parse("{%SET_USER_DATA(l,1," & image & ")}{%SET_USER_DATA(l,2," & image & ")}{%AI_ANALYZE_IMAGES(l,p,t,together)} " &
                                                "{%GET_USER_DATA(t,total_pixels)} {%LEN({%AI_ANALYZE_IMAGES_ASYNC(l,p,t,e,client,each)})}"))
             Finally
                 Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", oldConfig)

@@ -116,20 +116,22 @@ Public Class XdwStepTests
             InXdw("doc", "ReadWrite", StepJson("qr", "PasteAnnoQrType", {"cboPasteAnnoQrOpenReference", "doc", "txtPasteAnnoQrPage", "1", "txtPasteAnnoQrText", "QR-123 テスト", "txtPasteAnnoQrX", "10", "txtPasteAnnoQrY", "5", "txtPasteAnnoQrCellSize", "4"})),
             InXdw("doc2", "ReadOnly", StepJson("dec2", "DecodeQr2Type", {"cboDecodeQr2OpenReference", "doc2", "txtDecodeQr2Page", "1", "cboDecodeQr2CharSet", "0"}),
                 StepJson("dec", "DecodeQrType", {"cboDecodeQrOpenReference", "doc2", "txtDecodeQrPage", "1", "cboDecodeCharSet", "0"}),
-                WriteOut("result", out, "{%GET_USER_DATA(dec2,1,Data)}/{%GET_USER_DATA(dec,1,Data)}"))))
-        Assert.Equal({"QR-123 テスト/QR-123 テスト"}, File.ReadAllLines(out))
+                WriteOut("result", out, "{%GET_USER_DATA(dec2,1,Data)};{%GET_USER_DATA(dec,1,Data)}"))))
+        Assert.Equal({"QR-123 テスト;QR-123 テスト"}, File.ReadAllLines(out))
     End Sub
 
     <Fact>
-    Public Sub ImagingXdw_BurnsAnnotationsIntoPageImage_AndPrintXdwKeepsPages()
-        Dim out As String = Path.Combine(mHome, "out.txt")
+    Public Sub ImagingXdw_BurnsAnnotationsIntoPageImage_AndPrintXdwKeepsIt()
+        Dim xdw As String = Path.Combine(mHome, "xdw", "a.xdw")
         RunBatch({MakeImage("a.bmp", "One")}, StepJson("loop", "LoopFileType", {}, ToXdw(),
             InXdw("doc", "ReadWrite", StepJson("rect", "PasteAnnoRectType", {"cboPasteAnnoRectOpenReference", "doc", "txtPasteAnnoRectPage", "1", "txtPasteAnnoRectWidth", "30", "txtPasteAnnoRectHeight", "10", "chkPasteAnnoRectFill", "True", "cboPasteAnnoRectFillColor", "0"})),
-            StepJson("imaging", "ImagingXdwType", {"txtImagingXdwInputFile", Path.Combine(mHome, "xdw", "a.xdw"), "cboImagingXdwDpiTypeForImageXdw", "指定する", "txtImagingXdwDpiForImageXdw", "100", "cboImagingXdwColorForImageXdw", "1"}),
-            StepJson("print", "PrintXdwType", {"txtPrintXdwInputFile", Path.Combine(mHome, "xdw", "a.xdw")}),
-            InXdw("doc2", "ReadOnly", StepJson("get", "XdwGetAnnotationType", {"cboXdwGetAnnotationOpenReference", "doc2", "txtXdwGetAnnotationPage", "1", "cboXdwGetAnnotationType", "ALL"}),
-                WriteOut("result", out, "{%DW_GET(PageCount)}/{%GET_USER_DATA(get)}"))))
-        Assert.Equal({"1/"}, File.ReadAllLines(out))
+            StepJson("imaging", "ImagingXdwType", {"txtImagingXdwInputFile", xdw, "cboImagingXdwDpiTypeForImageXdw", "指定する", "txtImagingXdwDpiForImageXdw", "100", "cboImagingXdwColorForImageXdw", "1"}),
+            StepJson("print", "PrintXdwType", {"txtPrintXdwInputFile", xdw})))
+        Dim doc = New BelvoRo.DocuWorks().OpenDocument(xdw)
+        Assert.Equal(1, doc.Pages.Count)
+        Assert.Equal(100, CInt(doc.Pages(1).Info.HorRes.Value))
+        Assert.Equal(0, doc.Pages(1).Annotations.Count)
+        doc.Close()
     End Sub
 
 End Class
