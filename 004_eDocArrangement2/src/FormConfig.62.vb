@@ -124,7 +124,7 @@ Partial Public Class FormConfig
             ' can no longer be found by path.
             Dim node As TreeNode = mTreeCtrl.GetNodeFromPath(mSequentialNumberListFullPathKey)
             mTreeCtrl.RemovePanel(mSetting, mSequentialNumberListFullPathKey)
-            TreeView1.Nodes.Remove(node)
+            node.Remove()
 
             '既存設定の初期化
             Dim dsl As New DataSaveLoadForTreeDBClass

@@ -461,14 +461,14 @@ Partial Public Class FormConfig
                         ' The key path is read while the node is still attached. The stored panel
                         ' data is removed from mSetting before the tree node itself is removed.
                         .RemovePanel(mSetting, .GetFullPathOfKey(mContextMenu.TreeNode))
-                        TreeView1.Nodes.Remove(mContextMenu.TreeNode)
+                        mContextMenu.TreeNode.Remove()
                     End With
                 Case "DeleteToolReplace", "DeleteToolFolder"
                     With mTreeCtrlOfTool
                         ' Tool nodes live in mSettingTool and are handled by mTreeCtrlOfTool,
                         ' separate from the batch settings.
                         .RemovePanel(mSettingTool, .GetFullPathOfKey(mContextMenu.TreeNode))
-                        TreeView1.Nodes.Remove(mContextMenu.TreeNode)
+                        mContextMenu.TreeNode.Remove()
                     End With
                 Case "UpBatch", "UpProc", "UpFolder"
                     ' Index - 1 on the first child, or Index + 1 on the last, throws
@@ -525,7 +525,7 @@ Partial Public Class FormConfig
                         'ノードを削除
                         With mTreeCtrl
                             .RemovePanel(mSetting, .GetFullPathOfKey(mContextMenu.TreeNode))
-                            TreeView1.Nodes.Remove(mContextMenu.TreeNode)
+                            mContextMenu.TreeNode.Remove()
                         End With
                     End If
                 Case "CopyToolReplace", "CutToolReplace"
@@ -547,7 +547,7 @@ Partial Public Class FormConfig
                         'ノードを削除
                         With mTreeCtrlOfTool
                             .RemovePanel(mSettingTool, .GetFullPathOfKey(mContextMenu.TreeNode))
-                            TreeView1.Nodes.Remove(mContextMenu.TreeNode)
+                            mContextMenu.TreeNode.Remove()
                         End With
                     End If
 

@@ -124,10 +124,45 @@ namespace BelvoRo
             throw Err.Make("XDW_E_NOT_INSTALLED", "ページの自動正立にはDocuWorksのOCR機能が必要です。");
         }
 
+        /// <summary>Reads the page image with the OCR module beside the programs (BelvoRo.Ocr\BelvoRo.Ocr.Module.exe, one
+        /// request on its standard input), each given area (0.01 mm) on its own, and returns the lines read.</summary>
         public string ApplyOcr(string aNoiseReduction, string aLanguage, XDW_OCR_MULTIPLE_LANGUAGES_V9 aLanguagesV9, string aInsertSpace, string aForm, string aColumn,
             bool aMultiLine, string aAutoDeskew, XDW_RECT[] aRects, string aPriorityV7, string aPriorityV9, string aEngineLevel, string aMixedRate, string aHalfSizeChar)
         {
-            throw Err.Make("XDW_E_NOT_INSTALLED", "DocuWorksのOCR機能がありません。");
+            string exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "BelvoRo.Ocr", "BelvoRo.Ocr.Module.exe");
+            if (!File.Exists(exe)) throw Err.Make("XDW_E_NOT_INSTALLED", "DocuWorksのOCR機能がありません。");
+            string png = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".png");
+            var json = new System.Web.Script.Serialization.JavaScriptSerializer { MaxJsonLength = int.MaxValue };
+            var lines = new List<string>();
+            try
+            {
+                double dpi;
+                using (var b = Doc.D.Image(E)) { dpi = b.HorizontalResolution; b.Save(png, ImageFormat.Png); }
+                Func<int, int> px = v => (int)Math.Round(v * dpi / 2540.0);
+                foreach (var r in aRects != null && aRects.Length > 0 ? aRects : new XDW_RECT[] { null })
+                {
+                    var req = new Dictionary<string, object> { ["cmd"] = "ocr", ["image"] = png };
+                    if (r != null) req["region"] = new[] { px(r.Left.Value), px(r.Top.Value), px(r.Width.Value), px(r.Height.Value) };
+                    var info = new System.Diagnostics.ProcessStartInfo(exe) { UseShellExecute = false, RedirectStandardInput = true, RedirectStandardOutput = true,
+                        StandardOutputEncoding = new UTF8Encoding(false), WorkingDirectory = Path.GetDirectoryName(exe) };
+                    string answer;
+                    using (var proc = System.Diagnostics.Process.Start(info))
+                    {
+                        byte[] bytes = new UTF8Encoding(false).GetBytes(json.Serialize(req));
+                        proc.StandardInput.BaseStream.Write(bytes, 0, bytes.Length);
+                        proc.StandardInput.Close();
+                        answer = proc.StandardOutput.ReadToEnd();
+                        proc.WaitForExit();
+                    }
+                    var d = json.Deserialize<Dictionary<string, object>>(answer);
+                    if (!(d.ContainsKey("ok") && true.Equals(d["ok"])))
+                        throw Err.Make("XDW_E_UNEXPECTED", string.Format("OCRに失敗しました。 {0}", d.ContainsKey("error") ? d["error"] : answer));
+                    if (d.ContainsKey("lines") && d["lines"] is System.Collections.IEnumerable found)
+                        foreach (Dictionary<string, object> l in found) lines.Add((string)l["text"]);
+                }
+            }
+            finally { File.Delete(png); }
+            return string.Join("\r\n", lines);
         }
 
         /// <summary>Removes isolated dark specks from the page image ("Weak", "Normal" or "Strong").</summary>

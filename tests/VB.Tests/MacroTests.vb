@@ -242,4 +242,40 @@ Public Class MacroTests
         End Using
     End Sub
 
+    ''' <summary>PNG から DocuWorks 代役で文書を作る</summary>
+    Private Shared Function MakeXdw() As String
+        Dim image As String = TempFile(".png"), xdw As String = TempFile(".xdw")
+        Using bitmap As New Drawing.Bitmap(400, 200)
+            bitmap.SetResolution(100, 100)
+            bitmap.Save(image, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        BelvoRo.DocuWorks.CreateDocumentFromImageFile(image, xdw, Nothing)
+        Return xdw
+    End Function
+
+    <Fact>
+    Public Sub DwMacros_PastedTextAnnotationIsSavedAndReadBack()
+        Dim xdw As String = MakeXdw()
+        Assert.Equal("True 1", Parse("{%DW_OPEN(d," & xdw & ")}{%SET_USER_DATA(t,XDW_APO_TEXT_WITH_PHRASE,Hello)}" &
+                                     "{%IF({%LEN({%DW_PASTE_TEXT_ANNOTATION(#page,d,1,t)})}>0,True,False)}{%DW_CLOSE(d)} " &
+                                     "{%DW_OPEN(e," & xdw & ")}{%DW_PAGE_INFO(#page,e,1,i)}{%GET_USER_DATA(i,Annotations)}{%DW_CLOSE(e)}"))
+        Dim doc = New BelvoRo.DocuWorks().OpenDocument(xdw)
+        Assert.Equal("Hello", doc.Pages(1).Annotations(1).Attributes.Text.Value)
+        doc.Close()
+    End Sub
+
+    <Fact>
+    Public Sub PdfMacros_SetAttributeIsSavedAndReadBack()
+        Dim xdw As String = MakeXdw(), pdf As String = TempFile(".pdf")
+        Parse("{%DW_OPEN(d," & xdw & ")}{%DW_OUTPUT_PDF_IMAGE(#page,d," & pdf & ",100,Color,1,,NORMAL)}{%DW_CLOSE(d)}")
+        Assert.Equal("0", Parse("{%PDF_OPEN(" & pdf & ")}{%PDF_SET_DOCUMENT_ATTRIBUTE(Title,Hello)}{%PDF_CLOSE()}"))
+        Assert.Equal("1 Hello", Parse("{%NULL({%PDF_OPEN(" & pdf & ")})}{%PDF_GET_DOCUMENT_INFO(i)}{%GET_USER_DATA(i,Pages)} {%PDF_GET_DOCUMENT_ATTRIBUTE(Title)}{%PDF_CLOSE()}"))
+    End Sub
+
+    <Fact>
+    Public Sub PrintMacros_NoPrinterAndNoDocumentAreRefused()
+        Assert.Equal("False", Parse("{%PRINTER_IS_ENABLED(No Such Printer)}"))
+        Assert.Equal("refused refused", Parse("{%TRY_CATCH({%PRINT_DOCUMENT(" & TempFile(".txt") & ")},refused)} {%TRY_CATCH({%PRINT_DOCUMENT(" & TempFile(".pdf") & ")},refused)}"))
+    End Sub
+
 End Class

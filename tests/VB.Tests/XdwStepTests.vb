@@ -16,14 +16,14 @@ Public Class XdwStepTests
         Return f
     End Function
 
-    ''' <summary>文字を書いた白い画像を作る。</summary>
+    '' <summary>文字を書いた白い画像 (BMP) を作る。</summary>
     Private Function MakeImage(name As String, text As String) As String
         Dim file As String = Path.Combine(Folder("in"), name)
         Using bmp As New Bitmap(800, 300), g As Graphics = Graphics.FromImage(bmp), f As New Font(FontFamily.GenericSansSerif, 60)
             bmp.SetResolution(200, 200)
             g.Clear(Color.White)
             g.DrawString(text, f, Brushes.Black, 20, 80)
-            bmp.Save(file, If(name.EndsWith(".png"), Imaging.ImageFormat.Png, Imaging.ImageFormat.Bmp))
+            bmp.Save(file, Imaging.ImageFormat.Bmp)
         End Using
         Return file
     End Function
@@ -65,15 +65,20 @@ Public Class XdwStepTests
     End Sub
 
     <Fact>
-    Public Sub ConvertXdw_OfTwoBitmaps_ThenConvertPdf_GivesTwoPagePdf()
+    Public Sub ConvertXdw_OfTwoBitmaps_ThenConvertPdf_GivesTwoPagePdf_WhichConvertsBackToTwoPages()
         Dim files As String() = {MakeImage("a.bmp", "One"), MakeImage("b.bmp", "Two")}
         Dim xdw As String = Folder("xdw"), pdf As String = Folder("pdf")
         RunBatch(files, StepJson("loop", "LoopFileType", {"cboLoopFileGroup", "Folder"},
                      StepJson("toXdw", "ConvertXdwType", {"cboConvertXdwTargetFile", "GroupFiles", "txtConvertXdwToFolder", xdw, "chkConvertXdwRename", "False"}),
-                     StepJson("toPdf", "ConvertPdfType", {"cboConvertPdfTargetFile", "FileName", "txtConvertPdfTargetFile", Path.Combine(xdw, "a.xdw"), "txtConvertPdfToFolder", pdf})))
+                     StepJson("toPdf", "ConvertPdfType", {"cboConvertPdfTargetFile", "FileName", "txtConvertPdfTargetFile", Path.Combine(xdw, "a.xdw"), "txtConvertPdfToFolder", pdf}),
+                     StepJson("pdfToXdw", "ConvertXdwType", {"cboConvertXdwTargetFile", "FileName", "txtConvertXdwTargetFile", Path.Combine(pdf, "a.pdf"), "txtConvertXdwToFolder", pdf,
+                                                            "chkConvertXdwRename", "False", "chkConvertXdwBeforePdfToImage", "True", "txtConvertXdwBeforePdfToImageDpi", "100"})))
         Assert.True(File.Exists(Path.Combine(xdw, "a.xdw")))
         Dim pdfText As String = System.Text.Encoding.ASCII.GetString(File.ReadAllBytes(Path.Combine(pdf, "a.pdf")))
         Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(pdfText, "/Type\s*/Page\b").Count)
+        Dim doc = New BelvoRo.DocuWorks().OpenDocument(Path.Combine(pdf, "a.xdw"))
+        Assert.Equal(2, doc.Pages.Count)
+        doc.Close()
     End Sub
 
     ''' <summary>マクロ文を展開した値をユーザーデータに足してファイルに書き出す手順。</summary>
@@ -132,6 +137,15 @@ Public Class XdwStepTests
         Assert.Equal(100, CInt(doc.Pages(1).Info.HorRes.Value))
         Assert.Equal(0, doc.Pages(1).Annotations.Count)
         doc.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Ocr_ReadsPrintedLatinTextOfAPage()
+        Dim out As String = Path.Combine(mHome, "out.txt")
+        RunBatch({MakeImage("a.bmp", "INVOICE 2024")}, StepJson("loop", "LoopFileType", {}, ToXdw(),
+            InXdw("doc", "ReadOnly", StepJson("ocr", "OcrType", {"cboOcrOpenReference", "doc", "txtOcrPage", "1", "rdoOcrRegexp", "True", "txtOcrRegexp", "[A-Z]+\s*(\d+)"}),
+                WriteOut("result", out, "{%GET_USER_DATA(ocr,1)}"))))
+        Assert.Equal({"2024"}, File.ReadAllLines(out))
     End Sub
 
 End Class

@@ -1,0 +1,92 @@
+Imports System.Windows.Forms
+Imports eDocArrangement2
+Imports eDocArrangement2Lib
+Imports N = VB.Tests.StepTests
+
+''' <summary>
+''' 004 の設定画面 FormConfig を FormMain と同じ形で開き、各編集パネルを開いて OK で保存する。X の画面（DISPLAY）が要る。
+''' </summary>
+<Collection("Programs")>
+Public Class ConfigEditorTests
+
+    Private ReadOnly mHome As String = Path.Combine(Path.GetTempPath(), "cfgtests_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly mMessages As New List(Of String)
+    Private mTree As TreeView
+
+    ''' <summary>設定画面を開いて act を行い、OK で閉じる。出たメッセージボックスは文を記録して閉じる。</summary>
+    Private Sub RunConfig(ByVal act As Action)
+        Dim form As New FormConfig With {.AllowSaveSetting = True}
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot form).ToList()
+                                           mMessages.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(box)))
+                                           box.DialogResult = DialogResult.Yes
+                                       Next
+                                   End Sub
+            timer.Start()
+            form.Show()
+            Application.DoEvents()
+            mTree = CType(form.Controls.Find("TreeView1", True)(0), TreeView)
+            act()
+            CType(form.Controls.Find("ButtonOK", True)(0), Button).PerformClick()
+            Application.DoEvents()
+        End Using
+        Assert.True(form.IsDisposed)
+    End Sub
+
+    Private Function Nodes(ByVal parent As TreeNodeCollection) As IEnumerable(Of TreeNode)
+        Return parent.Cast(Of TreeNode).SelectMany(Function(n) {n}.Concat(Nodes(n.Nodes)))
+    End Function
+
+    ''' <summary>tag のノードを選び、右クリックメニューの menuTag の項目を押す。</summary>
+    Private Sub Menu(ByVal nodeTag As String, ByVal menuTag As String)
+        mTree.SelectedNode = Nodes(mTree.Nodes).First(Function(n) CStr(n.Tag) = nodeTag)
+        Dim items = mTree.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem)
+        items.Concat(items.SelectMany(Function(i) i.DropDownItems.OfType(Of ToolStripMenuItem))).First(Function(i) CStr(i.Tag) = menuTag).PerformClick()
+    End Sub
+
+    Private Shared Function S(ByVal tag As String, ByVal ParamArray children() As String) As String
+        Return N.Node(tag, tag, "", children)
+    End Function
+
+    <Fact>
+    Public Sub EveryEditorPanel_OpensLoadsAndSavesWhatTheCommandWrote()
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(mHome, ".config"))
+        AppCommonClass.SetIniFile(False, True)
+        AppCommonClass.SetScheduleIniFile(False)
+
+        ' 新しい設定: 既定の木に連番・データベース・メールサーバーを右クリックメニューで足す
+        RunConfig(Sub()
+                      Menu("SequentialNumberListType", "AddSequentialNumber")
+                      Menu("DatabaseListType", "AddDatabase")
+                      Menu("MailServerListType", "AddMailServer")
+                  End Sub)
+        Assert.Empty(mMessages)
+
+        ' 全種類のステップを持つバッチ（フォルダー内）をコマンドと同じ取り込みで入れる
+        Dim simple = {"Comment", "Command", "CreateFolder", "ConvertPdf", "Macro", "WriteTextOpen", "WriteText", "WriteTextClose", "DbConnect",
+                      "Loop", "Archive", "CloseXdw", "PasteAnnoText", "PasteAnnoQr", "PasteAnnoImage", "PasteAnnoRect", "PasteAnnoStraightLine",
+                      "PrintXdw", "ImagingXdw", "DecodeQr", "DecodeQr2", "Ocr", "ConvertXdw"}.Select(Function(t) S(t & "Type"))
+        Dim steps = simple.Concat({S("ReadTextType", S("LoopTextType")), S("ExecuteSqlType", S("LoopRecordType")),
+                                   S("IfType", S("IfThenType"), S("IfElseType")), S("SearchProcessType", S("LoopProcessType")),
+                                   S("OpenXdwType", S("LoopXdwPageType")), S("XdwGetAnnotationType", S("LoopXdwAnnotationType")),
+                                   S("SearchFileType", S("LoopFileType", S("FileMoveType"), S("FileCopyType"), S("DeleteFileType")))})
+        Dim manager As New ConfigManagerClass(ModuleMain.gConfig)
+        manager.ImportBatch("{""version"":""1.0"",""tree"":" & N.Node("FolderType", "f", "", N.Node("BatchType", "all", "", steps.ToArray())) & "}", False)
+        Dim before As String = manager.ExportAll()
+
+        ' 全ノードのパネルを順に開き（前のパネルはその時に保存される）、OK で保存
+        Dim tags As New List(Of String)
+        RunConfig(Sub()
+                      For Each n As TreeNode In Nodes(mTree.Nodes).ToList()
+                          mTree.SelectedNode = n
+                          Application.DoEvents()
+                          tags.Add(CStr(n.Tag))
+                      Next
+                  End Sub)
+        Assert.Empty(mMessages)
+        Assert.Equal(before, manager.ExportAll())
+        Assert.Equal(64, tags.Count)
+    End Sub
+
+End Class
