@@ -31,7 +31,7 @@ Public Class ConfigEditorTests
             CType(form.Controls.Find("ButtonOK", True)(0), Button).PerformClick()
             Application.DoEvents()
         End Using
-        Assert.True(form.IsDisposed)
+        Assert.True(form.IsDisposed, String.Join(vbLf, mMessages))
     End Sub
 
     Private Function Nodes(ByVal parent As TreeNodeCollection) As IEnumerable(Of TreeNode)

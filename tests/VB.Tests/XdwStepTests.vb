@@ -16,7 +16,7 @@ Public Class XdwStepTests
         Return f
     End Function
 
-    '' <summary>文字を書いた白い画像 (BMP) を作る。</summary>
+    ''' <summary>文字を書いた白い画像 (BMP) を作る。</summary>
     Private Function MakeImage(name As String, text As String) As String
         Dim file As String = Path.Combine(Folder("in"), name)
         Using bmp As New Bitmap(800, 300), g As Graphics = Graphics.FromImage(bmp), f As New Font(FontFamily.GenericSansSerif, 60)
