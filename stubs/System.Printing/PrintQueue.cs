@@ -94,6 +94,13 @@ namespace System.Printing
 			return jobs;
 		}
 
+		/// <summary>Cancels every job in the queue.</summary>
+		public void Purge()
+		{
+			foreach (var job in GetPrintJobInfoCollection())
+				job.Cancel();
+		}
+
 		/// <summary>Puts a new job in the queue (the printing side).</summary>
 		public PrintSystemJobInfo AddJob(string jobName)
 		{

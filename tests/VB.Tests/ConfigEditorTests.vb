@@ -60,14 +60,20 @@ Public Class ConfigEditorTests
                       Menu("SequentialNumberListType", "AddSequentialNumber")
                       Menu("DatabaseListType", "AddDatabase")
                       Menu("MailServerListType", "AddMailServer")
+                      Menu("ToolReplaceListType", "AddToolReplace")
+                      Menu("ToolReplaceListType", "AddToolFolder")
                   End Sub)
-        Assert.Empty(mMessages)
+        ' データベースの追加は、無い DB ファイルを作るか尋ねる（はいで作る）
+        Assert.StartsWith("DBファイルが存在しません。", Assert.Single(mMessages))
+        mMessages.Clear()
 
         ' 全種類のステップを持つバッチ（フォルダー内）をコマンドと同じ取り込みで入れる
         Dim simple = {"Comment", "Command", "CreateFolder", "ConvertPdf", "Macro", "WriteTextOpen", "WriteText", "WriteTextClose", "DbConnect",
-                      "Loop", "Archive", "CloseXdw", "PasteAnnoText", "PasteAnnoQr", "PasteAnnoImage", "PasteAnnoRect", "PasteAnnoStraightLine",
+                      "Loop", "CloseXdw", "PasteAnnoText", "PasteAnnoQr", "PasteAnnoImage", "PasteAnnoRect", "PasteAnnoStraightLine",
                       "PrintXdw", "ImagingXdw", "DecodeQr", "DecodeQr2", "Ocr", "ConvertXdw"}.Select(Function(t) S(t & "Type"))
-        Dim steps = simple.Concat({S("ReadTextType", S("LoopTextType")), S("ExecuteSqlType", S("LoopRecordType")),
+        ' アーカイブのパスワードは暗号化した形で保存される（画面は復号して見せ、暗号化して戻す）
+        Dim archive = N.Node("ArchiveType", "ArchiveType", "'txtArchivePassword':'" & CryptRc4Class.CryptString("pw", AppArchiveClass.ZIP_PASS) & "'")
+        Dim steps = simple.Concat({archive, S("ReadTextType", S("LoopTextType")), S("ExecuteSqlType", S("LoopRecordType")),
                                    S("IfType", S("IfThenType"), S("IfElseType")), S("SearchProcessType", S("LoopProcessType")),
                                    S("OpenXdwType", S("LoopXdwPageType")), S("XdwGetAnnotationType", S("LoopXdwAnnotationType")),
                                    S("SearchFileType", S("LoopFileType", S("FileMoveType"), S("FileCopyType"), S("DeleteFileType")))})
@@ -84,9 +90,28 @@ Public Class ConfigEditorTests
                           tags.Add(CStr(n.Tag))
                       Next
                   End Sub)
-        Assert.Empty(mMessages)
-        Assert.Equal(before, manager.ExportAll())
-        Assert.Equal(64, tags.Count)
+        Assert.Equal("", String.Join(vbLf & vbLf, mMessages))
+        ' 分割位置は画面の大きさで変わる
+        Dim layoutFree = Function(json As String) Text.RegularExpressions.Regex.Replace(json, """spl\w+"": \d+", "")
+        Assert.Equal(layoutFree(before), layoutFree(manager.ExportAll()))
+        ' 登録された全種類（設定 51 + 開発ツール 4）のノードを 1 つずつ開いた
+        Assert.Equal(55, tags.Distinct().Count())
+
+        ' ステップのコピーと直後への貼り付け、削除、名前の変更
+        RunConfig(Sub()
+                      Menu("FileCopyType", "CopyProc")
+                      Menu("FileCopyType", "PasteProcAfter")
+                      Menu("FileMoveType", "DeleteProc")
+                      Menu("DeleteFileType", "RenameProc")
+                      Application.DoEvents()
+                      mTree.Controls.OfType(Of TextBox).Single().Text = "del"
+                      mTree.SelectedNode.EndEdit(False)
+                  End Sub)
+        Assert.Equal("", String.Join(vbLf & vbLf, mMessages))
+        Dim batch As String = manager.ExportBatch("all")
+        Assert.DoesNotContain("FileMoveType", batch)
+        Assert.Contains("""text"": ""FileCopyType1""", batch)
+        Assert.Contains("""text"": ""del""", batch)
     End Sub
 
 End Class

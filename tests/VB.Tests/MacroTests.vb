@@ -260,21 +260,31 @@ Public Class MacroTests
                                      "{%IF({%LEN({%DW_PASTE_TEXT_ANNOTATION(#page,d,1,t)})}>0,True,False)}{%DW_CLOSE(d)} " &
                                      "{%DW_OPEN(e," & xdw & ")}{%DW_PAGE_INFO(#page,e,1,i)}{%GET_USER_DATA(i,Annotations)}{%DW_CLOSE(e)}"))
         Dim doc = New BelvoRo.DocuWorks().OpenDocument(xdw)
-        Assert.Equal("Hello", doc.Pages(1).Annotations(1).Attributes.Text.Value)
+        Assert.Equal("Hello", doc.Pages(1).Annotations.First().Attributes.Text.Value)
         doc.Close()
     End Sub
 
     <Fact>
-    Public Sub PdfMacros_SetAttributeIsSavedAndReadBack()
-        Dim xdw As String = MakeXdw(), pdf As String = TempFile(".pdf")
+    Public Sub PdfMacros_SetAttributeIsSavedAndReadBackInABatch()
+        Dim xdw As String = MakeXdw(), pdf As String = TempFile(".pdf"), out As String = TempFile(".txt")
         Parse("{%DW_OPEN(d," & xdw & ")}{%DW_OUTPUT_PDF_IMAGE(#page,d," & pdf & ",100,Color,1,,NORMAL)}{%DW_CLOSE(d)}")
-        Assert.Equal("0", Parse("{%PDF_OPEN(" & pdf & ")}{%PDF_SET_DOCUMENT_ATTRIBUTE(Title,Hello)}{%PDF_CLOSE()}"))
-        Assert.Equal("1 Hello", Parse("{%NULL({%PDF_OPEN(" & pdf & ")})}{%PDF_GET_DOCUMENT_INFO(i)}{%GET_USER_DATA(i,Pages)} {%PDF_GET_DOCUMENT_ATTRIBUTE(Title)}{%PDF_CLOSE()}"))
+        RunBatch(New TreeDBClass(TempFile(".db"), 65536), "{%NULL({%PDF_OPEN(" & pdf & ")})}{%PDF_SET_DOCUMENT_ATTRIBUTE(Title,Hello)}{%PDF_CLOSE()}" &
+                 "{%NULL({%PDF_OPEN(" & pdf & ")})}{%PDF_GET_DOCUMENT_INFO(i)}{%ADD_USER_DATA(o,{%GET_USER_DATA(i,Pages)} {%PDF_GET_DOCUMENT_ATTRIBUTE(Title)})}" &
+                 "{%PDF_CLOSE()}{%WRITE_FILE(" & out & ",o,UTF-8)}")
+        Assert.Equal({"1 Hello"}, IO.File.ReadAllLines(out))
     End Sub
 
     <Fact>
-    Public Sub PrintMacros_NoPrinterAndNoDocumentAreRefused()
+    Public Sub PrintMacros_MissingPrinterIsReportedAndOtherFilesRefused()
         Assert.Equal("False", Parse("{%PRINTER_IS_ENABLED(No Such Printer)}"))
+        Dim console As New StringWriter(), old As TextWriter = System.Console.Out
+        System.Console.SetOut(console)
+        Try
+            Assert.Equal("", Parse("{%PRINT_DOCUMENT(" & MakeXdw() & ",No Such Printer)}"))
+        Finally
+            System.Console.SetOut(old)
+        End Try
+        Assert.Contains("エラー: プリンターが見つかりません。 No Such Printer", console.ToString())
         Assert.Equal("refused refused", Parse("{%TRY_CATCH({%PRINT_DOCUMENT(" & TempFile(".txt") & ")},refused)} {%TRY_CATCH({%PRINT_DOCUMENT(" & TempFile(".pdf") & ")},refused)}"))
     End Sub
 
