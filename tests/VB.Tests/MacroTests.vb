@@ -275,7 +275,17 @@ Public Class MacroTests
     End Sub
 
     <Fact>
-    Public Sub PrintMacros_MissingPrinterIsReportedAndOtherFilesRefused()
+    Public Sub PrintMacros_PrintToTheCupsPdfQueue_MissingPrinterIsReportedAndOtherFilesRefused()
+        ' The CUPS queue "PDF" (cups-pdf) that .ci/run adds writes each job as a PDF into ~/PDF.
+        Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF"), start As Date = Date.Now.AddSeconds(-1)
+        Assert.Equal("True", Parse("{%PRINTER_IS_ENABLED(PDF)}"))
+        Parse("{%PRINT_DOCUMENT(" & MakeXdw() & ",PDF)}")
+        Dim printed As Func(Of Boolean) = Function() Directory.Exists(folder) AndAlso Directory.GetFiles(folder, "*.pdf").Any(Function(f) File.GetLastWriteTime(f) >= start)
+        For i As Integer = 1 To 120
+            If printed() Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.True(printed(), "no PDF from the print job in " & folder)
         Assert.Equal("False", Parse("{%PRINTER_IS_ENABLED(No Such Printer)}"))
         Dim console As New StringWriter(), old As TextWriter = System.Console.Out
         System.Console.SetOut(console)
