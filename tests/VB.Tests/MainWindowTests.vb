@@ -53,7 +53,7 @@ Public Class MainWindowTests
                 Application.DoEvents()
                 Threading.Thread.Sleep(20)
             Loop
-            errors = log.Cast(Of ListViewItem).Where(Function(i) i.SubItems("Status").Text = "エラー").Select(Function(i) i.SubItems("Message").Text).ToList()
+            errors = log.Cast(Of ListViewItem).Where(Function(i) i.Text = "エラー").Select(Function(i) i.SubItems("Message").Text).ToList()
             form.Close()
         End Using
         Assert.Empty(boxes)
