@@ -188,7 +188,7 @@ Public MustInherit Class AppBaseFunctionClass
 
       Dim vMsg = aErrorTitle & " " & mAppExec.GetErrorMessage(aEx)
       mMsg.MessageOut(FormatMessage(vMsg), "エラー", "")
-      mAppExec.MessageOut(mCurrent, "異常終了")
+      mAppExec.MessageOut(mCurrent.Parent, "異常終了")
    End Sub
 
    Protected Function CheckInteger(aStr As String, aErrorMessage As String) As Integer

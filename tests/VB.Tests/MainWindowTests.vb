@@ -25,6 +25,7 @@ Public Class MainWindowTests
         Dim find = Function(name As String) form.Controls.Find(name, True)(0)
         Dim boxes As New List(Of String)
         Dim errors As List(Of String) = Nothing
+        Dim status As String = Nothing
         Using timer As New Timer With {.Interval = 100}
             AddHandler timer.Tick, Sub()
                                        For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) o IsNot form).ToList()
@@ -54,11 +55,13 @@ Public Class MainWindowTests
                 Threading.Thread.Sleep(20)
             Loop
             errors = log.Cast(Of ListViewItem).Where(Function(i) i.Text = "エラー").Select(Function(i) i.SubItems("Message").Text).ToList()
+            status = CType(find("livFileList"), ListView).Items(0).SubItems("Status").Text
             form.Close()
         End Using
         Assert.Empty(boxes)
         Assert.True(form.IsDisposed)
         Assert.Contains(errors, Function(m) m.Contains("コピー先フォルダの作成に失敗しました。"))
+        Assert.Equal("異常終了", status)
     End Sub
 
 End Class
