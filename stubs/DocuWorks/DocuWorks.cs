@@ -181,15 +181,17 @@ namespace BelvoRo
             throw Err.Make("XDW_E_SIGNATURE_MODULE", string.Format("文書に署名できません。 '{0}'", aFileName));
         }
 
-        /// <summary>Converts an application file: image files become documents; other files need the
-        /// application and the DocuWorks printer, which this host does not have.</summary>
+        /// <summary>Converts an application file: image files and PDFs (pages rendered through the PDF core) become
+        /// documents; other files need the application and the DocuWorks printer, which this host does not have.</summary>
         public static AppFileCreation CreateDocumentFromAppFileAsync(string aAppFile, string aDocumentFile, bool aWithOriginal, XDW_BEGIN_CREATE_OPTION aOption)
         {
             Xdw.Require(aAppFile);
-            if (!Xdw.IsImageFile(aAppFile))
+            bool pdf = Path.GetExtension(aAppFile).ToLowerInvariant() == ".pdf";
+            if (!pdf && !Xdw.IsImageFile(aAppFile))
                 throw Err.Make("XDW_E_APPLICATION_FAILED", string.Format("アプリケーションファイルを文書に変換できません。 '{0}'", aAppFile));
             var data = Xdw.NewDocument();
-            Xdw.AddImagePages(data, aAppFile, new XDW_CREATE_OPTION_EX2());
+            if (pdf) Xdw.AddPdfPages(data, aAppFile);
+            else Xdw.AddImagePages(data, aAppFile, new XDW_CREATE_OPTION_EX2());
             if (aWithOriginal)
                 data.Root.Add(new System.Xml.Linq.XElement("orig", new System.Xml.Linq.XAttribute("name", Path.GetFileName(aAppFile)),
                     new System.Xml.Linq.XAttribute("img", data.AddBlob(File.ReadAllBytes(aAppFile), Path.GetExtension(aAppFile)))));

@@ -1,6 +1,7 @@
 // Stand-in for the DocuWorks host: the document file format it writes itself. A document is a zip
 // holding an XML manifest (pages, annotations, attributes, binder children, original data) and the
 // page and annotation images; a file without that manifest is refused with DocuWorksException.
+// PDF pages come in as images rendered by the PDF core (BelvoRo.Pdf2).
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -11,6 +12,7 @@ using System.IO.Compression;
 using System.Linq;
 using System.Xml.Linq;
 using BelvoRo.DocuWorksAPI;
+using BelvoRo.Pdf2;
 
 namespace BelvoRo
 {
@@ -176,6 +178,27 @@ namespace BelvoRo
                     if (aBefore != null) aBefore.AddBeforeSelf(page); else aData.Root.Add(page);
                 }
             }
+        }
+
+        /// <summary>Renders each PDF page through the PDF core at 200 dpi and adds it as an image page of the PDF page's size.</summary>
+        internal static void AddPdfPages(XdwData aData, string aPdfFile)
+        {
+            string folder = Path.Combine(Path.GetTempPath(), "xdw-pdf-" + NewKey());
+            Directory.CreateDirectory(folder);
+            try
+            {
+                using (var session = new PdfSession())
+                using (var document = session.Open(aPdfFile, PdfOpenMode.ReadOnly))
+                    foreach (var rendered in document.RenderPages(null, folder, new PdfRenderOptions { Dpi = 200, Format = PdfRenderFormat.Tiff, Overwrite = true }))
+                    {
+                        var option = new XDW_CREATE_OPTION_EX2();
+                        option.FitImage.Value = XDW_CREATE.UseInternalFit;
+                        option.Width.Value = (int)Math.Round(document.Pages[rendered.Index].Width * 100);
+                        option.Height.Value = (int)Math.Round(document.Pages[rendered.Index].Height * 100);
+                        AddImagePages(aData, rendered.Path, option);
+                    }
+            }
+            finally { Directory.Delete(folder, true); }
         }
 
         internal static byte[] Png(Image aImage) { var ms = new MemoryStream(); aImage.Save(ms, ImageFormat.Png); return ms.ToArray(); }

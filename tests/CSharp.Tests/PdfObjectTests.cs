@@ -27,7 +27,7 @@ namespace CSharp.Tests
 		}
 
 		// A two-page A4 PDF with one line of Helvetica text per page.
-		string MakePdf(params string[] aTexts)
+		internal static string MakePdf(string aDir, params string[] aTexts)
 		{
 			var objs = new List<string> { "<< /Type /Catalog /Pages 2 0 R >>", "", "<< /Type /Font /Subtype /Type1 /BaseFont /Helvetica >>" };
 			string kids = "";
@@ -50,7 +50,7 @@ namespace CSharp.Tests
 			pdf.Append("xref\n0 ").Append(objs.Count + 1).Append("\n0000000000 65535 f \n");
 			foreach (int offset in offsets) pdf.Append(offset.ToString("D10")).Append(" 00000 n \n");
 			pdf.Append("trailer\n<< /Size ").Append(objs.Count + 1).Append(" /Root 1 0 R >>\nstartxref\n").Append(xref).Append("\n%%EOF\n");
-			string file = Path.Combine(mDir, "two.pdf");
+			string file = Path.Combine(aDir, "two.pdf");
 			File.WriteAllText(file, pdf.ToString(), Encoding.ASCII);
 			return file;
 		}
@@ -76,7 +76,7 @@ namespace CSharp.Tests
 		[Fact]
 		public void Open_ReadsInfoTextImageAndProperties()
 		{
-			Ok(mPdf.Open("k", MakePdf("Hello page one", "Hello page two")));
+			Ok(mPdf.Open("k", MakePdf(mDir, "Hello page one", "Hello page two")));
 			Assert.Equal("2", Ok(mPdf.GetDocumentInfo("k")).DataValue("pageCount"));
 			Assert.Contains("page two", PageText("k", "2"));
 			string tiff = Ok(mPdf.ConvertPageToImage("k", "2", mDir, 150, false, false, false)).Thread("convertedImageFileNames").DataValue("2");
@@ -97,7 +97,7 @@ namespace CSharp.Tests
 		[Fact]
 		public void SplitMergeAndRemovePages()
 		{
-			Ok(mPdf.Open("k", MakePdf("Hello page one", "Hello page two")));
+			Ok(mPdf.Open("k", MakePdf(mDir, "Hello page one", "Hello page two")));
 			Ok(mPdf.SplitPages("k", "2", Path.Combine(mDir, "part.pdf"), "_P{0:0000}"));
 			string merged = Path.Combine(mDir, "merged.pdf");
 			Ok(mPdf.MergeFiles(List(Path.Combine(mDir, "part_P0002.pdf"), Path.Combine(mDir, "part_P0001.pdf")), merged, "tail"));
@@ -114,7 +114,7 @@ namespace CSharp.Tests
 		[Fact]
 		public void ConvertToImageAndBackFromImages()
 		{
-			DataClass images = Ok(mPdf.ConvertToImage(MakePdf("Hello page one", "Hello page two"), Path.Combine(mDir, "img"), 100, true, true, true)).Thread("convertedImageFileNames");
+			DataClass images = Ok(mPdf.ConvertToImage(MakePdf(mDir, "Hello page one", "Hello page two"), Path.Combine(mDir, "img"), 100, true, true, true)).Thread("convertedImageFileNames");
 			mPdf.GetProgress(out int done, out int total);
 			Assert.Equal(new[] { 2, 2 }, new[] { done, total });
 			string back = Path.Combine(mDir, "back.pdf");
@@ -126,7 +126,7 @@ namespace CSharp.Tests
 		[Fact]
 		public void CreateRectOnText_WritesOnePagePerFileWithTheMatchingBlocks()
 		{
-			string file = MakePdf("Hello page one", "Hello page two");
+			string file = MakePdf(mDir, "Hello page one", "Hello page two");
 			DataClass created = Ok(mPdf.CreateRectOnText(file, "all", "two", "_P{0:0000}", 144)).Thread("createdHtmlFileNames");
 			Assert.Equal(new[] { Path.Combine(mDir, "two_P0001.html"), Path.Combine(mDir, "two_P0002.html") }, new[] { created.DataValue("1"), created.DataValue("2") });
 			Assert.DoesNotContain("class=\"r\" style", File.ReadAllText(created.DataValue("1")));

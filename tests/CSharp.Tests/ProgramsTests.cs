@@ -58,6 +58,18 @@ namespace CSharp.Tests
 		}
 
 		[Fact]
+		public void CreateDocumentFromAppFile_TurnsPdfIntoDocumentOfItsPages()
+		{
+			var folder = NewFolder();
+			var document = Path.Combine(folder, "a.xdw");
+			Assert.Equal(0, Run("createDocumentFromAppFile.exe", $"-i \"{PdfObjectTests.MakePdf(folder, "one", "two")}\" -o \"{document}\" -wf \"{folder}\""));
+			using (var opened = new DocuWorksDocument(document))
+			{
+				Assert.Equal(2, opened.Info.Pages.Value);
+			}
+		}
+
+		[Fact]
 		public void CreateDocumentFromAppFile_FileWithoutItsApplication_FailsWithCreationCode()
 		{
 			var folder = NewFolder();
