@@ -13,8 +13,4 @@ Public Class FormAboutBox
             ErrorMessage(ex)
         End Try
     End Sub
-
-    Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
-        Me.Close()
-    End Sub
 End Class

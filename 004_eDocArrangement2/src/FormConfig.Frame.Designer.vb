@@ -26,14 +26,12 @@ Partial Class FormConfig
         Me.PanelBottom = New System.Windows.Forms.Panel()
         Me.ButtonCancel = New System.Windows.Forms.Button()
         Me.ButtonOK = New System.Windows.Forms.Button()
-        Me.PanelBase = New System.Windows.Forms.Panel()
         Me.SplitContainer1 = New System.Windows.Forms.SplitContainer()
         Me.Panel3 = New System.Windows.Forms.Panel()
         Me.TreeView1 = New BelvoRo.Control.CustomTreeViewClass()
         Me.ImageList1 = New System.Windows.Forms.ImageList(Me.components)
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
         Me.PanelBottom.SuspendLayout()
-        Me.PanelBase.SuspendLayout()
         CType(Me.SplitContainer1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SplitContainer1.Panel1.SuspendLayout()
         Me.SplitContainer1.SuspendLayout()
@@ -69,15 +67,6 @@ Partial Class FormConfig
         Me.ButtonOK.TabIndex = 0
         Me.ButtonOK.Text = "OK"
         Me.ButtonOK.UseVisualStyleBackColor = True
-        '
-        'PanelBase
-        '
-        Me.PanelBase.Controls.Add(Me.SplitContainer1)
-        Me.PanelBase.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.PanelBase.Location = New System.Drawing.Point(0, 0)
-        Me.PanelBase.Name = "PanelBase"
-        Me.PanelBase.Size = New System.Drawing.Size(800, 554)
-        Me.PanelBase.TabIndex = 3
         '
         'SplitContainer1
         '
@@ -127,7 +116,7 @@ Partial Class FormConfig
         Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 15.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(800, 600)
-        Me.Controls.Add(Me.PanelBase)
+        Me.Controls.Add(Me.SplitContainer1)
         Me.Controls.Add(Me.PanelBottom)
         Me.Font = New System.Drawing.Font("メイリオ", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Icon = My.Resources.eDocArrangement
@@ -137,7 +126,6 @@ Partial Class FormConfig
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Text = "eDocArrangement2 設定"
         Me.PanelBottom.ResumeLayout(False)
-        Me.PanelBase.ResumeLayout(False)
         Me.SplitContainer1.Panel1.ResumeLayout(False)
         CType(Me.SplitContainer1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.SplitContainer1.ResumeLayout(False)
@@ -149,7 +137,6 @@ Partial Class FormConfig
     Friend WithEvents PanelBottom As System.Windows.Forms.Panel
     Friend WithEvents ButtonCancel As System.Windows.Forms.Button
     Friend WithEvents ButtonOK As System.Windows.Forms.Button
-    Friend WithEvents PanelBase As System.Windows.Forms.Panel
     Friend WithEvents Panel3 As System.Windows.Forms.Panel
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
 End Class

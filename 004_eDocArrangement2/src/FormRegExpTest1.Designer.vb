@@ -95,6 +95,7 @@ Partial Class FormRegExpTest1
         '
         'btnOK
         '
+        Me.btnOK.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnOK.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnOK.Location = New System.Drawing.Point(302, 354)
         Me.btnOK.Name = "btnOK"
@@ -105,6 +106,7 @@ Partial Class FormRegExpTest1
         '
         'btnCancel
         '
+        Me.btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.btnCancel.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnCancel.Location = New System.Drawing.Point(398, 354)
         Me.btnCancel.Name = "btnCancel"

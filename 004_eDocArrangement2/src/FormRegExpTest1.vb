@@ -7,7 +7,11 @@ Imports eDocArrangement2Lib
 Public Class FormRegExpTest1
 
     ''' <summary>OKで閉じたときだけFalse</summary>
-    Public Property Cancel As Boolean = True
+    Public ReadOnly Property Cancel As Boolean
+        Get
+            Return Me.DialogResult <> DialogResult.OK
+        End Get
+    End Property
 
     Public Sub SetRegExp(ByVal aRegExp As String)
         txtRegExp.Text = aRegExp
@@ -43,15 +47,5 @@ Public Class FormRegExpTest1
         Catch ex As Exception
             ErrorMessage(ex)
         End Try
-    End Sub
-
-    Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
-        Cancel = False
-        Me.DialogResult = DialogResult.OK
-    End Sub
-
-    Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
-        Cancel = True
-        Me.DialogResult = DialogResult.Cancel
     End Sub
 End Class

@@ -1,9 +1,8 @@
 namespace BelvoRo.Pdf2
 {
-    /// <summary>線の種類（実線か破線）。</summary>
+    /// <summary>線の種類。</summary>
     public enum PdfLineStyle
     {
         Solid,
-        Dashed,
     }
 }

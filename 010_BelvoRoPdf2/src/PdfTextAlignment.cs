@@ -1,10 +1,8 @@
 namespace BelvoRo.Pdf2
 {
-    /// <summary>行の寄せ（左・中央・右）。</summary>
+    /// <summary>行の寄せ。</summary>
     public enum PdfTextAlignment
     {
         Left,
-        Center,
-        Right,
     }
 }

@@ -64,7 +64,6 @@ namespace BelvoRo.Pdf2.Module
         [DllImport(Dll)] public static extern int FPDFText_CountChars(IntPtr textPage);
         [DllImport(Dll)] public static extern uint FPDFText_GetUnicode(IntPtr textPage, int index);
         [DllImport(Dll)] public static extern int FPDFText_GetLooseCharBox(IntPtr textPage, int index, out RectF rect);
-        [DllImport(Dll)] public static extern double FPDFText_GetFontSize(IntPtr textPage, int index);
         [DllImport(Dll)] private static extern int FPDF_SaveAsCopy(IntPtr doc, ref FileWrite write, uint flags);
         [DllImport(Dll)] public static extern int FPDF_ImportPagesByIndex(IntPtr dest, IntPtr src, int[] indexes, UIntPtr length, int at);
         [DllImport(Dll)] public static extern void FPDFPage_Delete(IntPtr doc, int index);

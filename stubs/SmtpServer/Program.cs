@@ -1,7 +1,7 @@
 // Stand-in for the outside SMTP server that SEND_MAIL (SmtpClass over MailKit) talks to, for tries and tests on this machine:
 //   SmtpServer.exe <port> <mail folder> [<user> <password>]
-// Listens on 127.0.0.1:<port> in plain SMTP (no TLS), speaks EHLO/HELO, AUTH (CRAM-MD5, LOGIN, PLAIN; offered and
-// required only when a user is given, checked against that user and password), MAIL, RCPT, DATA, RSET, NOOP, QUIT,
+// Listens on 127.0.0.1:<port> in plain SMTP (no TLS), speaks EHLO, AUTH (CRAM-MD5, LOGIN: the two SmtpClass uses; offered
+// and required only when a user is given, checked against that user and password), MAIL, RCPT, DATA, QUIT,
 // and writes each received mail to <mail folder>/<n>.eml as sent, after "X-Envelope-From/To:" lines.
 // Prints "listening <port>" when ready; runs until killed.
 using System;
@@ -53,10 +53,9 @@ namespace SmtpServer
                 {
                     case "EHLO":
                         writer.WriteLine("250-127.0.0.1");
-                        if (mUser != null) writer.WriteLine("250-AUTH CRAM-MD5 LOGIN PLAIN");
+                        if (mUser != null) writer.WriteLine("250-AUTH CRAM-MD5 LOGIN");
                         writer.WriteLine("250 8BITMIME");
                         break;
-                    case "HELO": writer.WriteLine("250 127.0.0.1"); break;
                     case "AUTH":
                         authed = Authenticate(rest, reader, writer);
                         writer.WriteLine(authed ? "235 2.7.0 Authentication successful" : "535 5.7.8 Authentication credentials invalid");
@@ -67,12 +66,10 @@ namespace SmtpServer
                         writer.WriteLine("250 OK");
                         break;
                     case "RCPT":
-                        if (from == null) { writer.WriteLine("503 MAIL first"); break; }
                         to.Append(to.Length > 0 ? ", " : "").Append(rest.Substring(rest.IndexOf(':') + 1).Trim());
                         writer.WriteLine("250 OK");
                         break;
                     case "DATA":
-                        if (to.Length == 0) { writer.WriteLine("503 RCPT first"); break; }
                         writer.WriteLine("354 End data with <CR><LF>.<CR><LF>");
                         var mail = new StringBuilder();
                         mail.Append("X-Envelope-From: ").Append(from).Append("\r\nX-Envelope-To: ").Append(to).Append("\r\n");
@@ -84,8 +81,6 @@ namespace SmtpServer
                         from = null; to.Clear();
                         writer.WriteLine("250 OK queued as " + Path.GetFileName(file));
                         break;
-                    case "RSET": from = null; to.Clear(); writer.WriteLine("250 OK"); break;
-                    case "NOOP": writer.WriteLine("250 OK"); break;
                     case "QUIT": writer.WriteLine("221 Bye"); return;
                     default: writer.WriteLine("502 5.5.2 Command not implemented"); break;
                 }
@@ -94,8 +89,7 @@ namespace SmtpServer
 
         private static bool Authenticate(string rest, StreamReader reader, StreamWriter writer)
         {
-            string[] parts = rest.Split(' ');
-            switch (parts[0].ToUpperInvariant())
+            switch (rest.Split(' ')[0].ToUpperInvariant())
             {
                 case "CRAM-MD5":
                     string challenge = "<" + Guid.NewGuid().ToString("N") + "@127.0.0.1>";
@@ -111,10 +105,6 @@ namespace SmtpServer
                     string user = Decode(reader.ReadLine());
                     writer.WriteLine("334 " + Convert.ToBase64String(Encoding.ASCII.GetBytes("Password:")));
                     return user == mUser && Decode(reader.ReadLine()) == mPassword;
-                case "PLAIN":
-                    if (parts.Length < 2) { writer.WriteLine("334 "); parts = new[] { "PLAIN", reader.ReadLine() }; }
-                    string[] fields = Decode(parts[1]).Split('\0');
-                    return fields.Length == 3 && fields[1] == mUser && fields[2] == mPassword;
                 default:
                     return false;
             }

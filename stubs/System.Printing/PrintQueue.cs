@@ -14,8 +14,7 @@ namespace System.Printing
 	[Flags]
 	public enum PrintJobStatus
 	{
-		None = 0, Paused = 1, Error = 2, Deleting = 4, Spooling = 8, Printing = 16, Offline = 32, PaperOut = 64,
-		Printed = 128, Deleted = 256, Blocked = 512, UserIntervention = 1024, Restarted = 2048, Completed = 4096, Retained = 8192,
+		Paused = 1, Error = 2, Spooling = 8, Printing = 16, Printed = 128, Deleted = 256, Completed = 4096,
 	}
 
 	public class PrintQueueCollection : List<PrintQueue> { }
@@ -57,11 +56,10 @@ namespace System.Printing
 
 		internal PrintQueue(string name)
 		{
-			Name = FullName = name;
+			FullName = name;
 			SpoolFolder = Path.Combine(Path.GetTempPath(), "System.Printing", name);
 		}
 
-		public string Name { get; }
 		public string FullName { get; }
 		internal string SpoolFolder { get; }
 
@@ -130,11 +128,9 @@ namespace System.Printing
 
 		internal PrintSystemJobInfo(PrintQueue queue, int id)
 		{
-			JobIdentifier = id;
 			mFileName = Path.Combine(queue.SpoolFolder, $"{id}.job");
 		}
 
-		public int JobIdentifier { get; }
 		public string Name { get; private set; }
 		public PrintJobStatus JobStatus { get; private set; }
 		public int NumberOfPages { get; private set; }

@@ -11,25 +11,17 @@ namespace Library
         [Flags]
         public enum FOFlags : ushort
         {
-            FOF_MULTIDESTFILES = 0x0001,
-            FOF_CONFIRMMOUSE = 0x0002,
             FOF_SILENT = 0x0004,
-            FOF_RENAMEONCOLLISION = 0x0008,
             FOF_NOCONFIRMATION = 0x0010,
-            FOF_WANTMAPPINGHANDLE = 0x0020,
             FOF_ALLOWUNDO = 0x0040,
             FOF_FILESONLY = 0x0080,
-            FOF_SIMPLEPROGRESS = 0x0100,
             FOF_NOCONFIRMMKDIR = 0x0200,
             FOF_NOERRORUI = 0x0400,
         }
 
         public enum FOFunc : uint
         {
-            FO_MOVE = 0x0001,
-            FO_COPY = 0x0002,
             FO_DELETE = 0x0003,
-            FO_RENAME = 0x0004,
         }
 
         [StructLayout(LayoutKind.Sequential, CharSet = CharSet.Unicode)]

@@ -17,14 +17,11 @@ namespace Library
 
         /// <summary>コマンドラインの引数を連想配列にパラメータとして格納する<br/>
         /// キーはスイッチ名（小文字、スイッチなしは空文字列）、値はその値の一覧</summary>
-        public static Dictionary<string, List<string>> ParseArgs(IEnumerable<string> args, Dictionary<string, int> switchSpecifications = null, List<string> excludedSwitches = null, bool detectInvalidSwitchesForVarargs = false)
+        public static Dictionary<string, List<string>> ParseArgs(IEnumerable<string> args, Dictionary<string, int> switchSpecifications, List<string> excludedSwitches, bool detectInvalidSwitchesForVarargs)
         {
-            const int MAX_COUNT = int.MaxValue;
             const string EMPTY_SWITCH_NAME = "";
-            const string PARAMETER_SEPARATOR = "--";
             const string stringQuote = "'";
 
-            bool parameterValueOnly = false;
             string currentName = EMPTY_SWITCH_NAME;
             int currentCount = 0;
             var invalidSwitchNames = new Dictionary<string, bool>();
@@ -32,20 +29,12 @@ namespace Library
 
             foreach (string element in args)
             {
-                if (parameterValueOnly)
-                {
-                    enumCollection[EMPTY_SWITCH_NAME].Add(element);
-                }
-                else if (0 < currentCount && currentCount < int.MaxValue)
+                if (0 < currentCount && currentCount < int.MaxValue)
                 {
                     // 固定個数のスイッチは直後の値をそのまま格納する
                     enumCollection[currentName].Add(element);
                     currentCount -= 1;
                     if (currentCount <= 0) currentName = EMPTY_SWITCH_NAME;
-                }
-                else if (switchSpecifications == null && element == PARAMETER_SEPARATOR)
-                {
-                    parameterValueOnly = true;
                 }
                 else
                 {
@@ -53,12 +42,7 @@ namespace Library
                     if (isSwitch)
                     {
                         string switchName = element.Substring(1).ToLower();
-                        if (switchSpecifications == null)
-                        {
-                            currentName = switchName;
-                            currentCount = MAX_COUNT;
-                        }
-                        else if (switchSpecifications.ContainsKey(switchName))
+                        if (switchSpecifications.ContainsKey(switchName))
                         {
                             currentName = switchName;
                             currentCount = switchSpecifications[currentName];
@@ -84,9 +68,8 @@ namespace Library
                     else
                     {
                         string str = element;
-                        // 可変長のスイッチの値（仕様なしの場合はすべての値）は両端の ' を除く
-                        if (switchSpecifications == null ||
-                            switchSpecifications.ContainsKey(currentName) && switchSpecifications[currentName] == int.MaxValue)
+                        // 可変長のスイッチの値は両端の ' を除く
+                        if (switchSpecifications.ContainsKey(currentName) && switchSpecifications[currentName] == int.MaxValue)
                         {
                             if (1 < str.Length && str.StartsWith(stringQuote) && str.EndsWith(stringQuote)) str = str.Substring(1, str.Length - 2);
                         }
@@ -232,9 +215,7 @@ namespace Library
         }
 
         /// <summary>Python の range と等価の数列を逆順に提供する（後置排他）</summary>
-        public static IEnumerable<int> ReversedRange(int stop) => ReversedRange(0, stop);
-
-        public static IEnumerable<int> ReversedRange(int start, int stop) => ReversedRange(start, stop, start < stop ? 1 : -1);
+        public static IEnumerable<int> ReversedRange(int stop) => ReversedRange(0, stop, 0 < stop ? 1 : -1);
 
         public static IEnumerable<int> ReversedRange(int start, int stop, int step)
         {
@@ -243,30 +224,13 @@ namespace Library
             return Range(stop - unitSteps, start - (0 < step ? 1 : -1), step * -1);
         }
 
-        /// <summary>列挙のインデックスと値を格納した構造体</summary>
-        public struct IndexValuePair<T>
-        {
-            public int Index { get; }
-            public T Value { get; }
-            public IndexValuePair(int index, T value)
-            {
-                Index = index;
-                Value = value;
-            }
-            public void Deconstruct(out int index, out T value)
-            {
-                index = Index;
-                value = Value;
-            }
-        }
-
         /// <summary>列挙のインデックスと値を提供する</summary>
-        public static IEnumerable<IndexValuePair<T>> Enumerate<T>(IEnumerable<T> elements, int start = 0)
+        public static IEnumerable<(int Index, T Value)> Enumerate<T>(IEnumerable<T> elements, int start = 0)
         {
             int index = start;
             foreach (T elm in elements)
             {
-                yield return new IndexValuePair<T>(index, elm);
+                yield return (index, elm);
                 index += 1;
             }
         }
@@ -335,15 +299,6 @@ namespace Library
             lock (lockObject)
             {
                 return action.Invoke();
-            }
-        }
-
-        /// <summary>指定オブジェクトを Lock し、メソッドを実行する</summary>
-        public static void LockExecute(object lockObject, Action action)
-        {
-            lock (lockObject)
-            {
-                action.Invoke();
             }
         }
 

@@ -16,8 +16,6 @@ Namespace My.Resources
         
         Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private resourceCulture As Global.System.Globalization.CultureInfo
-        
         '''<summary>
         '''  このクラスで使用されている、キャッシュされた ResourceManager インスタンスを返します。
         '''</summary>
@@ -33,25 +31,11 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  すべてについて、現在のスレッドの CurrentUICulture プロパティをオーバーライドします
-        '''  現在のスレッドの CurrentUICulture プロパティをオーバーライドします。
-        '''</summary>
-        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Property Culture() As Global.System.Globalization.CultureInfo
-            Get
-                Return resourceCulture
-            End Get
-            Set
-                resourceCulture = value
-            End Set
-        End Property
-        
-        '''<summary>
         '''  システムはローカライズされた型の Icon を検索します。
         '''</summary>
         Friend ReadOnly Property Error16() As System.Drawing.Icon
             Get
-                Dim obj As Object = ResourceManager.GetObject("Error16", resourceCulture)
+                Dim obj As Object = ResourceManager.GetObject("Error16")
                 Return CType(obj,System.Drawing.Icon)
             End Get
         End Property
@@ -61,7 +45,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Info16() As System.Drawing.Icon
             Get
-                Dim obj As Object = ResourceManager.GetObject("Info16", resourceCulture)
+                Dim obj As Object = ResourceManager.GetObject("Info16")
                 Return CType(obj,System.Drawing.Icon)
             End Get
         End Property
@@ -71,7 +55,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Warning16() As System.Drawing.Icon
             Get
-                Dim obj As Object = ResourceManager.GetObject("Warning16", resourceCulture)
+                Dim obj As Object = ResourceManager.GetObject("Warning16")
                 Return CType(obj,System.Drawing.Icon)
             End Get
         End Property

@@ -27,11 +27,8 @@ Namespace Global.BelvoRo
             End Enum
         End Class
 
-        Private ReadOnly mLicenseKey As String
-
         ''' <param name="aLicenseKey">呼び出し側の設定値（符号化に使うライブラリは鍵を必要としない）</param>
         Public Sub New(aLicenseKey As String)
-            mLicenseKey = aLicenseKey
         End Sub
 
         ''' <summary>

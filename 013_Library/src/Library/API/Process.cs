@@ -13,10 +13,7 @@ namespace Library.API
         [Flags]
         public enum PROCESS_ACCESS_RIGHTS : uint
         {
-            TERMINATE = 0x0001,
             VM_READ = 0x0010,
-            QUERY_INFORMATION = 0x0400,
-            SYNCHRONIZE = 0x00100000,
             QUERY_LIMITED_INFORMATION = 0x1000,
         }
 

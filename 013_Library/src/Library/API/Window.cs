@@ -13,7 +13,6 @@ namespace Library.API
     {
         public enum GWL : int
         {
-            EXSTYLE = -20,
             STYLE = -16,
         }
 

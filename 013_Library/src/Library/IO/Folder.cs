@@ -922,9 +922,6 @@ namespace Library.IO {
 		public static IEnumerable<string> EnumerateGlobFiles(string path, string searchPattern, SearchOption searchOption = SearchOption.TargetFile, Cancel cancel = null) {
 			return EnumerateGlobFileInfos(path, searchPattern, searchOption, cancel).Select(fileInfo => fileInfo.FolderFileName);
 		}
-		public static IEnumerable<string> EnumerateGlobFiles(string path, SearchOption searchOption = SearchOption.TargetFile, Cancel cancel = null) {
-			return EnumerateGlobFileInfos(path, searchOption, cancel).Select(fileInfo => fileInfo.FolderFileName);
-		}
 		#endregion
 
 		#endregion
