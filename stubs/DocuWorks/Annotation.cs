@@ -103,7 +103,8 @@ namespace BelvoRo
             switch ((XDW_ANNOTATION_TYPE)Xdw.I(e, "type"))
             {
                 case XDW_ANNOTATION_TYPE.TEXT:
-                    if (Xdw.I(e, "BackColor", 0xFFFFFF) != 0xFFFFFF) using (var b = new SolidBrush(Rgb(e, "BackColor", 0))) g.FillRectangle(b, r);
+                    int back = Xdw.I(e, "BackColor", 0xFFFFFF);
+                    if (back != 0xFFFFFF && back != 0x010101) using (var b = new SolidBrush(Rgb(e, "BackColor", 0))) g.FillRectangle(b, r);
                     using (var f = MakeFont(e, s * 2540 / 72))
                     using (var b = new SolidBrush(Rgb(e, "ForeColor", 0)))
                         g.DrawString((string)e.Attribute("Text") ?? "", f, b, r);

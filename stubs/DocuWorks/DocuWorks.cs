@@ -94,13 +94,15 @@ namespace BelvoRo
             return result.ToArray();
         }
 
-        /// <summary>Makes a document of the image file's pages (every TIFF page), sized by the option.</summary>
+        /// <summary>Makes a document of the image file's pages (every TIFF page), sized by the option; an image PDF's pages
+        /// come in as CreateDocumentFromAppFileAsync takes them.</summary>
         public static void CreateDocumentFromImageFile(string aImageFile, string aDocumentFile, XDW_CREATE_OPTION_EX2 aOption)
         {
             Xdw.Require(aImageFile);
             if (File.Exists(aDocumentFile)) throw Err.Make("XDW_E_FILE_EXISTS", string.Format("文書ファイルを作成できません。 '{0}'", aDocumentFile));
             var data = Xdw.NewDocument();
-            Xdw.AddImagePages(data, aImageFile, aOption ?? new XDW_CREATE_OPTION_EX2 { });
+            if (Path.GetExtension(aImageFile).ToLowerInvariant() == ".pdf") Xdw.AddPdfPages(data, aImageFile);
+            else Xdw.AddImagePages(data, aImageFile, aOption ?? new XDW_CREATE_OPTION_EX2 { });
             data.Save(aDocumentFile);
         }
 

@@ -103,8 +103,17 @@ namespace BelvoRo
         internal static Image LoadImage(string aFileName)
         {
             Require(aFileName);
-            try { return System.Drawing.Image.FromStream(new MemoryStream(File.ReadAllBytes(aFileName))); }
+            Image img;
+            try { img = System.Drawing.Image.FromStream(new MemoryStream(File.ReadAllBytes(aFileName))); }
             catch (ArgumentException) { throw Err.Make("XDW_E_BAD_FORMAT", string.Format("イメージファイルを読み込めません。 '{0}'", aFileName)); }
+            // A TIFF frame's ResolutionUnit (0x128) 3 gives its resolution per centimetre: turn it into dpi.
+            for (int i = img.RawFormat.Equals(ImageFormat.Tiff) ? img.GetFrameCount(FrameDimension.Page) - 1 : -1; i >= 0; i--)
+            {
+                img.SelectActiveFrame(FrameDimension.Page, i);
+                if (img.PropertyIdList.Contains(0x128) && img.GetPropertyItem(0x128).Value[0] == 3)
+                    ((Bitmap)img).SetResolution((float)Math.Round(img.HorizontalResolution * 2.54, 2), (float)Math.Round(img.VerticalResolution * 2.54, 2));
+            }
+            return img;
         }
 
         internal static XdwData NewDocument(string aType = "Document")

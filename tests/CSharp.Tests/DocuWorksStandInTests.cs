@@ -84,5 +84,62 @@ namespace CSharp.Tests
 			Assert.Throws<DocuWorksException>(() => new DocuWorksDocument(Path.Combine(dir, "plain.xdw")));
 			Directory.Delete(dir, true);
 		}
+
+		// ConvertXdw hands image PDFs ("convert PDF to image first" off) and TIFFs to CreateDocumentFromImageFile (issue 20.4 a, c).
+		[Fact]
+		public void CreateDocumentFromImageFile_TakesPdfPages_AndTiffResolutionInCentimetres()
+		{
+			string dir = Path.Combine(Path.GetTempPath(), "dwstandin" + System.Guid.NewGuid().ToString("N"));
+			Directory.CreateDirectory(dir);
+			var fit = new XDW_CREATE_OPTION_EX2();
+			fit.FitImage.En = "FIT";
+			DocuWorks.CreateDocumentFromImageFile(PdfObjectTests.MakePdf(dir, "one", "two"), Path.Combine(dir, "pdf.xdw"), fit);
+			using (var doc = new DocuWorksDocument(Path.Combine(dir, "pdf.xdw")))
+				Assert.Equal(2, doc.Info.Pages.Value);
+
+			// 200 x 100 RGB pixels at 39.37 pixels per centimetre (ResolutionUnit 3): 100 dpi, 50.8 x 25.4 mm.
+			using (var w = new BinaryWriter(File.Create(Path.Combine(dir, "cm.tif"))))
+			{
+				w.Write(new byte[] { 0x49, 0x49, 42, 0 }); w.Write(8);
+				var tags = new[] { new[] { 256, 4, 1, 200 }, new[] { 257, 4, 1, 100 }, new[] { 258, 3, 3, 150 }, new[] { 262, 3, 1, 2 }, new[] { 273, 4, 1, 156 },
+					new[] { 277, 3, 1, 3 }, new[] { 279, 4, 1, 60000 }, new[] { 282, 5, 1, 134 }, new[] { 283, 5, 1, 142 }, new[] { 296, 3, 1, 3 } };
+				w.Write((short)tags.Length);
+				foreach (var t in tags) { w.Write((short)t[0]); w.Write((short)t[1]); w.Write(t[2]); w.Write(t[3]); }
+				w.Write(0); w.Write(3937); w.Write(100); w.Write(3937); w.Write(100); w.Write((short)8); w.Write((short)8); w.Write((short)8);
+				w.Write(new byte[60000]);
+			}
+			DocuWorks.CreateDocumentFromImageFile(Path.Combine(dir, "cm.tif"), Path.Combine(dir, "cm.xdw"), fit);
+			using (var doc = new DocuWorksDocument(Path.Combine(dir, "cm.xdw")))
+				Assert.Equal("50.8,25.4,100", string.Join(",", doc.Pages[1].Info.Width.Ja, doc.Pages[1].Info.Height.Ja, doc.Pages[1].Info.HorRes.Value));
+			Directory.Delete(dir, true);
+		}
+
+		// A text annotation's background 65793 (0x010101, the "無し" of the step settings) is no fill (issue 20.4 b).
+		[Fact]
+		public void TextAnnotation_BackgroundNone_IsDrawnWithoutBox()
+		{
+			string dir = Path.Combine(Path.GetTempPath(), "dwstandin" + System.Guid.NewGuid().ToString("N"));
+			Directory.CreateDirectory(dir);
+			using (var b = new Bitmap(800, 600))
+			{
+				using (var g = Graphics.FromImage(b)) g.Clear(Color.White);
+				b.Save(Path.Combine(dir, "w.png"));
+			}
+			DocuWorks.CreateDocumentFromImageFile(Path.Combine(dir, "w.png"), Path.Combine(dir, "w.xdw"), null);
+			using (var doc = new DocuWorksDocument(Path.Combine(dir, "w.xdw")))
+			{
+				var text = new XDW_AA_TEXT_INITIAL_DATA();
+				text.HorPos.Ja = "20";
+				text.VerPos.Ja = "20";
+				var t = doc.Pages[1].Annotations.Add(text, DocuWorksAnnotation.ORIGIN_TYPE.LEFT_TOP);
+				t.Attributes.Text.Value = "Hello";
+				t.Attributes.BackColor.Value = 65793;
+				var option = new XDW_IMAGE_OPTION();
+				option.Dpi.Value = 100;
+				using (var bmp = doc.Pages[1].ConvertToBitmap(option))
+					Assert.Equal(Color.White.ToArgb(), bmp.GetPixel(80, 80).ToArgb());
+			}
+			Directory.Delete(dir, true);
+		}
 	}
 }
