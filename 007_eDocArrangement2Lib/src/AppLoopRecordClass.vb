@@ -41,7 +41,7 @@ Public Class AppLoopRecordClass
 
         ' Checked before the reader is opened, so a bad name fails with a configuration message
         ' and no query runs.
-        If Me.mData.ExistsProcName(mSqlProcessName) = False Then
+        If Me.mData.ExistsTypeByName(mSqlProcessName, AppDataManagerClass.enumObjectTypeByName.SQLiteDataReader) = False Then
             Throw New Exception("設定に誤りがあります。" _
                               & mParentName & "で指定されたSQL実行処理名が適切ではありません。" _
                               & mSqlProcessName & "は結果を返すSQLの設定がされていません。")

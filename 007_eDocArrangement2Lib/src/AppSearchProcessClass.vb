@@ -105,16 +105,24 @@ Public Class AppSearchProcessClass
                 mProcessModuleMatchFlag = False
                 mProcessTitleMatchFlag = False
 
+                ' 一覧の取得後に終了したプロセスは対象外
+                Dim vProcessName As String
+                Try
+                    vProcessName = vProcess.ProcessName
+                Catch ex As InvalidOperationException When vProcess.HasExited
+                    Continue For
+                End Try
+
                 ' プロセスモジュール名の条件を比較
                 If mProcessModuleCondStr <> "" Then
                     If mProcessModuleCompare = "=" Then
                         ' 等号
-                        If vProcess.ProcessName = mProcessModuleCondStr Then
+                        If vProcessName = mProcessModuleCondStr Then
                             mProcessModuleMatchFlag = True
                         End If
                     Else
                         ' 等号以外
-                        If Regex.Match(vProcess.ProcessName, mProcessModuleCondStr).Success = True Then
+                        If Regex.Match(vProcessName, mProcessModuleCondStr).Success = True Then
                             mProcessModuleMatchFlag = True
                         End If
                     End If

@@ -1831,7 +1831,9 @@ Public Class TreeDBClass
                 nextChar = ""
             End If
             If (aString.Substring(i, 1) = "\") Then
-                If (nextChar = "\") Then
+                ' 奇数個続く \ は区切りを 1 つ含む: 途中では区切りが先（\ で始まるキー）、末尾では最後（\ で終わるキー）
+                Dim rest As String = aString.Substring(i).TrimStart("\"c)
+                If (nextChar = "\") AndAlso Not ((aString.Length - i - rest.Length) Mod 2 = 1 AndAlso rest <> "") Then
                     buffer = buffer + aString.Substring(i, 1)
                     i = i + 2
                 Else

@@ -28,6 +28,27 @@ Public Class LibSettingTests
     End Sub
 
     <Fact>
+    Public Sub TreeDBClass_ThreadOfPath_KeysStartingOrEndingWithBackslash()
+        Dim tree As New TreeDBClass(TempDb(), 65536)
+        For Each key As String In {"\tmp\x\in", "tmp\x\in\"}
+            Dim row As TreeDBClass = tree.CreateThread("ListViewItem").CreateThread(key)
+            row.CreateThread("SubItem").AddData(key, "Text")
+            Assert.Equal(key, tree.ThreadOfPath(row.CurrentPath.Substring("\root".Length)).Thread("SubItem").DataValue("Text"))
+        Next
+        tree.Disconnect()
+    End Sub
+
+    <Fact>
+    Public Sub ConfigManagerClass_ImportMailServerKeepsPassword()
+        Dim tree As New TreeDBClass(TempDb(), 65536)
+        tree.CreateThread("Home").CreateThread("MailServerList")
+        Dim manager As New ConfigManagerClass(tree)
+        manager.ImportItem("MailServerList", "MailServerType", "{""version"":""1.0"",""tree"":{""text"":""smtp"",""tag"":""MailServerType""," &
+                           """controls"":{""txtMailServerSmtpAuthPassword"":""BM7F5LE5XQ7""}}}", "", False)
+        Assert.Contains("""txtMailServerSmtpAuthPassword"": ""BM7F5LE5XQ7""", manager.ExportItem("MailServerList", "MailServerType", "smtp", ""))
+    End Sub
+
+    <Fact>
     Public Sub ConfigManagerClass_ExportThenImportBatch()
         Dim tree As New TreeDBClass(TempDb(), 65536)
         tree.CreateThread("Home").CreateThread("BatchList")

@@ -134,7 +134,7 @@ Public Class StepTests
     End Sub
 
     <Fact>
-    Public Sub DatabaseSteps_InsertThenLoopRecords()
+    Public Sub DatabaseSteps_InsertThenLoopRecords_AndLoopOverAnInsertFails()
         Dim db As String = Path.Combine(mHome, "user", "data.db")
         Dim log As String = Path.Combine(mHome, "log.txt")
         Dim settings As String = Path.Combine(mHome, "settings.db")
@@ -147,8 +147,9 @@ Public Class StepTests
                          Node("ExecuteSqlType", "ins", "'cboExecuteSqlTargetDb':'conn','chkExecuteSqlResultSql':false,'txtExecuteSqlSql':'insert into t values (1,`a`),(2,`{%STR_CONV(b,1)}`)'"),
                          Node("ExecuteSqlType", "sel", "'cboExecuteSqlTargetDb':'conn','txtExecuteSqlSql':'select id, name from t order by id'",
                               Node("LoopRecordType", "recs", "'cboLoopRecordExecuteSqlReference':'sel'", Add("{%GET_FIELD_VALUE(sel,1)}{%GET_FIELD_VALUE(sel,2)}"))),
-                         DumpLog(log))
-        Assert.Empty(errors)
+                         DumpLog(log),
+                         Node("LoopRecordType", "norows", "'cboLoopRecordExecuteSqlReference':'ins'"))
+        Assert.Contains(errors, Function(m) m.Contains("insは結果を返すSQLの設定がされていません。"))
         Assert.Equal({"1a", "2B"}, File.ReadAllLines(log))
     End Sub
 
