@@ -296,8 +296,8 @@ Public Class MacroMethod_MidB
 
 		' Characters are taken from the source text, not from the decoded bytes, so the result
 		' keeps its original characters. The decoded piece only supplies how many characters
-		' to take.
-		Dim aResult As String = aSrc.Substring(aCharPos, sjis.GetString(aBytes, aBytePos, aByteLen).Length)
+		' to take, at most the characters left (a lone lead byte may decode to more).
+		Dim aResult As String = aSrc.Substring(aCharPos, Math.Min(sjis.GetString(aBytes, aBytePos, aByteLen).Length, aSrc.Length - aCharPos))
 
 
 		' If the byte range ends inside a two-byte character, the decoded piece can count that

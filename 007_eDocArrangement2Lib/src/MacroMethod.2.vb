@@ -146,7 +146,7 @@ Public Class MacroMethod_Get
                 ' Segments are indexed from the deepest folder. For "C:\a\b\c.pdf" this is
                 ' {"C:", "a", "b"}, so level 1 gives "b", level 3 gives "C:", and level 4
                 ' gives "".
-                Dim FolderPath() As String = System.IO.Path.GetDirectoryName(GetCurrentFileName).Split(New Char() {"\"c})
+                Dim FolderPath() As String = System.IO.Path.GetDirectoryName(GetCurrentFileName).Split(New Char() {"\"c, System.IO.Path.DirectorySeparatorChar})
                 If aArg.Count = 2 AndAlso IsNumeric(aArg(1)) Then
 
                     Dim Level As Integer = CInt(aArg(1))

@@ -46,8 +46,9 @@ Public Class MacroMethod_GetFolderName
         End If
 
         Dim result As String
-        ' For "C:\a\b\c.txt" the parts are "C:", "a" and "b".
-        Dim folders As String() = Path.GetDirectoryName(aArg(0)).Split("\"c)
+        ' For "C:\a\b\c.txt" the parts are "C:", "a" and "b". The directory comes back with the
+        ' system's separator ("/" under Mono), so that splits too.
+        Dim folders As String() = Path.GetDirectoryName(aArg(0)).Split("\"c, Path.DirectorySeparatorChar)
 
         If aArg.Count = 2 AndAlso IsNumeric(aArg(1)) Then
             '--- 指定の位置をフォルダ名として取得する

@@ -65,10 +65,14 @@ Public Class MacroMethod_Lock
 														   Try
 															   ' FileShare.None makes the open fail while anyone
 															   ' else has the file open, which is what makes this a
-															   ' lock. A failed open returns False, so Retry tries
-															   ' again until timeout or cancel.
+															   ' lock; Mono enforces it only within one process, so a
+															   ' byte-range lock keeps other programs out too. A failed
+															   ' open or lock returns False, so Retry tries again until
+															   ' timeout or cancel.
 															   lockStream = New IO.FileStream(aLockFilePath_arg, IO.FileMode.OpenOrCreate, IO.FileAccess.ReadWrite, IO.FileShare.None)
+															   lockStream.Lock(0, 1)
 														   Catch
+															   lockStream?.Dispose()
 															   Return False
 														   End Try
 

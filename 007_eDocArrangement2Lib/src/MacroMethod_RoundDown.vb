@@ -68,7 +68,7 @@ Public Class MacroMethod_RoundDown
 
         ' Floor moves toward negative infinity. 3.14159 with digits 2 gives Floor(314.159) =
         ' 314, then 3.14; -3.14159 gives -3.15.
-        Return (Math.Floor(value * baseValue) / baseValue).ToString
+        Return (Math.Floor(CDec(value) * baseValue) / baseValue).ToString
     End Function
 
 End Class

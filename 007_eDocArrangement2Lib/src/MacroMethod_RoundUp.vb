@@ -67,9 +67,9 @@ Public Class MacroMethod_RoundUp
         Dim baseValue = CInt(10 ^ digits)
 
         ' Ceiling moves toward positive infinity. 3.14159 with digits 2 gives Ceiling(314.159)
-        ' = 315, then 3.15; -3.14159 gives -3.14. A product a Double cannot hold exactly, such
-        ' as 1.1 * 100, can round up one extra step.
-        Return (Math.Ceiling(value * baseValue) / baseValue).ToString
+        ' = 315, then 3.15; -3.14159 gives -3.14. The product is taken in Decimal, so 0.07 * 100 is
+        ' exactly 7.
+        Return (Math.Ceiling(CDec(value) * baseValue) / baseValue).ToString
     End Function
 
 End Class

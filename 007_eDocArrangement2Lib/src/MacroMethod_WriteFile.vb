@@ -28,10 +28,12 @@ Public Class MacroMethod_WriteFile
             Return "False"
         End If
 
-        Dim Encode As System.Text.Encoding = BelvoRo.Text.Encoding.GetEncoding(aArg(2))
-        If Encode Is Nothing Then
+        Dim Encode As System.Text.Encoding
+        Try
+            Encode = BelvoRo.Text.Encoding.GetEncoding(aArg(2))
+        Catch
             Throw New AppException(String.Format("{0}マクロの引数のエンコーディングに使用できない値が指定されています。 {1}", mMacroName, aArg(2)))
-        End If
+        End Try
 
         Try
             Dim fsc As New FileStreamClass()

@@ -42,6 +42,9 @@ Public Class MacroTests
         Assert.Equal("百二十三", Parse("{%STR_CONV_SUJI_TO_KANSUJI(123)}"))
         Assert.Equal("2024", Parse("{%STR_CONV_KANSUJI_TO_SUJI(二千二十四)}"))
         Assert.Equal("a dog", Parse("{%SET_USER_DATA(map,cat,dog)}{%STR_CONV_BY_USER_DATA(a cat,map)}"))
+        Assert.Equal("い  ab", Parse("{%MIDB(あいう,3,3)} {%MIDB(aあ,2,1)} {%LEFTB(abあ,3)}"))
+        Assert.Equal("0.07 0.57 2.01 1.15", Parse("{%ROUND_UP(0.07,2)} {%ROUND_DOWN(0.57,2)} {%ROUND_DOWN(2.01,2)} {%ROUND_DOWN(1.15,2)}"))
+        Assert.Contains("エンコーディングに使用できない値", Assert.ThrowsAny(Of Exception)(Function() Parse("{%LOAD_MACRO(" & GetType(MacroTests).Assembly.Location & ",BOGUS)}")).Message)
     End Sub
 
     <Fact>
@@ -115,6 +118,10 @@ Public Class MacroTests
         Assert.Equal("1.5 False", Parse("{%DATE_DIFF(2024/01/02 12:00,2024/01/01,d)} {%IS_DATE(2024/02/30)}"))
         Assert.Equal("2024/01/09", Parse("{%SET_USER_DATA(hol,2024/1/8,x)}{%SET_USER_DATA(wk,土,x)}{%SET_USER_DATA(wk,日,x)}{%BUSINESS_DATE(2024/01/05,1,hol,wk)}"))
         Assert.Equal("令和6", Parse("{%CALENDAR_JP(2024/05/01,j," & wareki & ")}{%GET_USER_DATA(j,元号)}{%GET_USER_DATA(j,年)}"))
+        Dim out As String = TempFile(".txt")
+        Parse("{%COMMAND(/usr/bin/mono," & CommandRun("{%CALENDAR_JP(1989/01/07,j)}{%CALENDAR_JP(1912/07/29,k)}{%ADD_USER_DATA(o,{%GET_USER_DATA(j,元号)}{%GET_USER_DATA(j,年)} " &
+                                                     "{%GET_USER_DATA(k,元号)}{%GET_USER_DATA(k,年)})}{%WRITE_FILE(" & out & ",o,UTF-8)}") & ")}")
+        Assert.Equal({"昭和64 明治45"}, IO.File.ReadAllLines(out))
     End Sub
 
     <Fact>
@@ -149,6 +156,33 @@ Public Class MacroTests
     Public Sub LockMacros_SecondLockWaitsAndFails()
         Dim file As String = TempFile(".lock")
         Assert.Equal("True False True", Parse("{%LOCK(" & file & ",1)} {%LOCK(" & file & ",1)} {%UNLOCK(" & file & ")}{%LOCK(" & file & ",1)}{%UNLOCK(" & file & ")}"))
+    End Sub
+
+    <Fact>
+    Public Sub FolderNameMacros_SplitTheSystemsSeparator()
+        Dim folder As String = TempFile(""), out As String = TempFile(".txt")
+        Directory.CreateDirectory(folder & "/x")
+        IO.File.WriteAllText(folder & "/x/c.txt", "c")
+        Assert.Equal("x tmp", Parse("{%GET_FOLDER_NAME(\tmp\x\c.txt)} {%GET_FOLDER_NAME(\tmp\x\c.txt,2)}"))
+        StepTests.RunBatch(TempFile(".db"), StepTests.Node("SearchFileType", "s", "'livSearchFileFolderList':[{'Folder':'" & StepTests.Bs(folder & "/x") & "','File':'*.txt','UnderFolder':'しない'}]",
+            StepTests.Node("LoopFileType", "l", "'cboLoopTarget':'s'", StepTests.Node("MacroType", "m", "'txtMacroSource':'{%ADD_USER_DATA(o,{%GET(FolderName)} {%GET(FolderName,2)})}{%WRITE_FILE(" & out & ",o,UTF-8)}'"))))
+        Assert.Equal({"x " & Path.GetFileName(folder)}, IO.File.ReadAllLines(out))
+    End Sub
+
+    ''' <summary>マクロ一つのバッチを設定ファイルに取り込み、それを 001 のコマンドで実行する引数（COMMAND で mono に渡す）を返す</summary>
+    Private Shared Function CommandRun(macro As String) As String
+        Dim db As String = CommandTests.CreateSettings(TempFile(".db"))
+        Dim tree As New TreeDBClass(db, 65536)
+        Call New ConfigManagerClass(tree).ImportBatch("{""version"":""1.0"",""tree"":" & StepTests.Node("BatchType", "B", "", StepTests.Node("MacroType", "m", "'txtMacroSource':'" & macro & "'")) & "}", False)
+        tree.Disconnect()
+        Return """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "eDocArrangement2Command.exe") & """ -db " & db & " -p B"
+    End Function
+
+    <Fact>
+    Public Sub LockMacro_HoldsAgainstAnotherProgram()
+        Dim file As String = TempFile(".lock"), out As String = TempFile(".txt")
+        Parse("{%LOCK(" & file & ",1)}{%COMMAND(/usr/bin/mono," & CommandRun("{%ADD_USER_DATA(o,{%LOCK(" & file & ",1)})}{%WRITE_FILE(" & out & ",o,UTF-8)}") & ")}{%UNLOCK(" & file & ")}")
+        Assert.Equal({"False"}, IO.File.ReadAllLines(out))
     End Sub
 
     <Fact>

@@ -9,7 +9,7 @@ Namespace Global.BelvoRo.Text.Encoding
         ''' 文字コード名に対応するエンコーディングを返す。UTF-8 はBOMなし、UTF-8WB はBOM付き。
         ''' </summary>
         ''' <param name="name">文字コード名（大文字小文字は区別しない）</param>
-        ''' <returns>エンコーディング。名前が不明なら Nothing</returns>
+        ''' <returns>エンコーディング。名前が不明なら ArgumentException を投げる</returns>
         Public Function GetEncoding(name As String) As System.Text.Encoding
             Select Case If(name, "").ToLower()
                 Case "sjis", "shift_jis", "shift-jis", "shiftjis"
@@ -27,7 +27,7 @@ Namespace Global.BelvoRo.Text.Encoding
                 Case "jis", "iso-2022-jp"
                     Return System.Text.Encoding.GetEncoding("iso-2022-jp")
                 Case Else
-                    Return Nothing
+                    Throw New ArgumentException(String.Format("使用できない文字コード名です。 {0}", name), NameOf(name))
             End Select
         End Function
 
