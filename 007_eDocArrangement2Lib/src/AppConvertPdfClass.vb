@@ -956,6 +956,7 @@ Public Class AppConvertPdfClass
                         Case Else
                             inputBmp.Save(outputFileName, System.Drawing.Imaging.ImageFormat.Tiff)
                     End Select
+                    WriteResolution(outputFileName, inputBmp)
                     aFileList.Add(outputFileName)
                 End Sub
 
@@ -1121,6 +1122,36 @@ Public Class AppConvertPdfClass
         Return resizedBmp
     End Function
 
+    ''' <summary>
+    ''' 保存した TIFF・JPEG ファイルに元の画像の解像度を書き込む。Mono の libgdiplus はどちらにも解像度を
+    ''' 書かず、そのままでは PDF のページが 96dpi の大きさになる。
+    ''' </summary>
+    Private Shared Sub WriteResolution(fileName As String, source As Image)
+        Dim bytes As Byte() = System.IO.File.ReadAllBytes(fileName)
+        If Path.GetExtension(fileName) = ".jpeg" Then
+            'JFIF の単位 (1 = dpi) と横・縦の密度
+            If System.Text.Encoding.ASCII.GetString(bytes, 6, 5) = "JFIF" & vbNullChar Then
+                bytes(13) = 1
+                bytes(14) = CInt(source.HorizontalResolution) \ 256 : bytes(15) = CInt(source.HorizontalResolution) Mod 256
+                bytes(16) = CInt(source.VerticalResolution) \ 256 : bytes(17) = CInt(source.VerticalResolution) Mod 256
+                System.IO.File.WriteAllBytes(fileName, bytes)
+            End If
+        Else
+            'TIFF は XResolution・YResolution (dpi/1 の分数)・ResolutionUnit (2 = inch) のタグを付けて保存し直す
+            Using ms As New MemoryStream(bytes), img As Image = Image.FromStream(ms)
+                Dim item As System.Drawing.Imaging.PropertyItem = img.PropertyItems(0)
+                For Each tag In {(&H11A, source.HorizontalResolution), (&H11B, source.VerticalResolution)}
+                    item.Id = tag.Item1 : item.Type = 5 : item.Len = 8
+                    item.Value = BitConverter.GetBytes(CUInt(tag.Item2)).Concat(BitConverter.GetBytes(1UI)).ToArray()
+                    img.SetPropertyItem(item)
+                Next
+                item.Id = &H128 : item.Type = 3 : item.Len = 2 : item.Value = BitConverter.GetBytes(CUShort(2))
+                img.SetPropertyItem(item)
+                img.Save(fileName, System.Drawing.Imaging.ImageFormat.Tiff)
+            End Using
+        End If
+    End Sub
+
     Private Enum CompressMethod
         Normal
         Lossless
@@ -1215,6 +1246,7 @@ Public Class AppConvertPdfClass
                             iBmp.Save(outputFileName, outputImageFormat)
                     End Select
                 End If
+                WriteResolution(outputFileName, iBmp)
             End Using
             resultFiles.Add(outputFileName)
             With mMsg.ProgressBarStack

@@ -16,10 +16,10 @@ Public Class XdwStepTests
         Return f
     End Function
 
-    ''' <summary>文字を書いた白い画像 (BMP) を作る。</summary>
-    Private Function MakeImage(name As String, text As String) As String
+    ''' <summary>文字を書いた白い画像 (BMP、既定 800 x 300 ピクセル) を作る。</summary>
+    Private Function MakeImage(name As String, text As String, Optional width As Integer = 800, Optional height As Integer = 300) As String
         Dim file As String = Path.Combine(Folder("in"), name)
-        Using bmp As New Bitmap(800, 300), g As Graphics = Graphics.FromImage(bmp), f As New Font(FontFamily.GenericSansSerif, 60)
+        Using bmp As New Bitmap(width, height), g As Graphics = Graphics.FromImage(bmp), f As New Font(FontFamily.GenericSansSerif, 60)
             bmp.SetResolution(200, 200)
             g.Clear(Color.White)
             g.DrawString(text, f, Brushes.Black, 20, 80)
@@ -65,8 +65,8 @@ Public Class XdwStepTests
     End Sub
 
     <Fact>
-    Public Sub ConvertXdw_OfTwoBitmaps_ThenConvertPdf_GivesTwoPagePdf_WhichConvertsBackToTwoPages()
-        Dim files As String() = {MakeImage("a.bmp", "One"), MakeImage("b.bmp", "Two")}
+    Public Sub ConvertXdw_OfTwoBitmaps_ThenConvertPdf_GivesTwoPagePdfOfTheirSizes_WhichConvertsBackToTwoPages()
+        Dim files As String() = {MakeImage("a.bmp", "One"), MakeImage("b.bmp", "Two", 1433, 2023)}
         Dim xdw As String = Folder("xdw"), pdf As String = Folder("pdf")
         RunBatch(files, StepJson("loop", "LoopFileType", {"cboLoopFileGroup", "Folder"},
                      StepJson("toXdw", "ConvertXdwType", {"cboConvertXdwTargetFile", "GroupFiles", "txtConvertXdwToFolder", xdw, "chkConvertXdwRename", "False"}),
@@ -76,6 +76,10 @@ Public Class XdwStepTests
         Assert.True(File.Exists(Path.Combine(xdw, "a.xdw")))
         Dim pdfText As String = System.Text.Encoding.ASCII.GetString(File.ReadAllBytes(Path.Combine(pdf, "a.pdf")))
         Assert.Equal(2, System.Text.RegularExpressions.Regex.Matches(pdfText, "/Type\s*/Page\b").Count)
+        ' 文書の頁は 200 dpi の 800 x 300 ピクセルを載せた A5 横と、1433 x 2023 ピクセルを載せた B5。PDF の頁もその大きさ (mm)
+        Using pdfDoc As BelvoRo.Pdf2.PdfDocument = BelvoRo.Pdf2.PdfDocument.Open(Path.Combine(pdf, "a.pdf"), BelvoRo.Pdf2.PdfOpenMode.Read)
+            Assert.Equal({210.0, 148.0, 182.0, 257.0}, pdfDoc.Pages.SelectMany(Function(p) {Math.Round(p.Width), Math.Round(p.Height)}))
+        End Using
         Dim doc = New BelvoRo.DocuWorks().OpenDocument(Path.Combine(pdf, "a.xdw"))
         Assert.Equal(2, doc.Pages.Count)
         doc.Close()
