@@ -73,7 +73,9 @@ Partial Class FormAnnoImport
         Me.Panel2.Location = New System.Drawing.Point(420, 10)
         Me.Panel2.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
         Me.Panel2.Name = "Panel2"
-        Me.Panel2.Padding = New System.Windows.Forms.Padding(13, 0, 13, 6)
+        ' The bottom padding leaves the button as tall as the dialog's other buttons, so its caption's
+        ' line still fits where the form is scaled down to a smaller stand-in font (Mono).
+        Me.Panel2.Padding = New System.Windows.Forms.Padding(13, 0, 13, 2)
         Me.Panel2.Size = New System.Drawing.Size(109, 35)
         Me.Panel2.TabIndex = 2
         '

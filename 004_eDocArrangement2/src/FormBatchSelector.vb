@@ -219,9 +219,9 @@ Public Class FormBatchSelector
         Else
             gFormMain.RunBatchKey = ""
         End If
-        ' Set before hiding, so the Closed handler keeps the chosen key.
+        ' Set before ending the dialog, so the Closed handler keeps the chosen key.
         mRunStatus = True
-        Me.Hide()
+        Me.DialogResult = DialogResult.OK
     End Sub
 
     Private Sub lstBatchList_DoubleClick(sender As Object, e As EventArgs) Handles lstBatchName.DoubleClick

@@ -264,7 +264,6 @@ Public Class FormMain
             RunBatchKey = ""
             Using f As New FormBatchSelector
                 f.ShowDialog(Me)
-                ' 実行ボタンは画面を隠すだけなので、閉じて選択状態を保存させる
                 f.Close()
             End Using
             If RunBatchKey = "" Then Return

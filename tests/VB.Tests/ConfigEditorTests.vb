@@ -114,4 +114,19 @@ Public Class ConfigEditorTests
         Assert.Contains("""text"": ""del""", batch)
     End Sub
 
+    <Fact>
+    Public Sub AnnotationImport_BrowseButton_DrawsItsCaption()
+        Using form As New FormAnnoImport
+            form.Show()
+            Application.DoEvents()
+            Dim button = form.Controls.Find("btnImportFileRef", True)(0)
+            Using bmp As New Drawing.Bitmap(button.Width, button.Height)
+                button.DrawToBitmap(bmp, New Drawing.Rectangle(0, 0, button.Width, button.Height))
+                ' 枠の内側に濃い点があれば「参照...」が描かれている
+                Dim inner = Enumerable.Range(5, button.Width - 10).SelectMany(Function(x) Enumerable.Range(5, button.Height - 10).Select(Function(y) bmp.GetPixel(x, y)))
+                Assert.Contains(inner, Function(c) c.GetBrightness() < 0.3)
+            End Using
+        End Using
+    End Sub
+
 End Class

@@ -64,4 +64,27 @@ Public Class MainWindowTests
         Assert.Equal("異常終了", status)
     End Sub
 
+    <Fact>
+    Public Sub Run_DoubleClickedBatch_EndsTheSelectorAndSavesItsSettings()
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(mHome, ".config"))
+        AppCommonClass.SetIniFile(False, True)
+        Dim form As New FormMain
+        GetType(FormMain).Assembly.GetType("eDocArrangement2.ModuleMain").GetField("gFormMain").SetValue(Nothing, form)
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       Dim f = Application.OpenForms.OfType(Of FormBatchSelector)().FirstOrDefault()
+                                       If f Is Nothing OrElse Not f.Visible Then Return
+                                       CType(f.Controls.Find("txtSearch", True)(0), TextBox).Text = "検索語"
+                                       ' バッチ名一覧のダブルクリック
+                                       GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.Controls.Find("lstBatchName", True)(0), {EventArgs.Empty})
+                                   End Sub
+            timer.Start()
+            form.Show()
+            CType(form.Controls.Find("ToolStrip1", True)(0), ToolStrip).Items("tsBtnRun").PerformClick()
+            form.Close()
+        End Using
+        ' 選択画面が閉じた（Closed）ので、その設定が保存されている
+        Assert.Equal("検索語", ModuleMain.gConfigInfo.Thread("FormBatchSelector").Thread("txtSearch").DataValue("Text"))
+    End Sub
+
 End Class
