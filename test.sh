@@ -7,7 +7,7 @@ export MONO_IOMAP=all
 # The window programs' tests need an X display: start Xvfb where there is none.
 if [ -z "${DISPLAY:-}" ] && command -v Xvfb > /dev/null; then
   Xvfb :99 -screen 0 1280x1024x24 -nolisten tcp > /dev/null 2>&1 &
-  XVFB_PID=$!; trap 'kill $XVFB_PID 2> /dev/null' EXIT
+  XVFB_PID=$!; trap 'kill $XVFB_PID 2> /dev/null || true' EXIT
   export DISPLAY=:99; sleep 1
 fi
 XUNIT="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
