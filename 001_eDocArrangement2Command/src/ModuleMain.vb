@@ -44,7 +44,7 @@ Module ModuleMain
             If Options.ContainsKey("utf8") Then
                 ' This must run before any output, so the help text and error messages are also
                 ' written in UTF-8.
-                System.Console.OutputEncoding = System.Text.Encoding.UTF8
+                System.Console.OutputEncoding = New System.Text.UTF8Encoding(False)
             End If
 
             ' Help returns 0. "-utf8" alone makes Count 1, so no help is shown; the run continues

@@ -13,8 +13,8 @@ Module ModuleMain
             ' The mutex name is shared by every copy of the program, and WaitOne(0) returns at
             ' once instead of waiting. The Using block keeps the mutex open until Main returns, so
             ' a second launch is refused for the whole run.
-            Using mutex As New System.Threading.Mutex(False, "eDocArrangement2Scheduler")
-                If Not mutex.WaitOne(0, False) Then
+            Using mutex As New Library.Tasks.Mutex("eDocArrangement2Scheduler")
+                If Not mutex.WaitOne(0) Then
                     MessageBox.Show("既にeDocArrangement2 Schedulerが起動しています。多重起動はできません。" + vbCrLf + vbCrLf + "画面、又はタスクバーにeDocArrangement2Schedulerが確認できない場合はタスクトレイに表示されている場合があります。")
                     Exit Sub
                 End If

@@ -19,8 +19,8 @@ Module ModuleMain
 
             ' Only one copy runs. WaitOne(0) tests the named mutex without waiting, and the mutex
             ' stays held until the main window closes and the Using block ends.
-            Using aMutex As New System.Threading.Mutex(False, "eDocArrangement2")
-                If Not aMutex.WaitOne(0, False) Then
+            Using aMutex As New Library.Tasks.Mutex("eDocArrangement2")
+                If Not aMutex.WaitOne(0) Then
                     MessageBox.Show("多重起動はできません。")
                     Exit Sub
                 End If

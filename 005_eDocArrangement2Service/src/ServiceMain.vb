@@ -67,8 +67,8 @@ Public Class ServiceMain
                 Throw New Exception("eDocArrangement2Schedule.dbが見つかりません。eDocArrangement2 Schedulerの設定の共通設定から「設定ファイルをAllUsersフォルダにコピーする」にチェックをいれてOKを押してください。")
             End If
 
-            ' Every level must exist with the expected type and the value must be exactly "True".
-            ' Otherwise runtime errors stay out of the event log.
+            ' Every level must exist with the expected type and the value must be exactly "False"
+            ' (the box unticked). Otherwise runtime errors stay out of the event log.
             If gConfigSchedule.Exists("Home") Then
                 If gConfigSchedule.DataType("Home") = TreeDBClass.eDataType.Thread Then
                     Dim vTH_Home As TreeDBClass = gConfigSchedule.Thread("Home")
@@ -80,7 +80,7 @@ Public Class ServiceMain
                                     Dim vTH_CheckBox As TreeDBClass = vTH_HomeType.Thread("chkDoNotOutputEventLog")
                                     If vTH_CheckBox.Exists("Checked") Then
                                         If vTH_CheckBox.DataType("Checked") = TreeDBClass.eDataType.StringData Then
-                                            If vTH_CheckBox.DataValue("Checked") = "True" Then
+                                            If vTH_CheckBox.DataValue("Checked") = "False" Then
                                                 mWriteRunTimeErrorToEventLog = True
                                             End If
                                         End If
@@ -442,7 +442,7 @@ Public Class ServiceMain
 
         Try
             ' A new message object for each run. "正常" always goes to the event log, "エラー" only
-            ' when the option read at start-up was "True".
+            ' when the option read at start-up was "False".
             mMsg = New MessageControlClass
             With mMsg
                 .RegisterObject("正常", "EventLog", Nothing)

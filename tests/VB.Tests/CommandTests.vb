@@ -28,12 +28,13 @@ Public Class CommandTests
 
     Private Function Run(ByVal args As String, Optional ByRef output As String = Nothing) As Integer
         Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "eDocArrangement2Command.exe") & """ -utf8 " & args) With {
-            .UseShellExecute = False, .RedirectStandardOutput = True, .StandardOutputEncoding = Text.Encoding.UTF8}
+            .UseShellExecute = False, .RedirectStandardOutput = True}
         info.EnvironmentVariables("HOME") = mHome
         info.EnvironmentVariables("XDG_CONFIG_HOME") = Path.Combine(mHome, ".config")
         info.EnvironmentVariables("MONO_IOMAP") = "all"
         Using p As Process = Process.Start(info)
-            output = p.StandardOutput.ReadToEnd()
+            ' BOM を読み飛ばさずに読む（-utf8 の出力に BOM があれば先頭に U+FEFF が残る）
+            output = New StreamReader(p.StandardOutput.BaseStream, New Text.UTF8Encoding(False), False).ReadToEnd()
             p.WaitForExit()
             ' 終了コードは 8 ビットで返るので、符号付きに戻す（255 → -1）
             Return If(p.ExitCode > 127, p.ExitCode - 256, p.ExitCode)
@@ -44,6 +45,7 @@ Public Class CommandTests
     Public Sub Help_ReturnsZero()
         Dim output As String = Nothing
         Assert.Equal(0, Run("-?", output))
+        Assert.StartsWith("使用方法", output, StringComparison.Ordinal)
         Assert.Contains("リターンコード", output)
     End Sub
 

@@ -5,8 +5,11 @@
 <Collection("Programs")>
 Public Class SchedulerPluginTests
 
-    <Fact>
-    Public Sub PluginExec_WithoutPluginId_ReturnsMinus2()
+    ''' <summary>プラグインIDなしは -2。別のプロセスが同名の排他（Library.Tasks.Mutex）を持っている間は、その前に -1 で終わる。</summary>
+    <Theory>
+    <InlineData(False, -2)>
+    <InlineData(True, -1)>
+    Public Sub PluginExec_WithoutPluginIdOrWhileRunning(ByVal running As Boolean, ByVal expected As Integer)
         Dim home As String = Path.Combine(Path.GetTempPath(), "plugintests_" & Guid.NewGuid().ToString("N"))
         Dim folder As String = Path.Combine(home, ".config", "BelvoRo", "eDocArrangement2", "plugin")
         Directory.CreateDirectory(folder)
@@ -18,10 +21,13 @@ Public Class SchedulerPluginTests
         info.EnvironmentVariables("HOME") = home
         info.EnvironmentVariables("XDG_CONFIG_HOME") = Path.Combine(home, ".config")
         info.EnvironmentVariables("MONO_IOMAP") = "all"
-        Using p As System.Diagnostics.Process = System.Diagnostics.Process.Start(info)
-            p.WaitForExit()
-            ' 終了状態には Main の戻り値の下位1バイトが入る
-            Assert.Equal(-2 And &HFF, p.ExitCode)
+        Using first As New Library.Tasks.Mutex("eDocArrangement2Plugin")
+            If running Then Assert.True(first.WaitOne(0))
+            Using p As System.Diagnostics.Process = System.Diagnostics.Process.Start(info)
+                p.WaitForExit()
+                ' 終了状態には Main の戻り値の下位1バイトが入る
+                Assert.Equal(expected And &HFF, p.ExitCode)
+            End Using
         End Using
     End Sub
 

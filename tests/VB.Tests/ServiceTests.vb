@@ -6,14 +6,18 @@ Imports eDocArrangement2Lib
 <Collection("Programs")>
 Public Class ServiceTests
 
-    <Fact>
-    Public Sub IntervalSchedule_MovesWatchedFiles()
-        Dim home As String = Path.Combine(Path.GetTempPath(), "svctests_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly mHome As String = Path.Combine(Path.GetTempPath(), "svctests_" & Guid.NewGuid().ToString("N"))
+
+    ''' <summary>
+    ''' in の *.txt を outFolder へ移すバッチを 1 秒間隔で監視するスケジュールを置いてサービスを起動し、in に a.txt, b.txt を
+    ''' 書いて done が真になるまで（最長 seconds 秒）待って止める。doNotOutputEventLog はスケジューラーの共通設定
+    ''' 「設定実行時のエラーをイベントログに出力しない」の値（Nothing なら書かない）。
+    ''' </summary>
+    Private Sub RunService(ByVal outFolder As String, ByVal doNotOutputEventLog As String, ByVal done As Func(Of Boolean), ByVal seconds As Integer)
+        Dim home As String = mHome
         Dim name As String = "Watch" & Guid.NewGuid().ToString("N")
         Dim inFolder As String = Path.Combine(home, "in")
-        Dim outFolder As String = Path.Combine(home, "out")
         Directory.CreateDirectory(inFolder)
-        Directory.CreateDirectory(outFolder)
 
         Dim config As String = Path.Combine(home, ".config", "BelvoRo", "eDocArrangement2")
         Dim settings As New TreeDBClass(CommandTests.CreateSettings(Path.Combine(config, "eDocArrangement2.db")), 65536)
@@ -22,6 +26,9 @@ Public Class ServiceTests
 
         Dim schedule As New TreeDBClass(Path.Combine(config, "eDocArrangement2Schedule.db"), 65536)
         schedule.CreateThread("Home")
+        If doNotOutputEventLog IsNot Nothing Then
+            schedule.Thread("Home").CreateThread("HomeType").CreateThread("chkDoNotOutputEventLog").AddData(doNotOutputEventLog, "Checked")
+        End If
         Dim manager As New ConfigManagerClass(schedule)
         manager.LoadScheduleSchema()
         manager.ImportSchedule("{""version"":""1.0"",""type"":""eDocArrangement2ScheduleConfig"",""tree"":{""text"":""" & name & """,""tag"":""ScheduleType"",""controls"":{" &
@@ -43,8 +50,8 @@ Public Class ServiceTests
                 Threading.Thread.Sleep(3000)
                 File.WriteAllText(Path.Combine(inFolder, "a.txt"), "a")
                 File.WriteAllText(Path.Combine(inFolder, "b.txt"), "b")
-                Dim limit As DateTime = DateTime.Now.AddSeconds(30)
-                Do While Directory.GetFiles(outFolder).Length < 2 AndAlso DateTime.Now < limit
+                Dim limit As DateTime = DateTime.Now.AddSeconds(seconds)
+                Do While Not done() AndAlso DateTime.Now < limit
                     Threading.Thread.Sleep(500)
                 Loop
             Finally
@@ -52,8 +59,28 @@ Public Class ServiceTests
                 Assert.True(service.WaitForExit(30000))
             End Try
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub IntervalSchedule_MovesWatchedFiles()
+        Dim outFolder As String = Path.Combine(mHome, "out")
+        Directory.CreateDirectory(outFolder)
+        RunService(outFolder, Nothing, Function() Directory.GetFiles(outFolder).Length >= 2, 30)
         Assert.Equal({"a.txt", "b.txt"}, Directory.GetFiles(outFolder).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray())
-        Assert.Empty(Directory.GetFiles(inFolder))
+        Assert.Empty(Directory.GetFiles(Path.Combine(mHome, "in")))
+    End Sub
+
+    ''' <summary>移動先がファイルの下にあるのでバッチはエラーになる。チェックなし（"False"）の時だけイベントログに出る。</summary>
+    <Theory>
+    <InlineData("False", True)>
+    <InlineData("True", False)>
+    Public Sub BatchError_ReachesEventLogOnlyWhenNotTicked(ByVal doNotOutputEventLog As String, ByVal logged As Boolean)
+        Directory.CreateDirectory(mHome)
+        File.WriteAllText(Path.Combine(mHome, "blocker"), "")
+        Dim errorLogged As Func(Of Boolean) = Function() Directory.Exists(Path.Combine(mHome, "evlog")) AndAlso
+            Directory.GetFiles(Path.Combine(mHome, "evlog"), "*", SearchOption.AllDirectories).Any(Function(f) File.ReadAllText(f).Contains(" エラー "))
+        RunService(Path.Combine(mHome, "blocker", "out"), doNotOutputEventLog, errorLogged, If(logged, 30, 10))
+        Assert.Equal(logged, errorLogged())
     End Sub
 
 End Class

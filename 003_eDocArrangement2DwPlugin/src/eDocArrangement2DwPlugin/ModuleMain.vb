@@ -165,10 +165,10 @@ Module ModuleMain
 
             ' 同時実行を制限するwhileなどより前に下記を初期化せずに
             ' プロセスを実行するとエラーメッセージを表示できない
-            Using mutex As Mutex = New Mutex(False, "eDocArrangement2Plugin")
+            Using mutex As Library.Tasks.Mutex = New Library.Tasks.Mutex("eDocArrangement2Plugin")
 
                 ' 多重起動を認めないアプリケーションの場合
-                If Not mutex.WaitOne(0, False) Then
+                If Not mutex.WaitOne(0) Then
 
                     ' 既に別のアプリケーションが起動している場合はプログラムを終了する
                     Return -1
