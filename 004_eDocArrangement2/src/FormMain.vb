@@ -264,7 +264,6 @@ Public Class FormMain
             RunBatchKey = ""
             Using f As New FormBatchSelector
                 f.ShowDialog(Me)
-                f.Close()
             End Using
             If RunBatchKey = "" Then Return
 
