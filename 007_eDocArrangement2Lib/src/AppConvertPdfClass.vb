@@ -940,6 +940,8 @@ Public Class AppConvertPdfClass
                             If mSpecifiedDpi Then
                                 dwHowRes = mDpi
                                 dwVerRes = mDpi
+                                ' The resized copy and the file carry the DPI its pixels are computed at.
+                                inputBmp.SetResolution(CSng(mDpi), CSng(mDpi))
                             End If
 
                             ' Paper sizes are in hundredths of a millimetre. Example: 21000 ×
@@ -1073,7 +1075,12 @@ Public Class AppConvertPdfClass
                     ' Single-image formats get {aNo}.tiff, which cannot clash with the
                     ' {aNo}_{page}.tiff names of the multi-page branches.
                     Dim outputFileName = Path.Combine(aTempFolder, $"{aNo}.tiff")
-                    Using srcBmp As New Bitmap(aFilePath)
+                    ' Read through a stream: MONO_IOMAP maps no path given to libgdiplus.
+                    Dim bytes As Byte() = File.ReadAllBytes(aFilePath)
+                    Using srcBmp As New Bitmap(New MemoryStream(bytes))
+                        ' libgdiplus reads a BMP's resolution as 0: take the header's (pixels per metre), else 96 dpi.
+                        Dim bmpDpi = Function(offset As Integer) If(BitConverter.ToInt32(bytes, offset) > 0, BitConverter.ToInt32(bytes, offset) * 0.0254F, 96.0F)
+                        If srcBmp.RawFormat.Equals(System.Drawing.Imaging.ImageFormat.Bmp) Then srcBmp.SetResolution(bmpDpi(38), bmpDpi(42))
                         saveAsSizeFalseAction(srcBmp, outputFileName)
                     End Using
             End Select
@@ -1123,12 +1130,26 @@ Public Class AppConvertPdfClass
     End Function
 
     ''' <summary>
-    ''' 保存した TIFF・JPEG ファイルに元の画像の解像度を書き込む。Mono の libgdiplus はどちらにも解像度を
-    ''' 書かず、そのままでは PDF のページが 96dpi の大きさになる。
+    ''' 保存した TIFF・JPEG・BMP・PNG ファイルに元の画像の解像度を書き込む。Mono の libgdiplus は BMP には常に 96dpi を
+    ''' 書き、ほかには解像度を書かず、そのままでは PDF のページが 96dpi の大きさになる。
     ''' </summary>
-    Private Shared Sub WriteResolution(fileName As String, source As Image)
+    Friend Shared Sub WriteResolution(fileName As String, source As Image)
         Dim bytes As Byte() = System.IO.File.ReadAllBytes(fileName)
-        If Path.GetExtension(fileName) = ".jpeg" Then
+        Dim ppm As Byte()() = {BitConverter.GetBytes(CInt(source.HorizontalResolution / 0.0254)), BitConverter.GetBytes(CInt(source.VerticalResolution / 0.0254))}
+        If bytes(0) = AscW("B"c) AndAlso bytes(1) = AscW("M"c) Then
+            'BMP は情報ヘッダーの横・縦の解像度 (pixels per metre)
+            ppm(0).CopyTo(bytes, 38) : ppm(1).CopyTo(bytes, 42)
+            System.IO.File.WriteAllBytes(fileName, bytes)
+        ElseIf bytes(0) = &H89 Then
+            'PNG は IHDR の後に pHYs チャンク (横・縦の pixels per metre、単位 1 = metre) を挟む。CRC は型とデータの CRC-32
+            Dim chunk As Byte() = New Byte() {0, 0, 0, 9, &H70, &H48, &H59, &H73}.Concat(ppm(0).Reverse()).Concat(ppm(1).Reverse()).Concat({CByte(1)}).ToArray()
+            Dim crc As UInteger = &HFFFFFFFFUI
+            For Each b As Byte In chunk.Skip(4)
+                crc = crc Xor b
+                For k As Integer = 1 To 8 : crc = If((crc And 1UI) = 1UI, (crc >> 1) Xor &HEDB88320UI, crc >> 1) : Next
+            Next
+            System.IO.File.WriteAllBytes(fileName, bytes.Take(33).Concat(chunk).Concat(BitConverter.GetBytes(Not crc).Reverse()).Concat(bytes.Skip(33)).ToArray())
+        ElseIf Path.GetExtension(fileName) = ".jpeg" Then
             'JFIF の単位 (1 = dpi) と横・縦の密度
             If System.Text.Encoding.ASCII.GetString(bytes, 6, 5) = "JFIF" & vbNullChar Then
                 bytes(13) = 1
@@ -1232,13 +1253,15 @@ Public Class AppConvertPdfClass
                                 oBmp.Save(outputFileName, outputImageFormat)
                             End Using
                         Case ColorReduction.MonoDithering2
-                            Using oBmp As Bitmap = BelvoRo.Drawing.Dithering.FloydSteinbergDithering.Dither(iBmp, 2)
+                            ' libgdiplus saves no indexed bitmap as TIFF: the black and white pixels go into a 32-bpp copy.
+                            Using dBmp As Bitmap = BelvoRo.Drawing.Dithering.FloydSteinbergDithering.Dither(iBmp, 2), oBmp As New Bitmap(dBmp)
                                 oBmp.Save(outputFileName, outputImageFormat)
                             End Using
                         Case ColorReduction.Mono2
                             ' Cloning to 1 bpp turns each pixel black or white without dithering,
-                            ' unlike MonoDithering2. The resolution is set again on the clone.
-                            Using oBmp As Bitmap = iBmp.Clone(New Rectangle(0, 0, iBmp.Width, iBmp.Height), System.Drawing.Imaging.PixelFormat.Format1bppIndexed)
+                            ' unlike MonoDithering2. The resolution is set again on the clone. libgdiplus clones to
+                            ' no other pixel format: the pixels are cut at half brightness without spreading the error.
+                            Using dBmp As Bitmap = BelvoRo.Drawing.Dithering.FloydSteinbergDithering.Dither(iBmp, 2, False), oBmp As New Bitmap(dBmp)
                                 oBmp.SetResolution(iBmp.HorizontalResolution, iBmp.VerticalResolution)
                                 oBmp.Save(outputFileName, outputImageFormat)
                             End Using

@@ -213,6 +213,7 @@ Public Class MacroMethod_DwPasteBarcodeAnnotation
                                 ' 591 / 300 ≈ 1.97 in ≈ 50 mm.
                                 bm2.SetResolution(CSng(dpi), CSng(dpi))
                                 bm2.Save(path, System.Drawing.Imaging.ImageFormat.Bmp)
+                                AppConvertPdfClass.WriteResolution(path, bm2)
                             End Using
                         End Using
                     Catch ex As Exception When ex.Source.ToLower = "zxing" AndAlso 0 <= ex.Message.ToLower.IndexOf("bad character in input: ascii")

@@ -89,6 +89,7 @@ Public Class MacroMethod_DwOutputPngImage
       Using bmp As Bitmap = vDocuWorksPage.ConvertToBitmap(mOption)
         If rectUserDataName = "" Then
           bmp.Save(mOutputImageFilePath, System.Drawing.Imaging.ImageFormat.Png)
+          AppConvertPdfClass.WriteResolution(mOutputImageFilePath, bmp)
           mMacroClass.OutputMessage($"PNG画像ファイルを出力しました。 {mOutputImageFilePath}")
         Else
           '範囲指定があり
@@ -206,6 +207,7 @@ Public Class MacroMethod_DwOutputPngImage
       ' The crop keeps the page's pixel format and is disposed right after it is saved.
       Using vBmp As Bitmap = aBmp.Clone(rect, aBmp.PixelFormat())
         vBmp.Save(vSaveFilePath, System.Drawing.Imaging.ImageFormat.Png)
+        AppConvertPdfClass.WriteResolution(vSaveFilePath, aBmp)
       End Using
       mMacroClass.OutputMessage($"PNG画像ファイル(範囲指定:{vRectSpec.Key})を出力しました。 {vSaveFilePath}")
 

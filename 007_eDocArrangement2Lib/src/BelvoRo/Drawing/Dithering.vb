@@ -15,7 +15,8 @@ Namespace Global.BelvoRo.Drawing.Dithering
         ''' </summary>
         ''' <param name="source">元画像</param>
         ''' <param name="colors">色数（2 または 256）</param>
-        Public Shared Function Dither(source As Bitmap, colors As Integer) As Bitmap
+        ''' <param name="diffuse">False なら誤差を拡散せず、しきい値で切るだけ</param>
+        Public Shared Function Dither(source As Bitmap, colors As Integer, Optional diffuse As Boolean = True) As Bitmap
             Dim w As Integer = source.Width
             Dim h As Integer = source.Height
             Dim mono As Boolean = colors <= 2
@@ -75,7 +76,7 @@ Namespace Global.BelvoRo.Drawing.Dithering
                         outRaw(y * outData.Stride + x) = CByte(index)
                     End If
                     For c As Integer = 0 To 2
-                        Dim e As Single = work(i + c) - q(c)
+                        Dim e As Single = If(diffuse, work(i + c) - q(c), 0)
                         Spread(work, w, h, x + 1, y, c, e * 7 / 16)
                         Spread(work, w, h, x - 1, y + 1, c, e * 3 / 16)
                         Spread(work, w, h, x, y + 1, c, e * 5 / 16)

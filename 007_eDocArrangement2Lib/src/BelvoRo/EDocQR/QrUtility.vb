@@ -63,6 +63,7 @@ Namespace Global.BelvoRo
                 End Using
                 bmp.SetResolution(aDpi, aDpi)
                 bmp.Save(aFileName, ImageFormat.Bmp)
+                Global.eDocArrangement2Lib.AppConvertPdfClass.WriteResolution(aFileName, bmp)
             End Using
         End Sub
 
