@@ -87,7 +87,7 @@ namespace BelvoRo
                 {
                     img.SelectActiveFrame(FrameDimension.Page, i);
                     string dst = Path.Combine(aFolder, string.Format("{0}_{1:0000}.tif", name, i + 1));
-                    using (var frame = new Bitmap(img)) { frame.SetResolution(img.HorizontalResolution, img.VerticalResolution); frame.Save(dst, ImageFormat.Tiff); }
+                    using (var frame = new Bitmap(img)) { frame.SetResolution(img.HorizontalResolution, img.VerticalResolution); ImageFiles.SaveTiff(new List<Bitmap> { frame }, dst); }
                     result.Add(dst);
                 }
             }

@@ -71,7 +71,7 @@ namespace BelvoRo
                 if (pdf != null) ImageFiles.SavePdf(bitmaps, aFileName, Quality(pdf.Compress.Value));
                 else if (tiff != null) ImageFiles.SaveTiff(bitmaps, aFileName);
                 else if (aFormatOption is XDW_IMAGE_OPTION_JPEG) ImageFiles.SaveJpeg(bitmaps[0], aFileName, Quality(((XDW_IMAGE_OPTION_JPEG)aFormatOption).Compress.Value));
-                else bitmaps[0].Save(aFileName, aFormatOption is XDW_IMAGE_OPTION_DIB ? ImageFormat.Bmp : ImageFiles.FormatOf(aFileName));
+                else ImageFiles.Save(bitmaps[0], aFileName, aFormatOption is XDW_IMAGE_OPTION_DIB ? ImageFormat.Bmp : ImageFiles.FormatOf(aFileName), null);
             }
             finally { bitmaps.ForEach(b => b.Dispose()); }
         }
@@ -303,7 +303,27 @@ namespace BelvoRo
         {
             var p = new EncoderParameters(1);
             p.Param[0] = new EncoderParameter(System.Drawing.Imaging.Encoder.Quality, aQuality);
-            aBitmap.Save(aFileName, Codec(ImageFormat.Jpeg), p);
+            Save(aBitmap, aFileName, ImageFormat.Jpeg, p);
+        }
+
+        /// <summary>Saves the image through memory and writes its resolution into the file, which libgdiplus leaves out (it
+        /// writes 96 dpi into a BMP): BMP pixels per metre, PNG pHYs chunk, JPEG JFIF density.</summary>
+        internal static void Save(Image aImage, string aFileName, ImageFormat aFormat, EncoderParameters aParams)
+        {
+            var ms = new MemoryStream();
+            aImage.Save(ms, Codec(aFormat), aParams);
+            byte[] b = ms.ToArray(), x = BitConverter.GetBytes((int)Math.Round(aImage.HorizontalResolution / 0.0254)), y = BitConverter.GetBytes((int)Math.Round(aImage.VerticalResolution / 0.0254));
+            int dx = (int)Math.Round(aImage.HorizontalResolution), dy = (int)Math.Round(aImage.VerticalResolution);
+            if (aFormat.Equals(ImageFormat.Bmp)) { x.CopyTo(b, 38); y.CopyTo(b, 42); }
+            else if (aFormat.Equals(ImageFormat.Jpeg) && Encoding.ASCII.GetString(b, 6, 4) == "JFIF") { b[13] = 1; b[14] = (byte)(dx >> 8); b[15] = (byte)dx; b[16] = (byte)(dy >> 8); b[17] = (byte)dy; }
+            else if (aFormat.Equals(ImageFormat.Png))
+            {
+                var chunk = new byte[] { 0, 0, 0, 9, (byte)'p', (byte)'H', (byte)'Y', (byte)'s' }.Concat(x.Reverse()).Concat(y.Reverse()).Concat(new byte[] { 1 }).ToArray();
+                uint crc = 0xFFFFFFFF;
+                foreach (byte c in chunk.Skip(4)) { crc ^= c; for (int k = 0; k < 8; k++) crc = (crc & 1) != 0 ? (crc >> 1) ^ 0xEDB88320 : crc >> 1; }
+                b = b.Take(33).Concat(chunk).Concat(BitConverter.GetBytes(~crc).Reverse()).Concat(b.Skip(33)).ToArray();
+            }
+            File.WriteAllBytes(aFileName, b);
         }
 
         /// <summary>A multi-page TIFF (baseline, uncompressed RGB: libgdiplus cannot add pages or choose compression).</summary>

@@ -104,7 +104,8 @@ namespace BelvoRo
         {
             Require(aFileName);
             Image img;
-            try { img = System.Drawing.Image.FromStream(new MemoryStream(File.ReadAllBytes(aFileName))); }
+            byte[] bytes = File.ReadAllBytes(aFileName);
+            try { img = System.Drawing.Image.FromStream(new MemoryStream(bytes)); }
             catch (ArgumentException) { throw Err.Make("XDW_E_BAD_FORMAT", string.Format("イメージファイルを読み込めません。 '{0}'", aFileName)); }
             // A TIFF frame's ResolutionUnit (0x128) 3 gives its resolution per centimetre: turn it into dpi.
             for (int i = img.RawFormat.Equals(ImageFormat.Tiff) ? img.GetFrameCount(FrameDimension.Page) - 1 : -1; i >= 0; i--)
@@ -113,6 +114,9 @@ namespace BelvoRo
                 if (img.PropertyIdList.Contains(0x128) && img.GetPropertyItem(0x128).Value[0] == 3)
                     ((Bitmap)img).SetResolution((float)Math.Round(img.HorizontalResolution * 2.54, 2), (float)Math.Round(img.VerticalResolution * 2.54, 2));
             }
+            // libgdiplus reads a BMP's resolution as 0: take the header's (pixels per metre).
+            if (img.RawFormat.Equals(ImageFormat.Bmp) && BitConverter.ToInt32(bytes, 38) > 0 && BitConverter.ToInt32(bytes, 42) > 0)
+                ((Bitmap)img).SetResolution((float)Math.Round(BitConverter.ToInt32(bytes, 38) * 0.0254, 2), (float)Math.Round(BitConverter.ToInt32(bytes, 42) * 0.0254, 2));
             return img;
         }
 
