@@ -88,7 +88,7 @@ Public Class MacroMethod_DwOutputPngImage
     Try
       Using bmp As Bitmap = vDocuWorksPage.ConvertToBitmap(mOption)
         If rectUserDataName = "" Then
-          bmp.Save(mOutputImageFilePath, System.Drawing.Imaging.ImageFormat.Png)
+          Using f As New FileStream(mOutputImageFilePath, FileMode.Create) : bmp.Save(f, System.Drawing.Imaging.ImageFormat.Png) : End Using
           AppConvertPdfClass.WriteResolution(mOutputImageFilePath, bmp)
           mMacroClass.OutputMessage($"PNG画像ファイルを出力しました。 {mOutputImageFilePath}")
         Else
@@ -206,7 +206,7 @@ Public Class MacroMethod_DwOutputPngImage
       Dim rect As Rectangle = New Rectangle(x, y, w, h)
       ' The crop keeps the page's pixel format and is disposed right after it is saved.
       Using vBmp As Bitmap = aBmp.Clone(rect, aBmp.PixelFormat())
-        vBmp.Save(vSaveFilePath, System.Drawing.Imaging.ImageFormat.Png)
+        Using f As New FileStream(vSaveFilePath, FileMode.Create) : vBmp.Save(f, System.Drawing.Imaging.ImageFormat.Png) : End Using
         AppConvertPdfClass.WriteResolution(vSaveFilePath, aBmp)
       End Using
       mMacroClass.OutputMessage($"PNG画像ファイル(範囲指定:{vRectSpec.Key})を出力しました。 {vSaveFilePath}")
