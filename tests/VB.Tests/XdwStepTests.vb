@@ -85,6 +85,53 @@ Public Class XdwStepTests
         doc.Close()
     End Sub
 
+    <Fact>
+    Public Sub ConvertPdf_OfABitmap_SizesPagesByItsResolutionOrTheGivenDpi_AndGivesBlackAndWhitePages()
+        Dim file As String = Path.Combine(Folder("in"), "c.bmp"), pdf As String = Folder("pdf")
+        Using bmp As New Bitmap(800, 300), g As Graphics = Graphics.FromImage(bmp)
+            g.Clear(Color.FromArgb(200, 60, 60))
+            bmp.Save(file, Imaging.ImageFormat.Bmp)
+        End Using
+        Dim toPdf = Function(name As String, controls As String()) StepJson(name, "ConvertPdfType", {"cboConvertPdfTargetFile", "FileName", "txtConvertPdfTargetFile", file, "txtConvertPdfToFolder", Folder(Path.Combine("pdf", name))}.Concat(controls).ToArray())
+        RunBatch({file}, toPdf("near", {"cboConvertPdfSizePattern", "NearSizeFit"}),
+                 toPdf("a4", {"cboConvertPdfDpi", "指定する", "txtConvertPdfDpi", "100", "cboConvertPdfSizePattern", "DefinitionSize", "cboConvertPdfSizeSelect", "A4"}),
+                 toPdf("bw", {"cboConvertPdfSizePattern", "FIT", "cboConvertPdfCompress", "LOSSLESS", "cboConvertPdfColorReduction", "白黒"}),
+                 toPdf("dither", {"cboConvertPdfSizePattern", "FIT", "cboConvertPdfCompress", "LOSSLESS", "cboConvertPdfColorReduction", "白黒高画質"}))
+        ' 中央の行の画素: 白黒は黒だけ、白黒高画質は黒と白が混ざる (赤の明るさ 0.4)。灰色でない画素の数と明るさ
+        Dim sizes As New List(Of Double), shades As New List(Of String)
+        For Each name As String In {"near", "a4", "bw", "dither"}
+            Using doc As BelvoRo.Pdf2.PdfDocument = BelvoRo.Pdf2.PdfDocument.Open(Path.Combine(pdf, name, "c.pdf"), BelvoRo.Pdf2.PdfOpenMode.Read),
+                  page As New Bitmap(doc.Pages(0).Render(Folder(Path.Combine("render", name)), New BelvoRo.Pdf2.PdfRenderOptions With {.Dpi = 96}).Path)
+                sizes.AddRange({Math.Round(doc.Pages(0).Width), Math.Round(doc.Pages(0).Height)})
+                Dim row As Color() = Enumerable.Range(0, page.Width).Select(Function(x) page.GetPixel(x, page.Height \ 2)).ToArray()
+                shades.Add($"{row.Count(Function(c) c.R <> c.G OrElse c.G <> c.B)} {Math.Round(row.Average(Function(c) c.R / 255.0), 1)}")
+            End Using
+        Next
+        Assert.Equal({210.0, 148.0, 297.0, 210.0, 212.0, 79.0, 212.0, 79.0}, sizes)
+        Assert.Equal({"0 0", "0 0.4"}, shades.Skip(2))
+    End Sub
+
+    <Fact>
+    Public Sub PastedBarcodeAndQr_OutputPng_AndPdfOfOutputTiffPages_KeepTheirResolution()
+        Dim png As String = Path.Combine(mHome, "p.png"), tif As String = Path.Combine(mHome, "t.tif"), pdf As String = Folder("pdf")
+        RunBatch({MakeImage("a.bmp", "One"), MakeImage("b.bmp", "Two", 1433, 2023)}, StepJson("loop", "LoopFileType", {"cboLoopFileGroup", "Folder"},
+            StepJson("toXdw", "ConvertXdwType", {"cboConvertXdwTargetFile", "GroupFiles", "txtConvertXdwToFolder", Folder("xdw"), "chkConvertXdwRename", "False"}),
+            InXdw("doc", "ReadWrite", StepJson("qr", "PasteAnnoQrType", {"cboPasteAnnoQrOpenReference", "doc", "txtPasteAnnoQrPage", "1", "txtPasteAnnoQrText", "QR", "txtPasteAnnoQrCellSize", "3", "txtPasteAnnoQrDpi", "300"}),
+                StepJson("mac", "MacroType", {"txtMacroSource", "{%SET_USER_DATA(bc,BarcodeType,CODE128)}{%SET_USER_DATA(bc,BarcodeData,ABC123)}{%SET_USER_DATA(bc,Width,40)}{%SET_USER_DATA(bc,Height,10)}" &
+                    "{%DW_PASTE_BARCODE_ANNOTATION(#Page,doc,1,bc)}{%DW_OUTPUT_PNG_IMAGE(#Page,doc," & png & ",127,Color,1)}{%DW_OUTPUT_TIFF_IMAGE(#Page,doc," & tif & ",100,Color,1,2,NoCompress)}"})),
+            StepJson("tifToPdf", "ConvertPdfType", {"cboConvertPdfTargetFile", "FileName", "txtConvertPdfTargetFile", tif, "txtConvertPdfToFolder", pdf, "cboConvertPdfSizePattern", "FIT"})))
+        ' QR (セル 3 ピクセル) と 40 x 10 mm のバーコードは 300 dpi の大きさ (0.01 mm)
+        Dim doc = New BelvoRo.DocuWorks().OpenDocument(Path.Combine(mHome, "xdw", "a.xdw"))
+        Assert.Equal({686, 686, 3996, 999}, doc.Pages(1).Annotations.SelectMany(Function(a) {a.Info.Width.Value, a.Info.Height.Value}))
+        doc.Close()
+        Using img As Image = Image.FromFile(png)
+            Assert.Equal(127, CInt(img.HorizontalResolution))
+        End Using
+        Using pdfDoc As BelvoRo.Pdf2.PdfDocument = BelvoRo.Pdf2.PdfDocument.Open(Path.Combine(pdf, "t.pdf"), BelvoRo.Pdf2.PdfOpenMode.Read)
+            Assert.Equal({210.0, 148.0, 182.0, 257.0}, pdfDoc.Pages.SelectMany(Function(p) {Math.Round(p.Width), Math.Round(p.Height)}))
+        End Using
+    End Sub
+
     ''' <summary>マクロ文を展開した値をユーザーデータに足してファイルに書き出す手順。</summary>
     Private Shared Function WriteOut(name As String, file As String, macro As String) As String
         Return StepJson(name, "MacroType", {"txtMacroSource", "{%ADD_USER_DATA(" & name & "," & macro & ")}{%WRITE_FILE(" & file & "," & name & ",UTF-8)}"})
