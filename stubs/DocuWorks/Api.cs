@@ -34,6 +34,7 @@ namespace BelvoRo.DocuWorksAPI
             get { return Value; }
             set
             {
+                if (value == null) return;
                 if (value is T) Value = (T)value;
                 else if (value is string) Ja = (string)value;
                 else Value = (T)Names.FromNumber(typeof(T), value);
@@ -143,7 +144,8 @@ namespace BelvoRo.DocuWorksAPI
     public enum XDW_PERMISSION { [Ja("制限なし")] All = 0 }
     public enum XDW_OPEN { Read_Only = 0, XDW_OPEN_READONLY = 0, XDW_OPEN_READ_ONLY = 0, XDW_OPEN_MODE_VIEWING = 0, Modify = 1, XDW_OPEN_READ_WRITE = 1, XDW_OPEN_HIDE_ANNOTATIONS = 2 }
     public enum XDW_AUTH { Normal = 0, XDW_AUTH_DEFAULT = 0, XDW_AUTH_NONE = 1, XDW_DISCLOSURE_KEY_NONE = 1 }
-    public enum XDW_DT { [Ja("ドキュメント")] Document = 0, XDW_DT_DOCUMENT = 0, XDW_DT_XDW = 0, [Ja("バインダー")] XDW_DT_BINDER = 1, [Ja("コンテナ")] XDW_DT_CONTAINER = 2, [Ja("元データ")] Original_Data = 3, XDW_DT_ONEFILE = 3, [Ja("メッセージ")] Message = 4, XDW_DT_OLE_STORAGE = 4 }
+    /// <summary>Each caller's name for a binder shares the binder's value, and its names for a document (or container) share theirs.</summary>
+    public enum XDW_DT { [Ja("ドキュメント")] XDW_DT_DOCUMENT = 0, Original_Data = 0, XDW_DT_ONEFILE = 0, [Ja("バインダー")] XDW_DT_BINDER = 1, Document = 1, XDW_DT_XDW = 1, [Ja("コンテナ")] XDW_DT_CONTAINER = 2, Message = 2, XDW_DT_OLE_STORAGE = 2 }
     public enum XDW_ATYPE { INT = 0, XDW_ATYPE_INT = 0, STRING = 1, XDW_ATYPE_STRING = 1, XDW_AT_STRING = 1, DATE = 2, XDW_ATYPE_DATE = 2, BOOL = 3, XDW_ATYPE_BOOL = 3, OCTS = 4, XDW_ATYPE_OCTS = 4, OTHER = 999 }
     public enum XDW_PGT { [Ja("イメージ")] XDW_PGT_FROMIMAGE = 1, XDW_PGT_IMAGE = 1 }
     public enum XDW_PC { [Ja("カラー")] XDW_PC_COLOR = 0, [Ja("白黒")] XDW_PC_BW = 1, [Ja("グレー")] XDW_PC_GRAY = 3 }

@@ -59,7 +59,7 @@ namespace BelvoRo
 
         internal List<XElement> PageElements() { return D.Root.Descendants("page").ToList(); }
 
-        public XDW_DOCUMENT_INFO_V10 Info { get { return MakeInfo(D.Root, IsBinder ? XDW_DT.XDW_DT_BINDER : XDW_DT.Document); } }
+        public XDW_DOCUMENT_INFO_V10 Info { get { return MakeInfo(D.Root, IsBinder ? XDW_DT.XDW_DT_BINDER : XDW_DT.XDW_DT_DOCUMENT); } }
 
         static XDW_DOCUMENT_INFO_V10 MakeInfo(XElement aRoot, XDW_DT aType, XDW_DOCUMENT_INFO_V10 aInfo = null)
         {
@@ -89,7 +89,7 @@ namespace BelvoRo
                 int page = 1;
                 foreach (var d in D.Root.Elements("doc"))
                 {
-                    var i = (DocuWorksDocumentInfoInBinder)MakeInfo(d, XDW_DT.Document, new DocuWorksDocumentInfoInBinder { Name = (string)d.Attribute("name") });
+                    var i = (DocuWorksDocumentInfoInBinder)MakeInfo(d, XDW_DT.XDW_DT_DOCUMENT, new DocuWorksDocumentInfoInBinder { Name = (string)d.Attribute("name") });
                     i.SerialPageNos = new DwList<int>(Enumerable.Range(page, i.Pages.Value));
                     page += i.Pages.Value;
                     r.L.Add(i);

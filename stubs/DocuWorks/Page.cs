@@ -1,6 +1,6 @@
 // Stand-in for the DocuWorks host (its API DLL and the maker's .NET wrapper): one page of a document,
 // rendered from its stored image with the annotations drawn on; rotation, noise reduction, text search
-// and page extraction work on that data. DocuWorks OCR and automatic rotation need the real engine.
+// and page extraction work on that data. OCR and automatic upright read the page with the OCR module beside the programs.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -119,13 +119,26 @@ namespace BelvoRo
             E.SetAttributeValue("deg", (A("deg") + deg) % 360);
         }
 
+        /// <summary>Turns the page by the angle (0, 90, 180 or 270) at which OCR reads the most text across the page, on a copy turned step by step.</summary>
         public void RotateAuto()
         {
-            throw Err.Make("XDW_E_NOT_INSTALLED", "ページの自動正立にはDocuWorksのOCR機能が必要です。");
+            var copy = new DocuWorksPage(Doc, new XElement(E));
+            var read = new double[4];
+            for (int n = 0; n < 4; n++)
+            {
+                if (n > 0) copy.Rotate("90");
+                copy.ApplyOcr(null, null, 0, null, null, null, false, null, null, null, null, null, null, null);
+                read[n] = copy.mRead;
+            }
+            int best = Array.IndexOf(read, read.Max());
+            if (best > 0) Rotate((best * 90).ToString(CultureInfo.InvariantCulture));
         }
 
+        /// <summary>The characters ApplyOcr last read in lines across the page, each counted by its line's score.</summary>
+        double mRead;
+
         /// <summary>Reads the page image with the OCR module beside the programs (BelvoRo.Ocr\BelvoRo.Ocr.Module.exe, one
-        /// request on its standard input), each given area (0.01 mm) on its own, and returns the lines read.</summary>
+        /// request on its standard input), each given area (0.01 mm) on its own, keeps the lines read with their characters' boxes as the page's text and returns them.</summary>
         public string ApplyOcr(string aNoiseReduction, string aLanguage, XDW_OCR_MULTIPLE_LANGUAGES_V9 aLanguagesV9, string aInsertSpace, string aForm, string aColumn,
             bool aMultiLine, string aAutoDeskew, XDW_RECT[] aRects, string aPriorityV7, string aPriorityV9, string aEngineLevel, string aMixedRate, string aHalfSizeChar)
         {
@@ -134,6 +147,8 @@ namespace BelvoRo
             string png = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".png");
             var json = new System.Web.Script.Serialization.JavaScriptSerializer { MaxJsonLength = int.MaxValue };
             var lines = new List<string>();
+            var boxes = new List<string>();
+            mRead = 0;
             try
             {
                 double dpi;
@@ -157,11 +172,23 @@ namespace BelvoRo
                     var d = json.Deserialize<Dictionary<string, object>>(answer);
                     if (!(d.ContainsKey("ok") && true.Equals(d["ok"])))
                         throw Err.Make("XDW_E_UNEXPECTED", string.Format("OCRに失敗しました。 {0}", d.ContainsKey("error") ? d["error"] : answer));
+                    // Pixels of the page image to 0.01 mm: the image covers the page.
+                    Func<object, string, string, int> unit = (v, size, pixels) => (int)Math.Round(Convert.ToDouble(v) * A(size) / Convert.ToDouble(d[pixels]));
                     if (d.ContainsKey("lines") && d["lines"] is System.Collections.IEnumerable found)
-                        foreach (Dictionary<string, object> l in found) lines.Add((string)l["text"]);
+                        foreach (Dictionary<string, object> l in found)
+                        {
+                            if (lines.Count > 0) boxes.Add("");
+                            lines.Add((string)l["text"]);
+                            if (!(bool)l["vertical"]) mRead += ((string)l["text"]).Trim().Length * Convert.ToDouble(l["score"]);
+                            foreach (Dictionary<string, object> c in (System.Collections.IEnumerable)l["chars"])
+                                boxes.AddRange(((string)c["t"]).Select(ch => string.Join(",", unit(c["x"], "w", "width_px"), unit(c["y"], "h", "height_px"), unit(c["w"], "w", "width_px"), unit(c["h"], "h", "height_px"))));
+                        }
                 }
             }
             finally { File.Delete(png); }
+            // The page's text keeps one line break (a stored \r\n would come back as \n) and one box per character.
+            E.SetElementValue("text", string.Join("\n", lines));
+            E.Element("text").SetAttributeValue("boxes", string.Join("|", boxes));
             return string.Join("\r\n", lines);
         }
 

@@ -143,6 +143,10 @@ namespace BelvoRo
                     float hr = fixedDpi || img.HorizontalResolution <= 1 ? 200 : img.HorizontalResolution;
                     float vr = fixedDpi || img.VerticalResolution <= 1 ? 200 : img.VerticalResolution;
                     int depth = img.PixelFormat == PixelFormat.Format1bppIndexed ? 1 : img.PixelFormat == PixelFormat.Format8bppIndexed ? 8 : 24;
+                    // A grey file gives its own depth: a TIFF frame's photometric (0x106) 0 or 1 with its bits per sample (0x102), a PNG header's colour type 0 or 4 with its bit depth.
+                    byte[] png = ext == ".png" ? File.ReadAllBytes(aImageFile) : null;
+                    bool tiffGrey = img.PropertyIdList.Contains(0x106) && img.GetPropertyItem(0x106).Value[0] <= 1;
+                    if (tiffGrey || png != null && (png[25] == 0 || png[25] == 4)) depth = (tiffGrey ? img.GetPropertyItem(0x102).Value[0] : png[24]) == 1 ? 1 : 8;
                     int iw = ToUnit(img.Width, hr), ih = ToUnit(img.Height, vr), pw = iw, ph = ih;
                     double zoom = 1;
                     bool center = false;
