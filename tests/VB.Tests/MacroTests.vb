@@ -299,6 +299,45 @@ Public Class MacroTests
     End Sub
 
     <Fact>
+    Public Sub DwOpen_Extract_GivesABindersDocumentsAndADocumentsOriginalData()
+        Dim xdw As String = MakeXdw(), png As String = TempFile(".png"), orig As String = TempFile(".xdw"), xbd As String = TempFile(".xbd")
+        Using bitmap As New Drawing.Bitmap(40, 20)
+            bitmap.Save(png, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        BelvoRo.DocuWorks.CreateDocumentFromAppFileAsync(png, orig, True, New BelvoRo.DocuWorksAPI.XDW_BEGIN_CREATE_OPTION()).Dispose()
+        Assert.Equal("バインダー True ドキュメント True", Parse("{%ADD_USER_DATA(l," & xdw & ")}{%DW_CREATE_BINDER(" & xbd & ",A4縦,青,l)}{%SET_USER_DATA(o,Extract,する)}" &
+            "{%DW_OPEN(b," & xbd & ",o)}{%DW_DOCUMENT_INFO(b,i)}{%GET_USER_DATA(i,DocType)} {%EXISTS_FILE({%DW_GET_TEMP_FOLDER_FOR_EXTRACTION(b)}/001_" & Path.GetFileName(xdw) & ")}{%DW_CLOSE(b)} " &
+            "{%DW_OPEN(d," & orig & ",o)}{%DW_DOCUMENT_INFO(d,j)}{%GET_USER_DATA(j,DocType)} {%EXISTS_FILE({%DW_GET_TEMP_FOLDER_FOR_EXTRACTION(d)}/001_" & Path.GetFileName(png) & ")}{%DW_CLOSE(d)}"))
+    End Sub
+
+    <Fact>
+    Public Sub DwPasteBitmapAnnotation_AtThePagesDpi_SizesTheImageByThePage()
+        Dim xdw As String = MakeXdw(), png As String = TempFile(".png")
+        Using bitmap As New Drawing.Bitmap(40, 20)
+            bitmap.SetResolution(50, 50)
+            bitmap.Save(png, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Parse("{%DW_OPEN(d," & xdw & ")}{%SET_USER_DATA(b,ImagePath," & png & ")}{%SET_USER_DATA(b,ImageDpiHandling,ページのdpiにあわせる)}{%DW_PASTE_BITMAP_ANNOTATION(#page,d,1,b)}{%DW_CLOSE(d)}")
+        Dim doc = New BelvoRo.DocuWorks().OpenDocument(xdw)
+        Assert.Equal(Math.Round(40 * 2540 / doc.Pages(1).Info.HorRes.Value), doc.Pages(1).Annotations.First().Info.Width.Value)
+        doc.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DwPageColorInfo_TakesTheDepthOfA1BitG4TiffAndAGreyPng()
+        ' 16 x 8 pixels: a 1-bit G4 TIFF and an 8-bit grey PNG (colour type 0)
+        Dim result As String = ""
+        For Each image In {Tuple.Create(".tif", "SUkqABAAAADLj/8cAEAEABAAAAEDAAEAAAAQAAAAAQEDAAEAAAAIAAAAAgEDAAEAAAABAAAAAwEDAAEAAAAEAAAABgEDAAEAAAAAAAAACgEDAAEAAAABAAAAEQEEAAEAAAAIAAAAEgEDAAEAAAABAAAAFQEDAAEAAAABAAAAFgEDAAEAAAAIAAAAFwEEAAEAAAAHAAAAGgEFAAEAAADWAAAAGwEFAAEAAADeAAAAHAEDAAEAAAABAAAAKAEDAAEAAAACAAAAKQEDAAIAAAAAAAEAAAAAAGQAAAABAAAAZAAAAAEAAAA="),
+                          Tuple.Create(".png", "iVBORw0KGgoAAAANSUhEUgAAABAAAAAICAAAAADVHSBLAAAAGklEQVQI12NgQAOMKmgCLBgCqpSrYPyPJgAAVooB8IfFCuwAAAAASUVORK5CYII=")}
+            Dim file As String = TempFile(image.Item1), xdw As String = TempFile(".xdw")
+            IO.File.WriteAllBytes(file, Convert.FromBase64String(image.Item2))
+            BelvoRo.DocuWorks.CreateDocumentFromImageFile(file, xdw, Nothing)
+            result &= Parse("{%DW_OPEN(d," & xdw & ")}{%DW_PAGE_COLOR_INFO(#page,d,1,c)}{%GET_USER_DATA(c,Color)}/{%GET_USER_DATA(c,ImageDepth)} {%DW_CLOSE(d)}")
+        Next
+        Assert.Equal("白黒/1 グレー/8 ", result)
+    End Sub
+
+    <Fact>
     Public Sub PdfMacros_SetAttributeIsSavedAndReadBackInABatch()
         Dim xdw As String = MakeXdw(), pdf As String = TempFile(".pdf"), out As String = TempFile(".txt")
         Parse("{%DW_OPEN(d," & xdw & ")}{%DW_OUTPUT_PDF_IMAGE(#page,d," & pdf & ",100,Color,1,,NORMAL)}{%DW_CLOSE(d)}")

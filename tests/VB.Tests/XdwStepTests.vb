@@ -199,4 +199,28 @@ Public Class XdwStepTests
         Assert.Equal({"2024"}, File.ReadAllLines(out))
     End Sub
 
+    <Fact>
+    Public Sub RotatePageAuto_TurnsAnUpsideDownPageUpright_AndAnUprightPageStays()
+        Dim image As String = MakeImage("a.bmp", "INVOICE 2024")
+        Using b As Bitmap = CType(Drawing.Image.FromStream(New MemoryStream(File.ReadAllBytes(image))), Bitmap)
+            b.RotateFlip(RotateFlipType.Rotate180FlipNone)
+            b.Save(image, Imaging.ImageFormat.Bmp)
+        End Using
+        RunBatch({image}, StepJson("loop", "LoopFileType", {}, ToXdw(),
+            InXdw("doc", "ReadWrite", StepJson("auto", "MacroType", {"txtMacroSource", "{%DW_ROTATE_PAGE_AUTO(#page,doc,1)}{%DW_ROTATE_PAGE_AUTO(#page,doc,1)}"}))))
+        Dim doc = New BelvoRo.DocuWorks().OpenDocument(Path.Combine(mHome, "xdw", "a.xdw"))
+        Assert.Equal(180, doc.Pages(1).Info.Degree.Value)
+        doc.Close()
+    End Sub
+
+    <Fact>
+    Public Sub Ocr_KeepsTheTextItReadInThePage_ForTextExtractionAndGetTextPositionAfterSave()
+        Dim out As String = Path.Combine(mHome, "out.txt")
+        RunBatch({MakeImage("a.bmp", "INVOICE 4711")}, StepJson("loop", "LoopFileType", {}, ToXdw(),
+            InXdw("doc", "ReadWrite", StepJson("ocr", "OcrType", {"cboOcrOpenReference", "doc", "txtOcrPage", "1", "rdoOcrRegexp", "True", "txtOcrRegexp", "\d+"})),
+            InXdw("doc2", "ReadOnly", StepJson("text", "OcrType", {"cboOcrOpenReference", "doc2", "txtOcrPage", "1", "chkOcrTextExtraction", "True", "rdoOcrRegexp", "True", "txtOcrRegexp", "\d+"}),
+                WriteOut("result", out, "{%GET_USER_DATA(text,1)} {%DW_GET_TEXT_POSITION(#page,doc2,1,4711,pos,0,0,0,0)}{%GET_USER_DATA_KEY_COUNT(pos)}"))))
+        Assert.Equal({"4711 1"}, File.ReadAllLines(out))
+    End Sub
+
 End Class
