@@ -558,7 +558,7 @@ Module ModuleMain
                     ' NOTE: 自プロセスは除外する
                     Try
                         Dim myPid As Integer = System.Diagnostics.Process.GetCurrentProcess().Id
-                        Dim processes = System.Diagnostics.Process.GetProcessesByName("eDocArrangement2")
+                        Dim processes = GetProcessesByName("eDocArrangement2")
                         For Each p In processes
                             ' The current process is skipped by id, so only another instance named
                             ' eDocArrangement2 blocks with -94.
@@ -574,7 +574,7 @@ Module ModuleMain
                 Try
                     ' For schedule writes to the shared schedule DB, any running
                     ' eDocArrangement2Scheduler blocks with -93.
-                    Dim screenLockProcess = System.Diagnostics.Process.GetProcessesByName("eDocArrangement2Scheduler")
+                    Dim screenLockProcess = GetProcessesByName("eDocArrangement2Scheduler")
                     If 0 < screenLockProcess.Length Then
                         ' eDocArrangement2 Schedulerが起動中です。
                         Console.WriteLine("eDocArrangement2 Schedulerが起動中です。Schedulerを終了してください。")
@@ -711,6 +711,22 @@ Module ModuleMain
             End If
         End Try
         Return result
+    End Function
+
+    ''' <summary>
+    ''' Process.GetProcessesByName, also finding the programs Mono runs: their process is named mono-sgen (or mono),
+    ''' their own name is the program file's in /proc/&lt;pid&gt;/cmdline (the first argument that is not an option).
+    ''' </summary>
+    Private Function GetProcessesByName(name As String) As System.Diagnostics.Process()
+        Dim found As New List(Of System.Diagnostics.Process)(System.Diagnostics.Process.GetProcessesByName(name))
+        For Each p In System.Diagnostics.Process.GetProcessesByName("mono-sgen").Concat(System.Diagnostics.Process.GetProcessesByName("mono"))
+            Try
+                Dim program = System.IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Split(ChrW(0)).Skip(1).FirstOrDefault(Function(a) Not a.StartsWith("-"))
+                If program IsNot Nothing AndAlso System.IO.Path.GetFileNameWithoutExtension(program) = name Then found.Add(p)
+            Catch
+            End Try
+        Next
+        Return found.ToArray()
     End Function
 
     ''' <summary>

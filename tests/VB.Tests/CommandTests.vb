@@ -102,4 +102,22 @@ Public Class CommandTests
         Assert.Equal(-5, Run("-db " & mDb & " -p Copy1 -r -g ( -f " & Path.Combine(inFolder, "*.txt")))
     End Sub
 
+    ''' <summary>-config の書き込みは、README のとおり mono で起動した eDocArrangement2 の間は -94、Scheduler の間は schedule で -93</summary>
+    <Theory>
+    <InlineData("eDocArrangement2.exe", "batch", -94)>
+    <InlineData("eDocArrangement2Scheduler.exe", "schedule", -93)>
+    Public Sub ConfigWrite_WhileTheWindowProgramRuns_IsRefused(program As String, target As String, expected As Integer)
+        Directory.CreateDirectory(mHome)
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, program) & """") With {.UseShellExecute = False}
+        info.EnvironmentVariables("HOME") = mHome
+        info.EnvironmentVariables("XDG_CONFIG_HOME") = Path.Combine(mHome, ".config")
+        Using window As Process = Process.Start(info)
+            Try
+                Assert.Equal(expected, Run("-config " & target & " import -json " & Path.Combine(mHome, "b.json")))
+            Finally
+                window.Kill()
+            End Try
+        End Using
+    End Sub
+
 End Class
