@@ -132,12 +132,12 @@ Public Class AppSearchProcessClass
                 If mProcessTitleCondStr <> "" Then
                     If mProcessTitleCompare = "=" Then
                         ' 等号
-                        If vProcess.MainWindowTitle = mProcessTitleCondStr Then
+                        If XDesktop.ProcessWindow.MainWindowTitle(vProcess) = mProcessTitleCondStr Then
                             mProcessTitleMatchFlag = True
                         End If
                     Else
                         ' 等号以外
-                        If Regex.Match(vProcess.MainWindowTitle, mProcessTitleCondStr).Success = True Then
+                        If Regex.Match(XDesktop.ProcessWindow.MainWindowTitle(vProcess), mProcessTitleCondStr).Success = True Then
                             mProcessTitleMatchFlag = True
                         End If
                     End If

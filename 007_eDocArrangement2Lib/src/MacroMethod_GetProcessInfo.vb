@@ -72,7 +72,7 @@ Public Class MacroMethod_GetProcessInfo
 					End Try
 				Case "MainWindowTitle"
 					' Returns an empty string when the process has no main window.
-					Return aProcData.MainWindowTitle
+					Return XDesktop.ProcessWindow.MainWindowTitle(aProcData)
 				Case "Id"
 					Return aProcData.Id.ToString
 				Case "PrivateMemorySize"

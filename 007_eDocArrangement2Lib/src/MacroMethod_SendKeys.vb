@@ -20,7 +20,7 @@ Public Class MacroMethod_SendKeys
         End If
 
         Try
-            System.Windows.Forms.SendKeys.SendWait(aArg(0))
+            XDesktop.SendKeys.SendWait(aArg(0))
         Catch ex As Exception
             Throw New AppException(String.Format("{0}マクロでエラーが発生しました。{1}", mMacroName, ex.Message))
         End Try

@@ -20,7 +20,7 @@ Public Class MacroMethod_SetForgroundWindow
         End If
 
         Try
-            AppActivate(aArg(0))
+            XDesktop.Interaction.AppActivate(aArg(0))
             Return "True"
         Catch ex As ArgumentException
             Return "False"

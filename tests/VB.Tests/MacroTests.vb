@@ -371,4 +371,46 @@ Public Class MacroTests
         Assert.Equal("refused refused", Parse("{%TRY_CATCH({%PRINT_DOCUMENT(" & TempFile(".txt") & ")},refused)} {%TRY_CATCH({%PRINT_DOCUMENT(" & TempFile(".pdf") & ")},refused)}"))
     End Sub
 
+    ''' <summary>
+    ''' 別のプログラムの X ウィンドウ（題名 title、_NET_WM_PID 付き）を python3 と libX11 で開く。押されたキーの文字を
+    ''' 標準出力に書き、Enter で改行して終わる（15 秒で終わる）。
+    ''' </summary>
+    Friend Shared Function XWindow(title As String) As Process
+        Dim script As String = TempFile(".py")
+        File.WriteAllText(script, String.Join(vbLf,
+            "import ctypes as c, os, signal, sys",
+            "signal.alarm(15)",
+            "x = c.CDLL('libX11.so.6'); V, U = c.c_void_p, c.c_ulong",
+            "x.XOpenDisplay.restype = V; x.XDefaultRootWindow.restype = U; x.XCreateSimpleWindow.restype = U; x.XInternAtom.restype = U",
+            "x.XDefaultRootWindow.argtypes = [V]; x.XCreateSimpleWindow.argtypes = [V, U, c.c_int, c.c_int, c.c_uint, c.c_uint, c.c_uint, U, U]",
+            "x.XStoreName.argtypes = [V, U, c.c_char_p]; x.XInternAtom.argtypes = [V, c.c_char_p, c.c_int]",
+            "x.XChangeProperty.argtypes = [V, U, U, U, c.c_int, c.c_int, V, c.c_int]; x.XSelectInput.argtypes = [V, U, c.c_long]",
+            "x.XMapWindow.argtypes = [V, U]; x.XSync.argtypes = [V, c.c_int]; x.XNextEvent.argtypes = [V, V]; x.XLookupString.argtypes = [V, V, c.c_int, V, V]",
+            "d = x.XOpenDisplay(None); w = x.XCreateSimpleWindow(d, x.XDefaultRootWindow(d), 0, 0, 100, 100, 0, 0, 0)",
+            "x.XStoreName(d, w, sys.argv[1].encode()); pid = c.c_long(os.getpid())",
+            "x.XChangeProperty(d, w, x.XInternAtom(d, b'_NET_WM_PID', 0), 6, 32, 0, c.byref(pid), 1)",
+            "x.XSelectInput(d, w, 1); x.XMapWindow(d, w); x.XSync(d, 0); print('ready', flush=True)",
+            "e = c.create_string_buffer(192); b = c.create_string_buffer(8)",
+            "while True:",
+            "    x.XNextEvent(d, e)",
+            "    n = x.XLookupString(e, b, 8, None, None) if c.cast(e, c.POINTER(c.c_int))[0] == 2 else 0",
+            "    k = b.raw[:n].decode()",
+            "    if k == '\r': break",
+            "    print(k, end='', flush=True)",
+            "print(flush=True)"))
+        Dim p As Process = Process.Start(New ProcessStartInfo("python3", """" & script & """ " & title) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Assert.Equal("ready", p.StandardOutput.ReadLine())
+        Return p
+    End Function
+
+    ''' <summary>SET_FOREGROUND_WINDOW は別のプログラムのウィンドウを題名で前面に出し、SEND_KEYS はそこへキーを打つ（X の画面が要る）</summary>
+    <Fact>
+    Public Sub SetForegroundWindowAndSendKeys_ReachAnotherProgramsWindow()
+        Using other As Process = XWindow("other78")
+            Assert.Equal("True", Parse("{%SET_FOREGROUND_WINDOW(other78)}"))
+            Parse("{%SEND_KEYS(hi78{ENTER})}")
+            Assert.Equal("hi78", other.StandardOutput.ReadLine())
+        End Using
+    End Sub
+
 End Class

@@ -169,4 +169,19 @@ Public Class StepTests
         Assert.Contains(errors, Function(m) m.Contains("実行ファイルが存在しません。"))
     End Sub
 
+    ''' <summary>プロセス検索のウィンドウタイトル条件と GET_PROCESS_INFO(...,MainWindowTitle) は X ウィンドウの題名を読む</summary>
+    <Fact>
+    Public Sub SearchProcess_ByWindowTitle_FindsAnotherProgramsXWindow()
+        Dim log As String = Path.Combine(mHome, "log.txt")
+        Using other As Process = MacroTests.XWindow("vDwin84")
+            Dim errors = Run(Node("SearchProcessType", "procs", "'txtProsessTitleCondition':'vDwin84','cboProsessTitleCompareMode':'='",
+                                  Node("LoopProcessType", "each", "'cboLoopProcessProcessSearchReference':'procs'",
+                                       Add("{%GET_PROCESS_INFO(procs,Id)}:{%GET_PROCESS_INFO(procs,MainWindowTitle)}"))),
+                             DumpLog(log))
+            other.Kill()
+            Assert.Empty(errors)
+            Assert.Equal({other.Id & ":vDwin84"}, File.ReadAllLines(log))
+        End Using
+    End Sub
+
 End Class
