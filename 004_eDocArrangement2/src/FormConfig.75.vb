@@ -300,6 +300,8 @@ Partial Public Class FormConfig
             End If
             ' This runs before Commit so that the replaced text is what gets committed.
             If Not UseBackSlash Then
+                ' The tree view's save above leaves the root's cached key list short: read the keys afresh.
+                mSetting.ClearCache()
                 mSetting.Accept(AddressOf ReplaceUnicodeYenToBackSlash)
             End If
 

@@ -23,54 +23,54 @@ Partial Public Class FormConfig
         For Each CurrentKey As String In aData.Keys
             If aData.DataType(CurrentKey) = TreeDBClass.eDataType.StringData Then
                 If CurrentKey = "Type" AndAlso aData.DataValue(CurrentKey) = "TextBox" Then
-                    aData.AddData(aData.DataValue("Text").Replace("\u00a5", "¥"), "Text")
+                    aData.AddData(aData.DataValue("Text").Replace("¥", "\"), "Text")
                 End If
                 ' Applies to row Text two levels below the archive list, excluding column headers.
                 ' The same depth rule is used for the other lists below.
                 If CurrentKey = "Text" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Name = NameOf(livArchiveTarget) AndAlso aData.Parent.Name <> "ColumnHeader" Then
-                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("¥", "\"), CurrentKey)
                 End If
                 If CurrentKey = "File" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent.Name = NameOf(livArchiveTarget) Then
-                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("¥", "\"), CurrentKey)
                 End If
                 If CurrentKey = "Text" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Name = NameOf(livOcrAreaRectsList) AndAlso aData.Parent.Name <> "ColumnHeader" Then
-                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("¥", "\"), CurrentKey)
                 End If
                 ' These keys sit three levels below the OCR area list, one level deeper than the
                 ' row Text.
                 If CurrentKey = "Y" OrElse CurrentKey = "Height" OrElse CurrentKey = "Width" Then
                     If aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent.Name = NameOf(livOcrAreaRectsList) Then
-                        aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
+                        aData.AddData(aData.DataValue(CurrentKey).Replace("¥", "\"), CurrentKey)
                     End If
                 End If
                 If CurrentKey = "Text" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Name = NameOf(livReadTextSkipList) AndAlso aData.Parent.Name <> "ColumnHeader" Then
-                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("¥", "\"), CurrentKey)
                 End If
                 If CurrentKey = "Value" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent.Name = NameOf(livReadTextSkipList) Then
-                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("¥", "\"), CurrentKey)
                 End If
                 If CurrentKey = "Text" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Name = NameOf(livSearchFileFolderList) AndAlso aData.Parent.Name <> "ColumnHeader" Then
-                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("¥", "\"), CurrentKey)
                 End If
                 If CurrentKey = "File" OrElse CurrentKey = "FolderRegexp" Then
                     If aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent.Name = NameOf(livSearchFileFolderList) Then
-                        aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
+                        aData.AddData(aData.DataValue(CurrentKey).Replace("¥", "\"), CurrentKey)
                     End If
                 End If
                 If CurrentKey = "Value" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent.Name = NameOf(livXdwGetAnnotationList) Then
-                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("¥", "\"), CurrentKey)
                 End If
                 If CurrentKey = "Text" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Name = NameOf(livGlobalDataList) AndAlso aData.Parent.Name <> "ColumnHeader" Then
-                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("¥", "\"), CurrentKey)
                 End If
                 If CurrentKey = "String" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent.Name = NameOf(livGlobalDataList) Then
-                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("¥", "\"), CurrentKey)
                 End If
                 If CurrentKey = "Text" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Name = NameOf(livLocalDataList) AndAlso aData.Parent.Name <> "ColumnHeader" Then
-                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("¥", "\"), CurrentKey)
                 End If
                 If CurrentKey = "String" AndAlso aData.Parent IsNot Nothing AndAlso aData.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent IsNot Nothing AndAlso aData.Parent.Parent.Parent.Name = NameOf(livLocalDataList) Then
-                    aData.AddData(aData.DataValue(CurrentKey).Replace("\u00a5", "¥"), CurrentKey)
+                    aData.AddData(aData.DataValue(CurrentKey).Replace("¥", "\"), CurrentKey)
                 End If
             ElseIf aData.DataType(CurrentKey) = TreeDBClass.eDataType.Thread Then
                 'スレッドならその子もチェックする
