@@ -147,7 +147,7 @@ Public Class AppFileMoveCopyClass
                                 ' Each segment must have exactly iSplitCheckPage pages. With
                                 ' cuts at 1, 4 and 7 and a check value of 3: 4-1 = 3 and 7-4 =
                                 ' 3, so both pass.
-                                If CInt(val) - iSplitPageNo <> iSplitCheckPage Then
+                                If pagecutIndex > 0 AndAlso CInt(val) - iSplitPageNo <> iSplitCheckPage Then
                                     Throw New AppException(String.Format("分割後のページ数が指定したページ数({0})と違います。ページ番号{1} ページ数:{2}", iSplitCheckPage, CInt(val) - (CInt(val) - iSplitPageNo), CInt(val) - iSplitPageNo))
                                 End If
                             End If
