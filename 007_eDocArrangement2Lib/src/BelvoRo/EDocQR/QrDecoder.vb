@@ -45,7 +45,7 @@ Namespace Global.BelvoRo.EDocQR
         Friend Property TryHarder As Boolean
 
         Public Shared Function SpeedPriority() As DecodeOptions
-            Return New DecodeOptions() With {.TimeBudgetMs = 3000, .Strategies = {"Hybrid"}}
+            Return New DecodeOptions() With {.TimeBudgetMs = 3000, .Strategies = {"Hybrid"}, .TryHarder = True}
         End Function
 
         Public Shared Function Standard() As DecodeOptions
