@@ -50,7 +50,7 @@ Namespace Global.BelvoRo
                                       aMaxDetection As Integer, aCharSet As QrUtility.TextEncoding) As DecodeData()
             For Each dpi As Integer In aDpis
                 Dim options As DecodeOptions = DecodeOptions.Standard()
-                options.MaxSymbols = Math.Max(0, aMaxDetection)
+                options.MaxSymbols = Math.Max(0, aMaxDetection \ 3)
                 options.ForcedCharacterSet = If(aCharSet = QrUtility.TextEncoding.SHIFT_JIS, "SHIFT_JIS", If(aCharSet = QrUtility.TextEncoding.UTF8, "UTF-8", Nothing))
                 If aStartX <> 0 OrElse aStartY <> 0 OrElse aEndX <> 100 OrElse aEndY <> 100 Then
                     options.Region = New RegionPercent(aStartX, aStartY, aEndX, aEndY)
