@@ -403,6 +403,7 @@ Public Sub OpenCheckAndSizeCheck(ByVal fileListProcName As String, _
                          ' process has the file open, so an exception here counts the file as
                          ' locked and keeps it for a retry. The stream is closed at once.
                          Using fs = New IO.FileStream(filePath, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None)
+                           If IsOpenInOtherProcess(filePath) Then Throw New IO.IOException(filePath)
                          End Using
                        Catch ex As Exception
                          openCheckError.Add(fileInfo)
@@ -447,6 +448,7 @@ Public Sub OpenCheckAndSizeCheck(ByVal fileListProcName As String, _
               ' Same exclusive-open test as the first pass; a file that still fails goes back
               ' into openCheckError for the next pass.
               Using fs = New IO.FileStream(filePath, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None)
+                If IsOpenInOtherProcess(filePath) Then Throw New IO.IOException(filePath)
               End Using
             Catch ex As Exception
               openCheckError.Add(fileInfo)
@@ -613,6 +615,30 @@ stp_ReadFileList:
     End If
   End If
 End Sub
+
+<Runtime.InteropServices.DllImport("libc")>
+Private Shared Function readlink(ByVal aPath As String, ByVal aBuffer As Byte(), ByVal aSize As Integer) As Integer
+End Function
+
+''' <summary>
+''' Off Windows, FileShare.None binds only inside one process: there a file counts as open while a link
+''' in another process's /proc/&lt;pid&gt;/fd points to it.
+''' </summary>
+Private Shared Function IsOpenInOtherProcess(ByVal aPath As String) As Boolean
+  If Not IO.Directory.Exists("/proc/self/fd") Then Return False
+  Dim target As String = IO.Path.GetFullPath(aPath), self As String = CStr(Diagnostics.Process.GetCurrentProcess().Id), buffer(4095) As Byte
+  For Each pidFolder As String In IO.Directory.GetDirectories("/proc")
+    If Not IsNumeric(IO.Path.GetFileName(pidFolder)) OrElse IO.Path.GetFileName(pidFolder) = self Then Continue For
+    Try
+      For Each fd As String In IO.Directory.GetFiles(pidFolder & "/fd")
+        Dim length As Integer = readlink(fd, buffer, buffer.Length)
+        If length > 0 AndAlso Text.Encoding.UTF8.GetString(buffer, 0, length) = target Then Return True
+      Next
+    Catch ex As Exception
+    End Try
+  Next
+  Return False
+End Function
 
 #End Region
 
