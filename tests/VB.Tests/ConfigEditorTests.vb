@@ -68,12 +68,13 @@ Public Class ConfigEditorTests
         mMessages.Clear()
 
         ' 全種類のステップを持つバッチ（フォルダー内）をコマンドと同じ取り込みで入れる
-        Dim simple = {"Comment", "Command", "CreateFolder", "ConvertPdf", "Macro", "WriteTextOpen", "WriteText", "WriteTextClose", "DbConnect",
+        Dim simple = {"Comment", "Command", "ConvertPdf", "Macro", "WriteTextOpen", "WriteText", "WriteTextClose", "DbConnect",
                       "Loop", "CloseXdw", "PasteAnnoText", "PasteAnnoQr", "PasteAnnoImage", "PasteAnnoRect", "PasteAnnoStraightLine",
                       "PrintXdw", "ImagingXdw", "DecodeQr", "DecodeQr2", "Ocr", "ConvertXdw"}.Select(Function(t) S(t & "Type"))
         ' アーカイブのパスワードは暗号化した形で保存される（画面は復号して見せ、暗号化して戻す）
         Dim archive = N.Node("ArchiveType", "ArchiveType", "'txtArchivePassword':'" & CryptRc4Class.CryptString("pw", AppArchiveClass.ZIP_PASS) & "'")
-        Dim steps = simple.Concat({archive, S("ReadTextType", S("LoopTextType")), S("ExecuteSqlType", S("LoopRecordType")),
+        ' 円記号は OK で \ に置き換わる（「置換しない」は既定でオフ）
+        Dim steps = simple.Concat({archive, N.Node("CreateFolderType", "CreateFolderType", "'txtCreateFolderFolder':'C:¥yen'"), S("ReadTextType", S("LoopTextType")), S("ExecuteSqlType", S("LoopRecordType")),
                                    S("IfType", S("IfThenType"), S("IfElseType")), S("SearchProcessType", S("LoopProcessType")),
                                    S("OpenXdwType", S("LoopXdwPageType")), S("XdwGetAnnotationType", S("LoopXdwAnnotationType")),
                                    S("SearchFileType", S("LoopFileType", S("FileMoveType"), S("FileCopyType"), S("DeleteFileType")))})
@@ -93,7 +94,7 @@ Public Class ConfigEditorTests
         Assert.Equal("", String.Join(vbLf & vbLf, mMessages))
         ' 分割位置は画面の大きさで変わる
         Dim layoutFree = Function(json As String) Text.RegularExpressions.Regex.Replace(json, """spl\w+"": \d+", "")
-        Assert.Equal(layoutFree(before), layoutFree(manager.ExportAll()))
+        Assert.Equal(layoutFree(before).Replace("C:¥yen", "C:\\yen"), layoutFree(manager.ExportAll()))
         ' 登録された全種類（設定 51 + 開発ツール 4）のノードを 1 つずつ開いた
         Assert.Equal(55, tags.Distinct().Count())
 

@@ -15,4 +15,23 @@ Public Class FileListTests
         Assert.Equal({"file1.txt", "file2.txt", "file10.txt"}, names.ToArray())
     End Sub
 
+    <Fact>
+    Public Sub OpenCheck_DropsAFileAnotherProcessHoldsOpen()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "vbtests_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(Path.Combine(dir, "free.txt"), "a")
+        File.WriteAllText(Path.Combine(dir, "held.txt"), "b")
+        Dim locked As New List(Of String)
+        Using holder As Process = Process.Start(New ProcessStartInfo("sh", "-c ""exec 3<held.txt; echo; sleep 30""") With {.WorkingDirectory = dir, .UseShellExecute = False, .RedirectStandardOutput = True})
+            holder.StandardOutput.ReadLine()
+            Dim fileList As New AppFileListClass(Path.Combine(dir, "x_FileList.db"))
+            fileList.AddFileList("search", dir, "free.txt", Nothing)
+            fileList.AddFileList("search", dir, "held.txt", Nothing)
+            fileList.OpenCheckAndSizeCheck("search", True, 1, Nothing, Sub(file, situation) locked.Add(Path.GetFileName(file) & " " & situation))
+            fileList.DisConnect()
+            holder.Kill()
+        End Using
+        Assert.Equal({"held.txt locked"}, locked)
+    End Sub
+
 End Class

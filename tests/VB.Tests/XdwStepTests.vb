@@ -168,12 +168,28 @@ Public Class XdwStepTests
     <Fact>
     Public Sub PastedQr_IsReadBackByDecodeQrAndDecodeQr2()
         Dim out As String = Path.Combine(mHome, "out.txt")
-        RunBatch({MakeImage("a.bmp", "One")}, StepJson("loop", "LoopFileType", {}, ToXdw(),
-            InXdw("doc", "ReadWrite", StepJson("qr", "PasteAnnoQrType", {"cboPasteAnnoQrOpenReference", "doc", "txtPasteAnnoQrPage", "1", "txtPasteAnnoQrText", "QR-123 テスト", "txtPasteAnnoQrX", "10", "txtPasteAnnoQrY", "5", "txtPasteAnnoQrCellSize", "4"})),
-            InXdw("doc2", "ReadOnly", StepJson("dec2", "DecodeQr2Type", {"cboDecodeQr2OpenReference", "doc2", "txtDecodeQr2Page", "1", "cboDecodeQr2CharSet", "0"}),
-                StepJson("dec", "DecodeQrType", {"cboDecodeQrOpenReference", "doc2", "txtDecodeQrPage", "1", "cboDecodeCharSet", "0"}),
-                WriteOut("result", out, "{%GET_USER_DATA(dec2,1,Data)};{%GET_USER_DATA(dec,1,Data)}"))))
-        Assert.Equal({"QR-123 テスト;QR-123 テスト"}, File.ReadAllLines(out))
+        ' A4 の頁に 2 つ: 速度優先も読み、最大検出個数 1 は 1 つ
+        RunBatch({MakeImage("a.bmp", "One", 1654, 2339)}, StepJson("loop", "LoopFileType", {}, ToXdw(),
+            InXdw("doc", "ReadWrite", StepJson("qr", "PasteAnnoQrType", {"cboPasteAnnoQrOpenReference", "doc", "txtPasteAnnoQrPage", "1", "txtPasteAnnoQrText", "QR-123 テスト", "txtPasteAnnoQrX", "10", "txtPasteAnnoQrY", "5", "txtPasteAnnoQrCellSize", "4"}),
+                StepJson("qr2", "PasteAnnoQrType", {"cboPasteAnnoQrOpenReference", "doc", "txtPasteAnnoQrPage", "1", "txtPasteAnnoQrText", "QR-456", "txtPasteAnnoQrX", "100", "txtPasteAnnoQrY", "150", "txtPasteAnnoQrCellSize", "4"})),
+            InXdw("doc2", "ReadOnly", StepJson("dec2", "DecodeQr2Type", {"cboDecodeQr2OpenReference", "doc2", "txtDecodeQr2Page", "1", "cboDecodeQr2CharSet", "0", "cboDecodeQr2Mode", "SpeedPriority"}),
+                StepJson("dec", "DecodeQrType", {"cboDecodeQrOpenReference", "doc2", "txtDecodeQrPage", "1", "cboDecodeCharSet", "0", "txtDecodeQrMaximunDetection", "1"}),
+                WriteOut("result", out, "{%GET_USER_DATA(dec2,1,Data)};{%GET_USER_DATA(dec2,2,Data)};{%GET_USER_DATA(dec,1,Data)};{%EXISTS_USER_DATA(dec,2)}"))))
+        Dim r As String() = File.ReadAllLines(out)(0).Split(";"c)
+        Assert.Equal({"QR-123 テスト", "QR-456"}, r.Take(2).OrderBy(Function(t) t, StringComparer.Ordinal))
+        Assert.Contains(r(2), r.Take(2))
+        Assert.Equal("False", r(3))
+    End Sub
+
+    <Fact>
+    Public Sub FileCopy_SplitsAtMarkedPages_IntoPartsOfTheCheckedPageCount()
+        Dim files As String() = {MakeImage("p1.bmp", "1"), MakeImage("p2.bmp", "2"), MakeImage("p3.bmp", "3"), MakeImage("p4.bmp", "4")}
+        Dim xdw As String = Path.Combine(Folder("xdw"), "p1.xdw"), out As String = Folder("out")
+        RunBatch(files, StepJson("loop", "LoopFileType", {"cboLoopFileGroup", "Folder"},
+                     StepJson("toXdw", "ConvertXdwType", {"cboConvertXdwTargetFile", "GroupFiles", "txtConvertXdwToFolder", Folder("xdw"), "chkConvertXdwRename", "False"})),
+                 StepJson("marks", "MacroType", {"txtMacroSource", "{%SET_SPLIT_DATA(" & xdw & ",marks,1,A)}{%SET_SPLIT_DATA(" & xdw & ",marks,3,B)}"}),
+                 StepJson("copy", "FileCopyType", {"txtMoveCopyFolderFrom", xdw, "txtMoveCopyFolderTo", out, "chkMoveCopySplit", "True", "chkMoveCopySplitPageCheck", "True", "txtMoveCopySplitPageCheck", "2"}))
+        Assert.Equal(2, Directory.GetFiles(out).Length)
     End Sub
 
     <Fact>
