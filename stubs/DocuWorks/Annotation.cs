@@ -163,7 +163,17 @@ namespace BelvoRo
         readonly DocuWorksAnnotation mA;
         internal DocuWorksAnnotationAttribute(DocuWorksAnnotation aA) { mA = aA; }
         XElement E { get { return mA.E; } }
-        void Set(string n, object v) { mA.Page.Doc.Touch(); E.SetAttributeValue(n, v); }
+        /// <summary>A size change keeps the ParentOrigin corner's distance to the page corner.</summary>
+        void Set(string n, object v)
+        {
+            mA.Page.Doc.Touch();
+            var o = mA.ParentOrigin;
+            bool right = o == DocuWorksAnnotation.ORIGIN_TYPE.RIGHT_TOP || o == DocuWorksAnnotation.ORIGIN_TYPE.RIGHT_BOTTOM, bottom = o == DocuWorksAnnotation.ORIGIN_TYPE.LEFT_BOTTOM || o == DocuWorksAnnotation.ORIGIN_TYPE.RIGHT_BOTTOM;
+            var s = right || bottom ? DocuWorksAnnotation.Size(E) : Size.Empty;
+            E.SetAttributeValue(n, v);
+            if (right) E.SetAttributeValue("x", Xdw.I(E, "x") + s.Width - DocuWorksAnnotation.Size(E).Width);
+            if (bottom) E.SetAttributeValue("y", Xdw.I(E, "y") + s.Height - DocuWorksAnnotation.Size(E).Height);
+        }
 
         public class PropertyAnnotationInfoInt : DwProperty<int>
         {
@@ -321,7 +331,7 @@ namespace BelvoRo
 
         public DocuWorksAnnotation Add(XDW_AA_INITIAL_DATA_ABSTRACT aData, DocuWorksAnnotation.ORIGIN_TYPE aOrigin)
         {
-            return Add(aData, aOrigin, DocuWorksAnnotation.ORIGIN_TYPE.LEFT_TOP, false);
+            return Add(aData, aOrigin, aOrigin, false);
         }
 
         /// <summary>Pastes a new annotation; its position is measured from the aOrigin corner (Standard and Absolute: page top-left,

@@ -27,8 +27,9 @@ namespace BelvoRo.DocuWorksAPI
         }
         Type Kind { get { return Labels ?? typeof(T); } }
         object Typed(object v) { return Labels == null ? v : Convert.ChangeType(v, typeof(T)); }
-        public string Ja { get { return Names.Format(Kind, Labels == null ? (object)Value : Enum.ToObject(Labels, Value), Scale, true); } set { Value = (T)Typed(Names.Parse(Kind, value, Scale)); } }
-        public string En { get { return Names.Format(Kind, Labels == null ? (object)Value : Enum.ToObject(Labels, Value), Scale, false); } set { Value = (T)Typed(Names.Parse(Kind, value, Scale)); } }
+        /// <summary>A blank text leaves a value other than a string unchanged.</summary>
+        public string Ja { get { return Names.Format(Kind, Labels == null ? (object)Value : Enum.ToObject(Labels, Value), Scale, true); } set { if (Kind != typeof(string) && string.IsNullOrWhiteSpace(value)) return; Value = (T)Typed(Names.Parse(Kind, value, Scale)); } }
+        public string En { get { return Names.Format(Kind, Labels == null ? (object)Value : Enum.ToObject(Labels, Value), Scale, false); } set { if (Kind != typeof(string) && string.IsNullOrWhiteSpace(value)) return; Value = (T)Typed(Names.Parse(Kind, value, Scale)); } }
         public object Any
         {
             get { return Value; }
@@ -147,7 +148,7 @@ namespace BelvoRo.DocuWorksAPI
     /// <summary>Each caller's name for a binder shares the binder's value, and its names for a document (or container) share theirs.</summary>
     public enum XDW_DT { [Ja("ドキュメント")] XDW_DT_DOCUMENT = 0, Original_Data = 0, XDW_DT_ONEFILE = 0, [Ja("バインダー")] XDW_DT_BINDER = 1, Document = 1, XDW_DT_XDW = 1, [Ja("コンテナ")] XDW_DT_CONTAINER = 2, Message = 2, XDW_DT_OLE_STORAGE = 2 }
     public enum XDW_ATYPE { INT = 0, XDW_ATYPE_INT = 0, STRING = 1, XDW_ATYPE_STRING = 1, XDW_AT_STRING = 1, DATE = 2, XDW_ATYPE_DATE = 2, BOOL = 3, XDW_ATYPE_BOOL = 3, OCTS = 4, XDW_ATYPE_OCTS = 4, OTHER = 999 }
-    public enum XDW_PGT { [Ja("イメージ")] XDW_PGT_FROMIMAGE = 1, XDW_PGT_IMAGE = 1 }
+    public enum XDW_PGT { [Ja("イメージ")] XDW_PGT_FROMIMAGE = 1, XDW_PGT_IMAGE = 1, [Ja("アプリケーション")] XDW_PGT_FROMAPPL = 2 }
     public enum XDW_PC { [Ja("カラー")] XDW_PC_COLOR = 0, [Ja("白黒")] XDW_PC_BW = 1, [Ja("グレー")] XDW_PC_GRAY = 3 }
     public enum XDW_IMAGE_COLOR { [Ja("カラー")] Color = 0, XDW_COLOR_FULL = 0, RGB = 0, XDW_IMAGE_COLOR_24 = 0, XDW_IMAGE_COLOR_COLOR = 0, [Ja("白黒")] Mono = 1, XDW_COLOR_MONO = 1, [Ja("白黒高画質")] MonoHighQuality = 2, [Ja("グレー")] Gray = 3, GRAYSCALE = 3, XDW_COLOR_GRAY = 3 }
     public enum XDW_COMPRESS { NORMAL = 0, LOSSLESS = 1, HIGHQUALITY = 2, HIGHCOMPRESS = 3, NOCOMPRESS = 4, JPEG = 5, PACKBITS = 6, G4 = 7, MRC_NORMAL = 8, MRC_HIGHQUALITY = 9, MRC_HIGHCOMPRESS = 10 }

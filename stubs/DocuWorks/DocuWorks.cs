@@ -101,7 +101,7 @@ namespace BelvoRo
             Xdw.Require(aImageFile);
             if (File.Exists(aDocumentFile)) throw Err.Make("XDW_E_FILE_EXISTS", string.Format("文書ファイルを作成できません。 '{0}'", aDocumentFile));
             var data = Xdw.NewDocument();
-            if (Path.GetExtension(aImageFile).ToLowerInvariant() == ".pdf") Xdw.AddPdfPages(data, aImageFile);
+            if (Path.GetExtension(aImageFile).ToLowerInvariant() == ".pdf") Xdw.AddPdfPages(data, aImageFile, (aOption ?? new XDW_CREATE_OPTION_EX2()).Compress.Value);
             else Xdw.AddImagePages(data, aImageFile, aOption ?? new XDW_CREATE_OPTION_EX2 { });
             data.Save(aDocumentFile);
         }
@@ -162,15 +162,16 @@ namespace BelvoRo
         public static void ImagedDocument(string aFileName, string aDpiTypeForAppXdw, string aDpiTypeForImageXdw, string aDpiForAppXdw, string aDpiForImageXdw,
             string aColorForAppXdw, string aColorForImageXdw, object aReserved1, object aReserved2, object aReserved3, object aReserved4)
         {
-            int? dpi = null;
-            if (aDpiTypeForImageXdw == "指定する")
+            // Image pages take the ForImageXdw values, application pages the ForAppXdw values.
+            Func<string, string, int?> dpiOf = (aDpiType, aDpi) =>
             {
                 int d;
-                if (!int.TryParse(aDpiForImageXdw, out d) || d < 10 || d > 600) throw Err.Make("XDW_E_INVALIDARG", string.Format("解像度が正しくありません。 {0}", aDpiForImageXdw));
-                dpi = d;
-            }
-            var color = aColorForImageXdw == "0" ? XDW_IMAGE_COLOR.Mono : aColorForImageXdw == "2" ? XDW_IMAGE_COLOR.MonoHighQuality : XDW_IMAGE_COLOR.Color;
-            Xdw.Imaging(aFileName, dpi, color);
+                if (aDpiType != "指定する") return null;
+                if (!int.TryParse(aDpi, out d) || d < 10 || d > 600) throw Err.Make("XDW_E_INVALIDARG", string.Format("解像度が正しくありません。 {0}", aDpi));
+                return d;
+            };
+            Func<string, XDW_IMAGE_COLOR> colorOf = c => c == "0" ? XDW_IMAGE_COLOR.Mono : c == "2" ? XDW_IMAGE_COLOR.MonoHighQuality : XDW_IMAGE_COLOR.Color;
+            Xdw.Imaging(aFileName, dpiOf(aDpiTypeForImageXdw, aDpiForImageXdw), colorOf(aColorForImageXdw), dpiOf(aDpiTypeForAppXdw, aDpiForAppXdw), colorOf(aColorForAppXdw));
         }
 
         public static void ProtectDocument(string aFileName, XDW_PROTECT aType, XDW_SECURITY_OPTION_PSWD aOption)
@@ -193,7 +194,9 @@ namespace BelvoRo
                 throw Err.Make("XDW_E_APPLICATION_FAILED", string.Format("アプリケーションファイルを文書に変換できません。 '{0}'", aAppFile));
             var data = Xdw.NewDocument();
             if (pdf) Xdw.AddPdfPages(data, aAppFile);
-            else Xdw.AddImagePages(data, aAppFile, new XDW_CREATE_OPTION_EX2());
+            else { var o = new XDW_CREATE_OPTION_EX2(); o.Compress.Value = XDW_COMPRESS.LOSSLESS; Xdw.AddImagePages(data, aAppFile, o); }
+            // Pages made from an application file are application pages.
+            foreach (var p in data.Root.Elements("page")) p.SetAttributeValue("app", 1);
             if (aWithOriginal)
                 data.Root.Add(new System.Xml.Linq.XElement("orig", new System.Xml.Linq.XAttribute("name", Path.GetFileName(aAppFile)),
                     new System.Xml.Linq.XAttribute("img", data.AddBlob(File.ReadAllBytes(aAppFile), Path.GetExtension(aAppFile)))));

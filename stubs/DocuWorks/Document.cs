@@ -41,7 +41,8 @@ namespace BelvoRo
         }
 
         public class DocumentHandle { public IntPtr Value { get { return IntPtr.Zero; } } }
-        public enum FILE_ACCESS_METHOD { XDW_FILE_ACCESS_DIRECT = 0, Extract = 1 }
+        /// <summary>The two names of the extracted state stand for one value; NotExtracted: the files are still inside the document.</summary>
+        public enum FILE_ACCESS_METHOD { NotExtracted = 0, XDW_FILE_ACCESS_DIRECT = 1, Extract = 1 }
         public enum FILE_ADD_POSITION { Last = 0, XDW_FILE_ADD_LAST = 0, First = 1, XDW_FILE_ADD_TOP = 1 }
 
         public string FileName { get; private set; }
@@ -98,8 +99,8 @@ namespace BelvoRo
             }
         }
 
-        public FILE_ACCESS_METHOD DocumentAccessMethod { get { return mDocuments == null ? FILE_ACCESS_METHOD.XDW_FILE_ACCESS_DIRECT : FILE_ACCESS_METHOD.Extract; } }
-        public FILE_ACCESS_METHOD OriginalDataAccessMethod { get { return mOriginals == null ? FILE_ACCESS_METHOD.XDW_FILE_ACCESS_DIRECT : FILE_ACCESS_METHOD.Extract; } }
+        public FILE_ACCESS_METHOD DocumentAccessMethod { get { return mDocuments == null ? FILE_ACCESS_METHOD.NotExtracted : FILE_ACCESS_METHOD.Extract; } }
+        public FILE_ACCESS_METHOD OriginalDataAccessMethod { get { return mOriginals == null ? FILE_ACCESS_METHOD.NotExtracted : FILE_ACCESS_METHOD.Extract; } }
         /// <summary>The binder's documents as files in a work folder; Save takes the folder back.</summary>
         public Extracted ExtractDocumentFile { get { return mDocuments ?? (mDocuments = new Extracted(this, "doc")); } }
         /// <summary>The original data files in a work folder; Save takes the folder back.</summary>

@@ -36,8 +36,8 @@ namespace BelvoRo
             {
                 return new XDW_PAGE_INFO_EX
                 {
-                    Width = P.GetMm(A("w")), Height = P.GetMm(A("h")), PageType = P.Get(XDW_PGT.XDW_PGT_FROMIMAGE), HorRes = P.Get(A("hr")), VerRes = P.Get(A("vr")),
-                    CompressType = P.Get((string)E.Attribute("cmp") == "jpeg" ? XDW_COMPRESS.NORMAL : XDW_COMPRESS.LOSSLESS), Annotations = P.Get(E.Elements("ann").Count()),
+                    Width = P.GetMm(A("w")), Height = P.GetMm(A("h")), PageType = P.Get(A("app") == 1 ? XDW_PGT.XDW_PGT_FROMAPPL : XDW_PGT.XDW_PGT_FROMIMAGE), HorRes = P.Get(A("hr")), VerRes = P.Get(A("vr")),
+                    CompressType = P.Get((string)E.Attribute("cmp") == "jpeg" ? (XDW_COMPRESS)A("compress") : XDW_COMPRESS.LOSSLESS), Annotations = P.Get(E.Elements("ann").Count()),
                     Degree = P.Get(A("deg")), OrgWidth = P.GetMm(A("ow")), OrgHeight = P.GetMm(A("oh")), OrgHorRes = P.Get(A("ohr")), OrgVerRes = P.Get(A("ovr")),
                     ImageWidth = P.Get(A("iw")), ImageHeight = P.Get(A("ih"))
                 };
@@ -76,7 +76,7 @@ namespace BelvoRo
             finally { bitmaps.ForEach(b => b.Dispose()); }
         }
 
-        static long Quality(XDW_COMPRESS c)
+        internal static long Quality(XDW_COMPRESS c)
         {
             return c == XDW_COMPRESS.HIGHQUALITY || c == XDW_COMPRESS.MRC_HIGHQUALITY ? 90 : c == XDW_COMPRESS.HIGHCOMPRESS || c == XDW_COMPRESS.MRC_HIGHCOMPRESS ? 50 : 75;
         }
@@ -151,13 +151,13 @@ namespace BelvoRo
             mRead = 0;
             try
             {
-                double dpi;
-                using (var b = Doc.D.Image(E)) { dpi = b.HorizontalResolution; b.Save(png, ImageFormat.Png); }
-                Func<int, int> px = v => (int)Math.Round(v * dpi / 2540.0);
+                double hr = A("hr"), vr = A("vr");
+                using (var b = Doc.D.Image(E)) b.Save(png, ImageFormat.Png);
+                Func<int, double, int> px = (v, dpi) => (int)Math.Round(v * dpi / 2540.0);
                 foreach (var r in aRects != null && aRects.Length > 0 ? aRects : new XDW_RECT[] { null })
                 {
                     var req = new Dictionary<string, object> { ["cmd"] = "ocr", ["image"] = png };
-                    if (r != null) req["region"] = new[] { px(r.Left.Value), px(r.Top.Value), px(r.Width.Value), px(r.Height.Value) };
+                    if (r != null) req["region"] = new[] { px(r.Left.Value, hr), px(r.Top.Value, vr), px(r.Width.Value, hr), px(r.Height.Value, vr) };
                     var info = new System.Diagnostics.ProcessStartInfo(exe) { UseShellExecute = false, RedirectStandardInput = true, RedirectStandardOutput = true,
                         StandardOutputEncoding = new UTF8Encoding(false), WorkingDirectory = Path.GetDirectoryName(exe) };
                     string answer;

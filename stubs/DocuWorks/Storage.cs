@@ -167,10 +167,13 @@ namespace BelvoRo
                     }
                     byte[] bytes;
                     string cmp = "png";
+                    // JPEG kinds store colour and grey pages as JPEG of their quality; LOSSLESS and the others, and black-and-white pages, losslessly.
+                    var c = aOption.Compress.Value;
+                    bool jpeg = depth > 1 && (c == XDW_COMPRESS.NORMAL || c == XDW_COMPRESS.HIGHQUALITY || c == XDW_COMPRESS.HIGHCOMPRESS || c == XDW_COMPRESS.JPEG || c >= XDW_COMPRESS.MRC_NORMAL);
                     int pxW = img.Width, pxH = img.Height;
                     if (pw == iw && ph == ih && zoom == 1)
                     {
-                        if (frames == 1 && (ext == ".jpg" || ext == ".jpeg")) { bytes = File.ReadAllBytes(aImageFile); cmp = "jpeg"; }
+                        if (frames == 1 && (ext == ".jpg" || ext == ".jpeg") && c == XDW_COMPRESS.NORMAL) { bytes = File.ReadAllBytes(aImageFile); cmp = "jpeg"; }
                         else using (var b = new Bitmap(img)) bytes = Png(b);
                     }
                     else
@@ -188,8 +191,9 @@ namespace BelvoRo
                             bytes = Png(canvas);
                         }
                     }
+                    if (jpeg && cmp == "png") { bytes = Jpeg(bytes, c); cmp = "jpeg"; }
                     var page = new XElement("page", new XAttribute("w", pw), new XAttribute("h", ph), new XAttribute("hr", (int)hr), new XAttribute("vr", (int)vr),
-                        new XAttribute("deg", 0), new XAttribute("iw", pxW), new XAttribute("ih", pxH), new XAttribute("depth", depth), new XAttribute("cmp", cmp),
+                        new XAttribute("deg", 0), new XAttribute("iw", pxW), new XAttribute("ih", pxH), new XAttribute("depth", depth), new XAttribute("cmp", cmp), new XAttribute("compress", (int)c),
                         new XAttribute("ow", iw), new XAttribute("oh", ih), new XAttribute("ohr", (int)hr), new XAttribute("ovr", (int)vr),
                         new XAttribute("img", aData.AddBlob(bytes, cmp == "png" ? ".png" : ".jpg")));
                     if (aBefore != null) aBefore.AddBeforeSelf(page); else aData.Root.Add(page);
@@ -198,7 +202,7 @@ namespace BelvoRo
         }
 
         /// <summary>Renders each PDF page through the PDF core at 200 dpi and adds it as an image page of the PDF page's size.</summary>
-        internal static void AddPdfPages(XdwData aData, string aPdfFile)
+        internal static void AddPdfPages(XdwData aData, string aPdfFile, XDW_COMPRESS aCompress = XDW_COMPRESS.LOSSLESS)
         {
             string folder = Path.Combine(Path.GetTempPath(), "xdw-pdf-" + NewKey());
             Directory.CreateDirectory(folder);
@@ -210,6 +214,7 @@ namespace BelvoRo
                     {
                         var option = new XDW_CREATE_OPTION_EX2();
                         option.FitImage.Value = XDW_CREATE.UseInternalFit;
+                        option.Compress.Value = aCompress;
                         option.Width.Value = (int)Math.Round(document.Pages[rendered.Index].Width * 100);
                         option.Height.Value = (int)Math.Round(document.Pages[rendered.Index].Height * 100);
                         AddImagePages(aData, rendered.Path, option);
@@ -219,6 +224,14 @@ namespace BelvoRo
         }
 
         internal static byte[] Png(Image aImage) { var ms = new MemoryStream(); aImage.Save(ms, ImageFormat.Png); return ms.ToArray(); }
+        internal static byte[] Jpeg(byte[] aImage, XDW_COMPRESS aCompress)
+        {
+            var ms = new MemoryStream();
+            var p = new EncoderParameters(1);
+            p.Param[0] = new EncoderParameter(System.Drawing.Imaging.Encoder.Quality, DocuWorksPage.Quality(aCompress));
+            using (var i = System.Drawing.Image.FromStream(new MemoryStream(aImage))) using (var b = new Bitmap(i)) b.Save(ms, ImageCodecInfo.GetImageEncoders().First(x => x.FormatID == ImageFormat.Jpeg.Guid), p);
+            return ms.ToArray();
+        }
 
         /// <summary>Draws the page (and its visible annotations) at aDpi in the given colour mode.</summary>
         internal static Bitmap Render(XdwData aData, XElement aPage, int aDpi, XDW_IMAGE_COLOR aColor, bool aAnnotations)
@@ -234,12 +247,14 @@ namespace BelvoRo
                 g.DrawImage(img, new Rectangle(0, 0, bmp.Width, bmp.Height));
                 if (aAnnotations) foreach (var a in aPage.Elements("ann")) DocuWorksAnnotation.Draw(g, aData, a, aDpi / 2540f);
             }
-            if (aColor != XDW_IMAGE_COLOR.Color) ToGray(bmp, aColor != XDW_IMAGE_COLOR.Gray);
+            if (aColor != XDW_IMAGE_COLOR.Color) ToGray(bmp, aColor != XDW_IMAGE_COLOR.Gray, aColor == XDW_IMAGE_COLOR.MonoHighQuality);
             return bmp;
         }
 
-        static void ToGray(Bitmap aBitmap, bool aMono)
+        /// <summary>Grey, or black and white by a threshold, or (aDiffuse) halftoned by Floyd-Steinberg error diffusion.</summary>
+        static void ToGray(Bitmap aBitmap, bool aMono, bool aDiffuse = false)
         {
+            var err = new int[2, aBitmap.Width + 2];
             var r = new Rectangle(0, 0, aBitmap.Width, aBitmap.Height);
             var data = aBitmap.LockBits(r, ImageLockMode.ReadWrite, PixelFormat.Format24bppRgb);
             var px = new byte[data.Stride * data.Height];
@@ -249,7 +264,14 @@ namespace BelvoRo
                 {
                     int i = y * data.Stride + x * 3;
                     int v = (px[i] * 29 + px[i + 1] * 150 + px[i + 2] * 77) >> 8;
-                    if (aMono) v = v < 128 ? 0 : 255;
+                    if (aDiffuse)
+                    {
+                        int g = v + err[y & 1, x + 1] / 16, q;
+                        err[y & 1, x + 1] = 0;
+                        v = g < 128 ? 0 : 255; q = g - v;
+                        err[y & 1, x + 2] += q * 7; err[~y & 1, x] += q * 3; err[~y & 1, x + 1] += q * 5; err[~y & 1, x + 2] += q;
+                    }
+                    else if (aMono) v = v < 128 ? 0 : 255;
                     px[i] = px[i + 1] = px[i + 2] = (byte)v;
                 }
             System.Runtime.InteropServices.Marshal.Copy(px, 0, data.Scan0, px.Length);
@@ -257,18 +279,21 @@ namespace BelvoRo
         }
 
         /// <summary>Re-makes every page as an image with its annotations drawn in, then saves.</summary>
-        internal static void Imaging(string aFileName, int? aDpi, XDW_IMAGE_COLOR aColor)
+        internal static void Imaging(string aFileName, int? aDpi, XDW_IMAGE_COLOR aColor, int? aAppDpi = null, XDW_IMAGE_COLOR? aAppColor = null)
         {
             var data = Load(aFileName);
             foreach (var p in data.Root.Descendants("page"))
             {
-                int dpi = aDpi ?? I(p, "hr");
-                using (var b = Render(data, p, dpi, aColor, true))
+                bool app = I(p, "app") == 1;
+                int dpi = (app ? aAppDpi : aDpi) ?? I(p, "hr");
+                var color = app ? aAppColor ?? aColor : aColor;
+                using (var b = Render(data, p, dpi, color, true))
                 {
                     p.SetAttributeValue("img", data.AddBlob(Png(b), ".png"));
                     p.SetAttributeValue("hr", dpi); p.SetAttributeValue("vr", dpi); p.SetAttributeValue("iw", b.Width); p.SetAttributeValue("ih", b.Height);
                     p.SetAttributeValue("cmp", "png");
-                    p.SetAttributeValue("depth", aColor == XDW_IMAGE_COLOR.Color ? 24 : aColor == XDW_IMAGE_COLOR.Gray ? 8 : 1);
+                    p.SetAttributeValue("depth", color == XDW_IMAGE_COLOR.Color ? 24 : color == XDW_IMAGE_COLOR.Gray ? 8 : 1);
+                    p.SetAttributeValue("app", null);
                 }
                 p.Elements("ann").Remove();
             }
