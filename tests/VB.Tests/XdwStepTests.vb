@@ -239,4 +239,80 @@ Public Class XdwStepTests
         Assert.Equal({"4711 1"}, File.ReadAllLines(out))
     End Sub
 
+    <Fact>
+    Public Sub PastedAtRightCorners_KeepTheirDistanceToThePageCorner_WithBlankValues()
+        Dim xdw As String = Path.Combine(mHome, "xdw", "a.xdw")
+        RunBatch({MakeImage("a.bmp", "One")}, StepJson("loop", "LoopFileType", {}, ToXdw(),
+            InXdw("doc", "ReadWrite",
+                StepJson("text", "PasteAnnoTextType", {"cboPasteAnnoTextOpenReference", "doc", "txtPasteAnnoTextPage", "1", "txtPasteAnnoTextFormat", "Hello corner", "cboPasteAnnoTextBasePoint", "右上", "txtPasteAnnoTextX", "10", "txtPasteAnnoTextY", "10", "chkPasteAnnoTextInside", "False", "cboPasteAnnoTextForeColor", "0", "cboPasteAnnoTextBackColor", "65793", "cboPasteAnnoTextDirection", "0",
+                         "txtPasteAnnoTextOrientation", "", "txtPasteAnnoTextSpacing", "", "txtPasteAnnoTextLineSpace", "", "txtPasteAnnoTextTopMargin", "", "txtPasteAnnoTextRightMargin", "", "txtPasteAnnoTextBottomMargin", "", "txtPasteAnnoTextLeftMargin", ""}),
+                StepJson("line", "PasteAnnoStraightLineType", {"cboPasteAnnoStraightLineOpenReference", "doc", "txtPasteAnnoStraightLinePage", "1", "cboPasteAnnoStraightLineBasePoint", "右下", "txtPasteAnnoStraightLineX", "20", "txtPasteAnnoStraightLineY", "30", "txtPasteAnnoStraightLineHorVec", "50", "txtPasteAnnoStraightLineVerVec", "0", "txtPasteAnnoStraightLineBorderWidth", "", "cboPasteAnnoStraightLineBorderColor", "0", "cboPasteAnnoStraightLineBorderType", "0", "cboPasteAnnoStraightLineArrowheadType", "0", "cboPasteAnnoStraightLineArrowheadStyle", "0"}),
+                StepJson("image", "PasteAnnoImageType", {"cboPasteAnnoImageOpenReference", "doc", "txtPasteAnnoImagePage", "1", "txtPasteAnnoImageFile", MakeImage("stamp.bmp", "S"), "cboPasteAnnoImageBasePoint", "右下", "txtPasteAnnoImageX", "5", "txtPasteAnnoImageY", "5", "txtPasteAnnoImageWidth", "40", "txtPasteAnnoImageHeight", "20", "chkPasteAnnoImageInside", "False"}))))
+        Dim doc = New BelvoRo.DocuWorks().OpenDocument(xdw)
+        Dim page = doc.Pages(1)
+        ' 頁の右端・上端または下端からの距離 (0.01 mm)
+        Dim gaps = page.Annotations.Select(Function(a) {page.Info.Width.Value - a.Info.HorPos.Value - a.Info.Width.Value,
+            If(a.Info.VerPos.Value < page.Info.Height.Value \ 2, a.Info.VerPos.Value, page.Info.Height.Value - a.Info.VerPos.Value - a.Info.Height.Value)}).ToList()
+        doc.Close()
+        Assert.Equal({1000, 1000, 2000, 3000, 500, 500}, gaps.SelectMany(Function(g) g))
+    End Sub
+
+    <Fact>
+    Public Sub ConvertXdw_StoresAJpegPageAsTheCompressionSays()
+        Dim jpeg As String = Path.Combine(Folder("in"), "a.jpg")
+        Using bmp As New Bitmap(MakeImage("a.bmp", "One"))
+            bmp.Save(jpeg, Imaging.ImageFormat.Jpeg)
+        End Using
+        Dim conv = Function(c As String) StepJson("to" & c, "ConvertXdwType", {"cboConvertXdwTargetFile", "FileName", "txtConvertXdwToFolder", Folder(c), "chkConvertXdwRename", "False", "cboConvertXdwCompress", c})
+        RunBatch({jpeg}, StepJson("loop", "LoopFileType", {}, conv("LOSSLESS"), conv("HIGHCOMPRESS")))
+        For Each c As String In {"LOSSLESS", "HIGHCOMPRESS"}
+            Dim doc = New BelvoRo.DocuWorks().OpenDocument(Path.Combine(mHome, c, "a.xdw"))
+            Assert.Equal(c, doc.Pages(1).Info.CompressType.Value.ToString())
+            doc.Close()
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ImagingXdw_GivesApplicationPagesTheForAppXdwValues_MonoHighQualityHalftoned()
+        ' 中間の灰色の画像から createDocumentFromAppFile で作った文書の頁はアプリケーション頁
+        Dim image As String = Path.Combine(Folder("in"), "grey.png"), xdw As String = Path.Combine(Folder("xdw"), "a.xdw")
+        Using bmp As New Bitmap(400, 300), g As Graphics = Graphics.FromImage(bmp)
+            bmp.SetResolution(200, 200)
+            g.Clear(Color.FromArgb(100, 100, 100))
+            bmp.Save(image, Imaging.ImageFormat.Png)
+        End Using
+        Using p As Process = Process.Start(New ProcessStartInfo("mono", String.Join(" ", {Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "createDocumentFromAppFile.exe"), "-i", image, "-o", xdw, "-wf", Folder("work")}.Select(Function(a) """" & a & """"))) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Assert.Equal(0, p.ExitCode)
+        End Using
+        RunBatch({}, StepJson("imaging", "ImagingXdwType", {"txtImagingXdwInputFile", xdw, "cboImagingXdwDpiTypeForImageXdw", "指定する", "txtImagingXdwDpiForImageXdw", "100", "cboImagingXdwColorForImageXdw", "1",
+                                                               "cboImagingXdwDpiTypeForAppXdw", "指定する", "txtImagingXdwDpiForAppXdw", "150", "cboImagingXdwColorForAppXdw", "2"}))
+        Dim doc = New BelvoRo.DocuWorks().OpenDocument(xdw)
+        Assert.Equal(150, CInt(doc.Pages(1).Info.HorRes.Value))
+        Dim opt As New BelvoRo.DocuWorksAPI.XDW_IMAGE_OPTION()
+        opt.Dpi.Value = 150
+        Dim white As Integer = 0
+        Using b As Bitmap = doc.Pages(1).ConvertToBitmap(opt)
+            For x As Integer = 10 To 109
+                For y As Integer = 10 To 109
+                    If b.GetPixel(x, y).R > 127 Then white += 1
+                Next
+            Next
+        End Using
+        doc.Close()
+        ' 誤差拡散: 灰色 100/255 は白と黒の点の混ざり (しきい値なら全部黒)
+        Assert.InRange(white, 2500, 5500)
+    End Sub
+
+    <Fact>
+    Public Sub Ocr_ReadsOnlyTheListedAreaOfThePage()
+        Dim out As String = Path.Combine(mHome, "out.txt")
+        ' 200 dpi の画像の 2 行目 "2024" は y 約 175 から 270 ピクセル (22 から 34 mm)。範囲はその行だけ
+        Dim ocr As String = StepJson("ocr", "OcrType", {"cboOcrOpenReference", "doc", "txtOcrPage", "1", "rdoOcrRegexp", "True", "txtOcrRegexp", "(\d+)"}).Replace("}}", ",""livOcrAreaRectsList"":[{""X"":""0"",""Y"":""23"",""Width"":""80"",""Height"":""15""}]}}")
+        RunBatch({MakeImage("a.bmp", "INVOICE" & vbLf & "2024")}, StepJson("loop", "LoopFileType", {}, ToXdw(),
+            InXdw("doc", "ReadOnly", ocr, WriteOut("result", out, "{%GET_USER_DATA(ocr,1)}"))))
+        Assert.Equal({"2024"}, File.ReadAllLines(out))
+    End Sub
+
 End Class
