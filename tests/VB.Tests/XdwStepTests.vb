@@ -315,4 +315,16 @@ Public Class XdwStepTests
         Assert.Equal({"2024"}, File.ReadAllLines(out))
     End Sub
 
+    <Fact>
+    Public Sub CloseXdw_AddsADocumentPutIntoTheExtractedBinderAtTheChosenEnd()
+        Dim binder As String = Path.Combine(Folder("xdw"), "b.xbd")
+        Dim put = Function(name As String, position As String) StepJson("bind" & name, "OpenXdwType", {"txtOpenXdwInputFile", binder, "cboOpenXdwOpenMode", "ReadWrite", "cboOpenXdwOpenBinderSize", "3", "cboOpenXdwOpenBinderColor", "0", "chkOpenXdwExtract", "True"},
+            StepJson("put" & name, "MacroType", {"txtMacroSource", "{%COPY_FILE(" & Path.Combine(mHome, "xdw", "a.xdw") & ",{%DW_GET_TEMP_FOLDER_FOR_EXTRACTION(bind" & name & ")}\" & name & ".xdw)}"}),
+            StepJson("close" & name, "CloseXdwType", {"cboCloseXdwOpenReference", "bind" & name, "cboCloseXdwSaveFile", "Save", "cboCloseXdwPositionToAddBinder", position}))
+        RunBatch({MakeImage("a.bmp", "One")}, StepJson("loop", "LoopFileType", {}, ToXdw()), put("first", "末尾"), put("second", "先頭"))
+        Dim doc = New BelvoRo.DocuWorks().OpenDocument(binder)
+        Assert.Equal({"second", "first"}, doc.InfosInBinder.Select(Function(i) i.Name))
+        doc.Close()
+    End Sub
+
 End Class
