@@ -1258,9 +1258,8 @@ Public Class AppConvertPdfClass
                                 oBmp.Save(outputFileName, outputImageFormat)
                             End Using
                         Case ColorReduction.Mono2
-                            ' Cloning to 1 bpp turns each pixel black or white without dithering,
-                            ' unlike MonoDithering2. The resolution is set again on the clone. libgdiplus clones to
-                            ' no other pixel format: the pixels are cut at half brightness without spreading the error.
+                            ' Each pixel turns black or white at half brightness without dithering, unlike
+                            ' MonoDithering2 (libgdiplus clones to no 1-bpp format). The resolution is set again on the copy.
                             Using dBmp As Bitmap = BelvoRo.Drawing.Dithering.FloydSteinbergDithering.Dither(iBmp, 2, False), oBmp As New Bitmap(dBmp)
                                 oBmp.SetResolution(iBmp.HorizontalResolution, iBmp.VerticalResolution)
                                 oBmp.Save(outputFileName, outputImageFormat)

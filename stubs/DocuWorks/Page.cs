@@ -324,7 +324,7 @@ namespace BelvoRo
             }
         }
 
-        static ImageCodecInfo Codec(ImageFormat f) { return ImageCodecInfo.GetImageEncoders().First(c => c.FormatID == f.Guid); }
+        internal static ImageCodecInfo Codec(ImageFormat f) { return ImageCodecInfo.GetImageEncoders().First(c => c.FormatID == f.Guid); }
 
         internal static void SaveJpeg(Bitmap aBitmap, string aFileName, long aQuality)
         {

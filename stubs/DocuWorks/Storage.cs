@@ -229,7 +229,7 @@ namespace BelvoRo
             var ms = new MemoryStream();
             var p = new EncoderParameters(1);
             p.Param[0] = new EncoderParameter(System.Drawing.Imaging.Encoder.Quality, DocuWorksPage.Quality(aCompress));
-            using (var i = System.Drawing.Image.FromStream(new MemoryStream(aImage))) using (var b = new Bitmap(i)) b.Save(ms, ImageCodecInfo.GetImageEncoders().First(x => x.FormatID == ImageFormat.Jpeg.Guid), p);
+            using (var i = System.Drawing.Image.FromStream(new MemoryStream(aImage))) using (var b = new Bitmap(i)) b.Save(ms, ImageFiles.Codec(ImageFormat.Jpeg), p);
             return ms.ToArray();
         }
 
