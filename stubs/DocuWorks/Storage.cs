@@ -192,9 +192,9 @@ namespace BelvoRo
                         }
                     }
                     if (jpeg && cmp == "png") { bytes = Jpeg(bytes, c); cmp = "jpeg"; }
-                    var page = new XElement("page", new XAttribute("w", pw), new XAttribute("h", ph), new XAttribute("hr", (int)hr), new XAttribute("vr", (int)vr),
+                    var page = new XElement("page", new XAttribute("w", pw), new XAttribute("h", ph), new XAttribute("hr", (int)Math.Round(hr)), new XAttribute("vr", (int)Math.Round(vr)),
                         new XAttribute("deg", 0), new XAttribute("iw", pxW), new XAttribute("ih", pxH), new XAttribute("depth", depth), new XAttribute("cmp", cmp), new XAttribute("compress", (int)c),
-                        new XAttribute("ow", iw), new XAttribute("oh", ih), new XAttribute("ohr", (int)hr), new XAttribute("ovr", (int)vr),
+                        new XAttribute("ow", iw), new XAttribute("oh", ih), new XAttribute("ohr", (int)Math.Round(hr)), new XAttribute("ovr", (int)Math.Round(vr)),
                         new XAttribute("img", aData.AddBlob(bytes, cmp == "png" ? ".png" : ".jpg")));
                     if (aBefore != null) aBefore.AddBeforeSelf(page); else aData.Root.Add(page);
                 }

@@ -2,6 +2,7 @@ using System;
 using System.Diagnostics;
 using System.Drawing;
 using System.IO;
+using System.Linq;
 using System.Text.RegularExpressions;
 using BelvoRo;
 using Xunit;
@@ -43,6 +44,10 @@ namespace CSharp.Tests
 				bitmap.SetResolution(200, 200);
 				bitmap.Save(image);
 			}
+			// 200 dpi as most programs write it (libgdiplus writes none): a pHYs chunk of 7874 pixels per metre after the header
+			var png = File.ReadAllBytes(image);
+			var pHYs = new byte[] { 0x00, 0x00, 0x00, 0x09, 0x70, 0x48, 0x59, 0x73, 0x00, 0x00, 0x1E, 0xC2, 0x00, 0x00, 0x1E, 0xC2, 0x01, 0x6E, 0xD0, 0x75, 0x3E };
+			File.WriteAllBytes(image, png.Take(33).Concat(pHYs).Concat(png.Skip(33)).ToArray());
 			var document = Path.Combine(folder, "a.xdw");
 			Assert.Equal(0, Run("createDocumentFromAppFile.exe", $"-i \"{image}\" -o \"{document}\" -wf \"{folder}\""));
 			return document;
@@ -54,6 +59,7 @@ namespace CSharp.Tests
 			using (var document = new DocuWorksDocument(CreateDocument(NewFolder())))
 			{
 				Assert.Equal(1, document.Info.Pages.Value);
+				Assert.Equal(200, document.Pages[1].Info.HorRes.Value);
 			}
 		}
 
