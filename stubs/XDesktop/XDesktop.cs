@@ -1,7 +1,8 @@
 // Stand-in for the Windows desktop calls that 007 makes and Mono answers only for its own windows: SendKeys.SendWait
 // (SEND_KEYS), AppActivate (SET_FOREGROUND_WINDOW) and Process.MainWindowTitle (SearchProcess, GET_PROCESS_INFO),
 // only those. It works on the X display named by DISPLAY through Debian's libxdo3 (xdotool's library: XTest key
-// presses, window names, _NET_WM_PID, focus) and libX11 (the list of top-level windows).
+// presses, window names, _NET_WM_PID, focus), libX11 (the list of top-level windows) and libXRes (the X-Resource
+// extension: the process of a window without _NET_WM_PID).
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -123,14 +124,14 @@ namespace XDesktop
 		}
 	}
 
-	/// <summary>Process.MainWindowTitle: the title of the process's first top-level window (by _NET_WM_PID),
-	/// "" when it has none.</summary>
+	/// <summary>Process.MainWindowTitle: the title of the process's first top-level window (by _NET_WM_PID, else by
+	/// the X server's X-Resource extension, which knows the process of each local client), "" when it has none.</summary>
 	public static class ProcessWindow
 	{
 		public static string MainWindowTitle(System.Diagnostics.Process process)
 		{
 			using (var x = X.OpenOrNull())
-				return x?.TopLevelWindows().Where(w => X.xdo_get_pid_window(x.Xdo, w) == process.Id).Select(x.Name).FirstOrDefault(n => n != null) ?? "";
+				return x?.TopLevelWindows().Where(w => x.Pid(w) == process.Id).Select(x.Name).FirstOrDefault(n => n != null) ?? "";
 		}
 	}
 
@@ -139,7 +140,7 @@ namespace XDesktop
 	/// away) ignored.</summary>
 	internal sealed class X : IDisposable
 	{
-		const string LibXdo = "libxdo.so.3", X11 = "libX11.so.6";
+		const string LibXdo = "libxdo.so.3", X11 = "libX11.so.6", XRes = "libXRes.so.1";
 		[DllImport(LibXdo)] static extern IntPtr xdo_new(string display);
 		[DllImport(LibXdo)] internal static extern int xdo_enter_text_window(IntPtr xdo, IntPtr window, string text, uint delay);
 		[DllImport(LibXdo)] internal static extern int xdo_send_keysequence_window(IntPtr xdo, IntPtr window, string keys, uint delay);
@@ -156,6 +157,17 @@ namespace XDesktop
 		[DllImport(X11)] static extern int XSync(IntPtr display, bool discard);
 		[DllImport(X11)] static extern int XFree(IntPtr data);
 		[DllImport(X11)] static extern IntPtr XSetErrorHandler(IntPtr handler);
+		[DllImport(XRes)] static extern int XResQueryClientIds(IntPtr display, long count, ref ClientIdSpec specs, out long idCount, out IntPtr ids);
+		[DllImport(XRes)] static extern int XResGetClientPid(IntPtr id);
+		[DllImport(XRes)] static extern void XResClientIdsDestroy(long count, IntPtr ids);
+
+		/// <summary>XResClientIdSpec; an XResClientIdValue is one followed by a long and a pointer.</summary>
+		[StructLayout(LayoutKind.Sequential)]
+		struct ClientIdSpec
+		{
+			public IntPtr client;
+			public uint mask;
+		}
 
 		[StructLayout(LayoutKind.Sequential)]
 		struct WindowAttributes
@@ -237,6 +249,21 @@ namespace XDesktop
 			Marshal.Copy(name, bytes, 0, length);
 			XFree(name);
 			return (type == 31 /* STRING */ ? Encoding.GetEncoding("iso-8859-1") : Encoding.UTF8).GetString(bytes);
+		}
+
+		/// <summary>_NET_WM_PID, else (many X programs never set it) the process of the client that made the window, from
+		/// the X-Resource extension.</summary>
+		internal int Pid(IntPtr window)
+		{
+			int pid = xdo_get_pid_window(Xdo, window);
+			if (pid != 0)
+				return pid;
+			var spec = new ClientIdSpec { client = window, mask = 2 /* XRES_CLIENT_ID_PID_MASK */ };
+			XResQueryClientIds(mDisplay, 1, ref spec, out var count, out var ids);
+			for (int i = 0; i < count && pid <= 0; i++)
+				pid = XResGetClientPid(ids + i * 4 * IntPtr.Size /* sizeof(XResClientIdValue) */);
+			XResClientIdsDestroy(count, ids);
+			return pid;
 		}
 
 		/// <summary>Through the window manager where it offers _NET_ACTIVE_WINDOW, else raise and focus.</summary>

@@ -372,10 +372,10 @@ Public Class MacroTests
     End Sub
 
     ''' <summary>
-    ''' 別のプログラムの X ウィンドウ（題名 title、_NET_WM_PID 付き）を python3 と libX11 で開く。押されたキーの文字を
+    ''' 別のプログラムの X ウィンドウ（題名 title、netWmPid なら _NET_WM_PID 付き）を python3 と libX11 で開く。押されたキーの文字を
     ''' 標準出力に書き、Enter で改行して終わる（15 秒で終わる）。
     ''' </summary>
-    Friend Shared Function XWindow(title As String) As Process
+    Friend Shared Function XWindow(title As String, Optional netWmPid As Boolean = True) As Process
         Dim script As String = TempFile(".py")
         File.WriteAllText(script, String.Join(vbLf,
             "import ctypes as c, os, signal, sys",
@@ -388,7 +388,7 @@ Public Class MacroTests
             "x.XMapWindow.argtypes = [V, U]; x.XSync.argtypes = [V, c.c_int]; x.XNextEvent.argtypes = [V, V]; x.XLookupString.argtypes = [V, V, c.c_int, V, V]",
             "d = x.XOpenDisplay(None); w = x.XCreateSimpleWindow(d, x.XDefaultRootWindow(d), 0, 0, 100, 100, 0, 0, 0)",
             "x.XStoreName(d, w, sys.argv[1].encode()); pid = c.c_long(os.getpid())",
-            "x.XChangeProperty(d, w, x.XInternAtom(d, b'_NET_WM_PID', 0), 6, 32, 0, c.byref(pid), 1)",
+            "if sys.argv[2] == 'True': x.XChangeProperty(d, w, x.XInternAtom(d, b'_NET_WM_PID', 0), 6, 32, 0, c.byref(pid), 1)",
             "x.XSelectInput(d, w, 1); x.XMapWindow(d, w); x.XSync(d, 0); print('ready', flush=True)",
             "e = c.create_string_buffer(192); b = c.create_string_buffer(8)",
             "while True:",
@@ -398,7 +398,7 @@ Public Class MacroTests
             "    if k == '\r': break",
             "    print(k, end='', flush=True)",
             "print(flush=True)"))
-        Dim p As Process = Process.Start(New ProcessStartInfo("python3", """" & script & """ " & title) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim p As Process = Process.Start(New ProcessStartInfo("python3", """" & script & """ " & title & " " & netWmPid) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Assert.Equal("ready", p.StandardOutput.ReadLine())
         Return p
     End Function

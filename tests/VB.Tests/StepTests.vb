@@ -169,18 +169,20 @@ Public Class StepTests
         Assert.Contains(errors, Function(m) m.Contains("実行ファイルが存在しません。"))
     End Sub
 
-    ''' <summary>プロセス検索のウィンドウタイトル条件と GET_PROCESS_INFO(...,MainWindowTitle) は X ウィンドウの題名を読む</summary>
+    ''' <summary>プロセス検索のウィンドウタイトル条件と GET_PROCESS_INFO(...,MainWindowTitle) は X ウィンドウの題名を読む
+    ''' （_NET_WM_PID の無いウィンドウも、X サーバーが知るプロセスで）</summary>
     <Fact>
     Public Sub SearchProcess_ByWindowTitle_FindsAnotherProgramsXWindow()
         Dim log As String = Path.Combine(mHome, "log.txt")
-        Using other As Process = MacroTests.XWindow("vDwin84")
+        Using other As Process = MacroTests.XWindow("vDwin84"), bare As Process = MacroTests.XWindow("vDwin84", False)
             Dim errors = Run(Node("SearchProcessType", "procs", "'txtProsessTitleCondition':'vDwin84','cboProsessTitleCompareMode':'='",
                                   Node("LoopProcessType", "each", "'cboLoopProcessProcessSearchReference':'procs'",
                                        Add("{%GET_PROCESS_INFO(procs,Id)}:{%GET_PROCESS_INFO(procs,MainWindowTitle)}"))),
                              DumpLog(log))
             other.Kill()
+            bare.Kill()
             Assert.Empty(errors)
-            Assert.Equal({other.Id & ":vDwin84"}, File.ReadAllLines(log))
+            Assert.Equal({other.Id & ":vDwin84", bare.Id & ":vDwin84"}.OrderBy(Function(l) l), File.ReadAllLines(log).OrderBy(Function(l) l))
         End Using
     End Sub
 
