@@ -144,7 +144,7 @@ namespace XDesktop
 		[DllImport(LibXdo)] static extern IntPtr xdo_new(string display);
 		[DllImport(LibXdo)] internal static extern int xdo_enter_text_window(IntPtr xdo, IntPtr window, string text, uint delay);
 		[DllImport(LibXdo)] internal static extern int xdo_send_keysequence_window(IntPtr xdo, IntPtr window, string keys, uint delay);
-		[DllImport(LibXdo)] internal static extern int xdo_get_pid_window(IntPtr xdo, IntPtr window);
+		[DllImport(LibXdo)] static extern int xdo_get_pid_window(IntPtr xdo, IntPtr window);
 		[DllImport(LibXdo)] static extern int xdo_get_window_name(IntPtr xdo, IntPtr window, out IntPtr name, out int length, out int type);
 		[DllImport(LibXdo)] static extern int xdo_get_window_property(IntPtr xdo, IntPtr window, string property, out IntPtr value, out long count, out IntPtr type, out int size);
 		[DllImport(LibXdo)] static extern int xdo_activate_window(IntPtr xdo, IntPtr window);
