@@ -585,8 +585,8 @@ Module ModuleMain
             End If
 
 
-            ' サービス停止確認も -db / -scheduledb 指定時はスキップする
-            If Not isAppConfigCustomDb AndAlso Not isScheduleCustomDb Then
+            ' サービス停止確認も操作対象DBが -db / -scheduledb で別ファイル指定時はスキップする
+            If Not If(target = "schedule", isScheduleCustomDb, isAppConfigCustomDb) Then
                 Try
                     Dim services As System.ServiceProcess.ServiceController() =
                         System.ServiceProcess.ServiceController.GetServices()
@@ -618,10 +618,10 @@ Module ModuleMain
                 Return -95
             End If
 
-            ' The watching lock is taken only when both the app DB and the schedule DB are the
-            ' shared ones. If it cannot be taken, the writing lock already held is unlocked and
+            ' The watching lock is taken only when the DB targeted by the command is the shared
+            ' one. If it cannot be taken, the writing lock already held is unlocked and
             ' disposed before returning -93.
-            If Not isAppConfigCustomDb AndAlso Not isScheduleCustomDb Then
+            If Not If(target = "schedule", isScheduleCustomDb, isAppConfigCustomDb) Then
                 aoWatching = New LockDbClass(
                     System.IO.Path.Combine(AppCommonClass.CreateTempFolderInAllusers(AppCommonClass.TempFolderName.CommonData), "watching.db"))
                 If Not aoWatching.DoLock() Then
@@ -643,6 +643,14 @@ Module ModuleMain
                     Console.WriteLine("スケジュール設定が初期化されていません。スケジューラーを起動してスケジュール設定画面を開いて保存ボタンを押してください。")
                 Else
                     Console.WriteLine("eDocArrangement2の設定が初期化されていません。eDocArrangement2を起動して設定画面を開いて保存ボタンを押してください。")
+                End If
+                If aoWriting IsNot Nothing Then
+                    aoWriting.DoUnlock()
+                    aoWriting.Dispose()
+                End If
+                If aoWatching IsNot Nothing Then
+                    aoWatching.DoUnlock()
+                    aoWatching.Dispose()
                 End If
                 Return -10
             End If
@@ -676,8 +684,8 @@ Module ModuleMain
             Console.WriteLine("configコマンドエラー: " & ex.Message)
             result = -10
         Finally
-            ' NOTE: トラッキング用バージョン書き込み（schema 以外の書き込み成功時のみ）
-            If isWriteOperation AndAlso result = 0 AndAlso target <> "schema" Then
+            ' NOTE: トラッキング用バージョン書き込み（schema・schedule 以外の書き込み成功時のみ）
+            If isWriteOperation AndAlso result = 0 AndAlso target <> "schema" AndAlso target <> "schedule" Then
                 gConfig.CreateThread("BasicState").AddData(My.Application.Info.Version.ToString(), "Version")
                 gConfig.CloseTemporarily()
             End If
