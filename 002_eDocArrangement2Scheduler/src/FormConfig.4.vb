@@ -304,19 +304,23 @@ Partial Public Class FormConfig
                     Dim aNode2 As TreeNode = mContextMenu.TreeNode.Parent.Nodes(mContextMenu.TreeNode.Index + 1)
                     MoveNode(mTreeCtrl, mSetting, aNode1, aNode2)
                 Case "UpToolReplace"
+                    If mContextMenu.TreeNode.Index = 0 Then Exit Sub
                     Dim aNode1 As TreeNode = mContextMenu.TreeNode
                     Dim aNode2 As TreeNode = mContextMenu.TreeNode.Parent.Nodes(mContextMenu.TreeNode.Index - 1)
                     MoveNode(mTreeCtrlOfTool, mSettingTool, aNode1, aNode2)
                 Case "DownToolReplace"
+                    If mContextMenu.TreeNode.Index = mContextMenu.TreeNode.Parent.Nodes.Count - 1 Then Exit Sub
                     Dim aNode1 As TreeNode = mContextMenu.TreeNode
                     Dim aNode2 As TreeNode = mContextMenu.TreeNode.Parent.Nodes(mContextMenu.TreeNode.Index + 1)
                     MoveNode(mTreeCtrlOfTool, mSettingTool, aNode1, aNode2)
 
                 Case "UpToolFolder"
+                    If mContextMenu.TreeNode.Index = 0 Then Exit Sub
                     Dim aNode1 As TreeNode = mContextMenu.TreeNode
                     Dim aNode2 As TreeNode = mContextMenu.TreeNode.Parent.Nodes(mContextMenu.TreeNode.Index - 1)
                     MoveNode(mTreeCtrlOfTool, mSettingTool, aNode1, aNode2)
                 Case "DownToolFolder"
+                    If mContextMenu.TreeNode.Index = mContextMenu.TreeNode.Parent.Nodes.Count - 1 Then Exit Sub
                     Dim aNode1 As TreeNode = mContextMenu.TreeNode
                     Dim aNode2 As TreeNode = mContextMenu.TreeNode.Parent.Nodes(mContextMenu.TreeNode.Index + 1)
                     MoveNode(mTreeCtrlOfTool, mSettingTool, aNode1, aNode2)
