@@ -595,7 +595,8 @@ Partial Public Class FormConfig
                     Exit Sub
                 End If
                 '開始時刻が終了時刻より後の場合
-                If txtOutStartTime.Text > txtOutEndTime.Text Then
+                If IsDate(Format(Today, "yyyy/MM/dd ") & txtOutEndTime.Text & ":00") AndAlso
+                        CDate(Format(Today, "yyyy/MM/dd ") & txtOutStartTime.Text & ":00") > CDate(Format(Today, "yyyy/MM/dd ") & txtOutEndTime.Text & ":00") Then
                     mMsg.MessageOut("終了時刻は開始時刻以後の時刻を入力してください。" & vbCrLf &
                         "24:00をまたがる場合は、以下の様に設定を2つ追加します。" & vbCrLf &
                         "22:00～24:00" & vbCrLf &
