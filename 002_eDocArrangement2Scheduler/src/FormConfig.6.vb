@@ -274,7 +274,7 @@ Partial Public Class FormConfig
     End Sub
 
     Private Sub LogFileDialog(ByVal vTextBox As TextBox, ByVal vFileName As String)
-        Dim dialog As New SaveFileDialog
+        Using dialog As New SaveFileDialog
         With dialog
             If vTextBox.Text.Length = 0 Then
                 ' With an empty box, the dialog proposes "<ini folder>\Log\<name>". For example,
@@ -300,6 +300,7 @@ Partial Public Class FormConfig
         If selectedFile.Length > 0 Then
             vTextBox.Text = selectedFile
         End If
+        End Using
     End Sub
 
     Private Function SaveFile(ByVal vDialog As SaveFileDialog) As String
