@@ -120,6 +120,7 @@ Public Class FormMain
                 ' Autostart goes through StartProc directly, not ToggleTimer, after CheckStart has
                 ' taken the lock.
                 If gConfigSchedule.ThreadOfPath("\Home\HomeType\chkCommonTimerStart\").DataValue("Checked") = "True" AndAlso CheckStart(True) Then
+                    Me.mTimerEnabled = True
                     StartProc()
                 End If
             End If
