@@ -41,10 +41,10 @@ Public Class FormSendCancel
 
             mMsg.RegisterObject("MsgBoxYesNo", "MsgBoxYesNo", New MsgboxMessage("eDocArrangement2", MessageBoxButtons.YesNo, MessageBoxIcon.Question, Me))
             mCancelState = New TreeDBClass(AppCommonClass.GetCancelStateDatabaseFileName, &H10000)
+            mUserName = System.Environment.UserName
             DispProcessList()
             LoadFormSetting()
             mCanBeResizedFlag = True
-            mUserName = System.Environment.UserName
 
             ' The timer starts last, so a tick never runs before mCancelState and the saved layout
             ' are ready. It ticks every 1000 ms.
@@ -189,6 +189,8 @@ Public Class FormSendCancel
                 Dim targetProcessId = gridProcessList(1, e.RowIndex).Value
                 ' For example "eDocArrangement2Service.exe(1234)".
                 Dim targetProcessName As String = $"{gridProcessList(0, e.RowIndex).Value}({targetProcessId})"
+                ' The list is not refreshed while the dialog is open, so e.RowIndex keeps pointing at this row.
+                Timer1.Stop()
                 If e.ColumnIndex = 5 Then
                     mMsg.MessageOut($"{targetProcessName}をキャンセルしますか？{System.Environment.NewLine}このキャンセルは即時停止を行いますので、処理の途中で終了してしまう場合があります。", "MsgBoxYesNo", "")
                     ' Only an explicit No cancels; any other result goes on to write the request.
@@ -250,6 +252,8 @@ Public Class FormSendCancel
             End If
         Catch ex As Exception
             ErrorMessage(ex)
+        Finally
+            Timer1.Start()
         End Try
     End Sub
     Private Sub DisableButton(ByVal buttonCell As CustomDataGridViewDisableButtonCell)
