@@ -756,6 +756,7 @@ Partial Public Class FormConfig
         ConvertXdwPanel3.ResumeLayout(False)
         ConvertXdwPanel4.ResumeLayout(False)
         ConvertXdwPanel4.PerformLayout()
+        ConvertXdwPanel5.ResumeLayout(False)
         ConvertXdwPanel5.PerformLayout()
         ' The form itself is resumed last, after all its descendants have been laid out.
         ResumeLayout(False)
