@@ -127,7 +127,7 @@ Partial Public Class FormConfig
                 If File.Exists(txtDatabaseUserDbPath.Text) Then
                     .FileName = Path.GetFileName(txtDatabaseUserDbPath.Text)
                 End If
-                If Directory.Exists(Path.GetDirectoryName(txtDatabaseUserDbPath.Text)) Then
+                If Not String.IsNullOrWhiteSpace(txtDatabaseUserDbPath.Text) AndAlso Directory.Exists(Path.GetDirectoryName(txtDatabaseUserDbPath.Text)) Then
                     .InitialDirectory = Path.GetDirectoryName(txtDatabaseUserDbPath.Text)
                 End If
                 .Filter = "DBファイル(*.db)|*.db|すべてのファイル(*.*)|*.*"
@@ -301,6 +301,10 @@ Partial Public Class FormConfig
                     vType = item1.SubItems("Type").Text
                 Next
             End With
+            If vName.Length = 0 Then
+                mMsg.MessageOut("削除する行を選択してください。", "Err", "")
+                Exit Sub
+            End If
             ' For example, Type "index" and name "idx_doc" give "drop index idx_doc;". The Type
             ' subitem is the sqlite_master type or the objtype set on add, both valid DROP
             ' keywords.
