@@ -180,7 +180,7 @@ Partial Class FormConfig
                 .Add(New KeyValuePair(Of String, String)(s, s))
             Next
         End With
-        ' With no names found, the combo box is left as it was. SelectedIndex = 0 is only valid
+        ' With no names found, the combo box is emptied. SelectedIndex = 0 is only valid
         ' once the list has at least one entry.
         If DbTypeList.Count > 0 Then
             With cboExecuteSqlTargetDb
@@ -191,6 +191,8 @@ Partial Class FormConfig
                 .ValueMember = "Key"
                 .SelectedIndex = 0
             End With
+        Else
+            cboExecuteSqlTargetDb.DataSource = Nothing
         End If
         txtExecuteSqlSql.Text = ""
         ' New SQL nodes default to a query that returns results. If the box was unchecked, this
