@@ -570,6 +570,7 @@ Partial Public Class FormConfig
                 End While
             End Using
         Catch ex As Exception
+            Call ErrorMessage(ex)
         Finally
             Try
                 File.Delete(lTmpFile)
