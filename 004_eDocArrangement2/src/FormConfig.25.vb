@@ -85,9 +85,9 @@ Partial Public Class FormConfig
                 Dim lListInsertPoint As Integer = 0
                 If Not mContextMenuOfGlobalDataList.ListViewItem Is Nothing Then
                     lListInsertPoint = mContextMenuOfGlobalDataList.ListViewItem.Index
-                End If
-                If aListLocation = eListLocation.NextNode Then
-                    lListInsertPoint += 1
+                    If aListLocation = eListLocation.NextNode Then
+                        lListInsertPoint += 1
+                    End If
                 End If
 
                 While lReader.EndOfStream = False
