@@ -32,8 +32,7 @@ Partial Public Class FormConfig
         For Each entry As String In arrKey
             lst.Add(New KeyValuePair(Of String, String)(entry, entry))
         Next
-        ' When no earlier annotation step is found, the combo is not touched and keeps whatever
-        ' list and selection it had from a previous initialisation.
+        ' When no earlier annotation step is found, the combo's list and selection are cleared.
         If lst.Count > 0 Then
             With cboLoopXdwAnnotationAnnotationReference
                 .DataSource = lst
@@ -51,6 +50,8 @@ Partial Public Class FormConfig
                     .Text = v
                 End If
             End With
+        Else
+            cboLoopXdwAnnotationAnnotationReference.DataSource = Nothing
         End If
         '繰り返し方向　上から、下から
         Dim dblDirectionList As New ArrayList
