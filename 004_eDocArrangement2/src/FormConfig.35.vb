@@ -114,6 +114,8 @@ Partial Public Class FormConfig
                 Me.lblMailServerSmtpAuthPassword.Enabled = True
                 Me.lblMailServerSmtpAuthMode.Enabled = True
                 Me.chkMailServerUseCryptFile.Enabled = True
+                Me.txtMailServerSmtpAuthPasswordFile.Enabled = True
+                Me.btnMailServerRefCryptoFile.Enabled = True
             Else
                 Me.txtMailServerSmtpAuthUser.Enabled = False
                 Me.txtMailServerSmtpAuthPassword.Enabled = False
@@ -122,6 +124,8 @@ Partial Public Class FormConfig
                 Me.lblMailServerSmtpAuthPassword.Enabled = False
                 Me.lblMailServerSmtpAuthMode.Enabled = False
                 Me.chkMailServerUseCryptFile.Enabled = False
+                Me.txtMailServerSmtpAuthPasswordFile.Enabled = False
+                Me.btnMailServerRefCryptoFile.Enabled = False
             End If
 
         Catch ex As Exception
