@@ -192,7 +192,7 @@ Partial Public Class FormConfig
                                 End If
                                 ii = ii + 1
                             Loop
-                            mMsg.MessageOut(txtOcrAreaRectsX.Text, "部分OCR矩形リスト", ii)
+                            mMsg.MessageOut(dwAnnot.Attributes.Left.Ja, "部分OCR矩形リスト", ii)
 
 
                         Next
@@ -201,7 +201,7 @@ Partial Public Class FormConfig
                     End If
                 End Using
             Catch ex As Exception
-
+                ErrorMessage(ex)
             End Try
 
 
