@@ -40,10 +40,10 @@ Partial Public Class FormConfig
                     Me.txtReadTextHeaderLine.Enabled = True
                     Me.cboReadTextQuartProcType.Enabled = True
                     Me.chkReadTextSeparateCheck.Enabled = True
-                    Me.txtReadTextSeparateCount.Enabled = True
+                    Me.txtReadTextSeparateCount.Enabled = Me.chkReadTextSeparateCheck.Checked
                     Me.lblReadTextHeaderLine.Enabled = True
                     Me.lblReadTextQuartProcType.Enabled = True
-                    Me.lblReadTextSeparateCount.Enabled = True
+                    Me.lblReadTextSeparateCount.Enabled = Me.chkReadTextSeparateCheck.Checked
                     For Each vControl As Control In TabReadTextSkip.Controls
                         vControl.Enabled = True
                     Next
