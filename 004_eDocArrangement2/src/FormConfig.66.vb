@@ -178,7 +178,7 @@ Partial Class FormConfig
                 .Add(New KeyValuePair(Of String, String)(item, item))
             Next
         End With
-        ' With no open steps found, the combo is not rebound and keeps any list it already had.
+        ' With no open steps found, the combo's list is cleared.
         If vCombo.Count > 0 Then
             With Me.cboWriteTextCloseOpenReference
                 .DataSource = vCombo
@@ -195,6 +195,8 @@ Partial Class FormConfig
                     .Text = eDocArrangement2Lib.CommonLibClass.GetStringWithRegEx(mAddProcRefName, "\((.+)\)", System.Text.RegularExpressions.RegexOptions.None)
                 End If
             End With
+        Else
+            Me.cboWriteTextCloseOpenReference.DataSource = Nothing
         End If
     End Sub
 
