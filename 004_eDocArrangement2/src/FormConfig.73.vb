@@ -339,14 +339,14 @@ Partial Public Class FormConfig
                     ' found it is appended.
                     mTreeCtrl.FindTagEnumerateNodes("FileMoveType", mContextMenu.TreeNode, nList)
                     mTreeCtrl.FindTagEnumerateNodes("FileCopyType", mContextMenu.TreeNode, nList2)
-                    mTreeCtrl.FindTagEnumerateNodes("DeleteFileType", mContextMenu.TreeNode, nList2)
+                    mTreeCtrl.FindTagEnumerateNodes("DeleteFileType", mContextMenu.TreeNode, nList3)
                     If nList3.Count > 0 Then
                         Index = CType(nList3(0), TreeNode).Index
                     End If
                     If nList.Count > 0 Then
                         Index = CType(nList(0), TreeNode).Index
                     End If
-                    ' Checked last, so a copy/delete match overrides a move match.
+                    ' Checked last, so a copy match overrides a move match.
                     If nList2.Count > 0 Then
                         Index = CType(nList2(0), TreeNode).Index
                     End If
@@ -375,7 +375,7 @@ Partial Public Class FormConfig
                     ' delete step, otherwise append.
                     mTreeCtrl.FindTagEnumerateNodes("FileMoveType", mContextMenu.TreeNode, nList)
                     mTreeCtrl.FindTagEnumerateNodes("FileCopyType", mContextMenu.TreeNode, nList2)
-                    mTreeCtrl.FindTagEnumerateNodes("DeleteFileType", mContextMenu.TreeNode, nList2)
+                    mTreeCtrl.FindTagEnumerateNodes("DeleteFileType", mContextMenu.TreeNode, nList3)
                     If nList3.Count > 0 Then
                         Index = CType(nList3(0), TreeNode).Index
                     End If
