@@ -281,7 +281,8 @@ Partial Public Class FormConfig
 
 
             '' コンテキストメニューを表示 マウスボタンが押された際の処理
-            If e.Button = Windows.Forms.MouseButtons.Right Then '' 右クリックなら
+            If e.Button = Windows.Forms.MouseButtons.Right AndAlso _
+                TreeView1.SelectedNode IsNot Nothing Then '' 右クリックなら
                 If mContextMenu Is Nothing Or _
                     (mContextMenu IsNot Nothing AndAlso _
                     Not mContextMenu.IsShowing) Then        ' メニュー表示中でなければ
