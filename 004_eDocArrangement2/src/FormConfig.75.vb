@@ -225,7 +225,7 @@ Partial Public Class FormConfig
 
             Directory.CreateDirectory(Path.GetDirectoryName(DbPath))
 
-            Dim SQLite As New SQLiteClass(txtDatabaseUserDbPath.Text, 3)
+            Dim SQLite As New SQLiteClass(DbPath, 3)
             ' Each row's Sql text runs in list order. An exception stops the loop, and later rows
             ' are not run.
             For Each Itm As ListViewItem In livDatabaseDbTableSql.Items
