@@ -274,6 +274,16 @@ Partial Public Class FormConfig
         End Try
     End Sub
 
+    ''' <summary> 検索結果のチェック変更 </summary>
+    ''' <param name="sender"> グリッド </param>
+    ''' <param name="e"> イベント </param>
+    Private Sub gridToolReplaceSearchResult_CheckCellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles gridToolReplaceSearchResult.CellContentClick
+        ' チェックを変更した後は、プレビューをやり直すまで実行不可とする
+        If e.ColumnIndex = 0 Then
+            btnToolReplaceReplace.Enabled = False
+        End If
+    End Sub
+
     ''' <summary> 一括置換実行押下 </summary>
     ''' <param name="sender"> ボタン </param>
     ''' <param name="e"> イベント </param>
