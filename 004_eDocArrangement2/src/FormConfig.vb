@@ -263,6 +263,7 @@ Partial Public Class FormConfig
         txtArchiveSaveFile.Text = ""
         '下位フォルダ検索
         chkArchiveTargetLowerFolder.Checked = False
+        chkArchiveWithOutFile.Checked = False
         chkArchiveFileWriteLog.Checked = False
         ' The default is on. Folder-only mode also forces it on.
         chkArchiveEmptyFolder.Checked = True
