@@ -126,6 +126,7 @@ Public Class FormPdfHelper
                 Exit Sub
             End If
             Dim pageNo As String = If(cboTargetPage.SelectedIndex = 0, "all", txtTargetPage.Text)
+            Dim pdfFile As String = txtPdfFile.Text
 
             Await Threading.Tasks.Task.Run(
                 Sub()
@@ -133,7 +134,7 @@ Public Class FormPdfHelper
                         Dim retDt As New BelvoRo.Data.DataClass
                         Using proc As New BelvoRo.Pdf.Object
                             mPdf = proc
-                            retDt = proc.CreateRectOnText(txtPdfFile.Text, pageNo, "", "_P{0:0000}", 144)
+                            retDt = proc.CreateRectOnText(pdfFile, pageNo, "", "_P{0:0000}", 144)
                             ' Cleared as soon as the call returns, so a close requested after this
                             ' point is no longer held back.
                             mPdf = Nothing
