@@ -157,9 +157,14 @@ Public Class AppAiMacroClass
             lReq.Headers.Add("X-Api-Key", aApiKey)
         End If
 
-        Using lResp As HttpWebResponse = lReq.GetResponse()
-            Return ReadResponse(lResp)
-        End Using
+        Try
+            Using lResp As HttpWebResponse = lReq.GetResponse()
+                Return ReadResponse(lResp)
+            End Using
+        Catch ex As WebException
+            If ex.Response IsNot Nothing Then ex.Response.Close()
+            Throw
+        End Try
     End Function
 
     Private Shared Function ReadResponse(aResp As HttpWebResponse) As String
