@@ -71,6 +71,7 @@ Public Class AppArchiveClass
 
         Dim lProcWatch As New Stopwatch
         lProcWatch.Start()
+        Dim lProcResult As Boolean = True
 
         Try
 
@@ -182,9 +183,6 @@ Public Class AppArchiveClass
                     If Not Directory.Exists(lFullPath) Then
                         mMsg.MessageOut(FormatMessage("フォルダが存在しません。フォルダ名=" & lFullPath), "エラー")
 
-                        If mMsg.ProgressBarStack.Count > 0 Then
-                            mMsg.ProgressBarStack.Pop()
-                        End If
                         Return
 
                     End If
@@ -279,6 +277,7 @@ Public Class AppArchiveClass
             Return
 
         Catch ex As Exception
+            lProcResult = False
             mData.AddBooleanByName(lMethodName, False, AppDataManagerClass.enumObjectTypeByName.ProcResult)
 
             If mSQL IsNot Nothing Then
@@ -299,7 +298,7 @@ Public Class AppArchiveClass
             lProcWatch.Stop()
             mMsg.MessageOut(FormatMessage("処理終了 処理時間:" & lProcWatch.Elapsed.ToString), "正常")
 
-            mData.AddBooleanByName(lMethodName, True, AppDataManagerClass.enumObjectTypeByName.ProcResult)
+            mData.AddBooleanByName(lMethodName, lProcResult, AppDataManagerClass.enumObjectTypeByName.ProcResult)
         End Try
     End Sub
 #End Region
