@@ -88,10 +88,10 @@ Public Class AppCommandExecClass
             With mCurrent.Thread("livCommandEnvVar").Thread("ListViewItem")
                 '環境変数の設定
                 For Each lKey As String In .Keys
-                    ' EnvironmentVariables starts with the current process environment. Adding a
-                    ' name that is already present throws and fails the step, and names are
+                    ' EnvironmentVariables starts with the current process environment. Setting a
+                    ' name that is already present overrides its value, and names are
                     ' matched case-insensitively.
-                    lProcessStartInfo.EnvironmentVariables.Add(lKey, ParseMacro(.Thread(lKey).Thread("SubItem").DataValue("Value")))
+                    lProcessStartInfo.EnvironmentVariables(lKey) = ParseMacro(.Thread(lKey).Thread("SubItem").DataValue("Value"))
                 Next
             End With
 
