@@ -345,10 +345,11 @@ Public Class AppConvertPdfClass
 
                 Dim left As Single = CSng((vWidth - lImageWidth) / 2)
                 Dim up As Single = CSng((vHeight - lImageHeight) / 2)
-                Dim lBrush As New SolidBrush(Color.FromArgb(255, 255, 255))
-                ' A new Bitmap starts fully transparent, so without this fill the margins would
-                ' stay transparent in a PNG.
-                g.FillRectangle(lBrush, 0, 0, resizedBmp.Width, resizedBmp.Height)
+                Using lBrush As New SolidBrush(Color.FromArgb(255, 255, 255))
+                    ' A new Bitmap starts fully transparent, so without this fill the margins would
+                    ' stay transparent in a PNG.
+                    g.FillRectangle(lBrush, 0, 0, resizedBmp.Width, resizedBmp.Height)
+                End Using
                 g.DrawImage(vImage, left, up, lImageWidth, lImageHeight)
 
                 'Dpi設定
@@ -615,7 +616,7 @@ Public Class AppConvertPdfClass
                             ' count of the current file, so the file-level maximum and position
                             ' are restored after every file.
                             mMsg.SetMax($"プログレスバー{.Peek}", recCount)
-                            mMsg.SetValue($"プログレスバー{.Peek}", fileNo)
+                            mMsg.SetValue($"プログレスバー{.Peek}", fileNo - 1)
                             mMsg.CountUp($"プログレスバー{.Peek}", 1)
                         End With
                         fileNo += 1
@@ -665,13 +666,13 @@ Public Class AppConvertPdfClass
                 Dim i As Integer = mMsg.ProgressBarStack.Peek
                 mMsg.ProgressBarStack.Push(i + 1)
             End If
-            Dim recCount As Integer = GetFileListGroupRecordCount(GetTreeLevel(mCurrent.Parent.Parent.GetPathOfKey))
+            Dim targetFileNameList() As String = ParseMacro(mCurrent.Thread("txtConvertPdfTargetFile").DataValue("Text")).Split("|")
+            Dim recCount As Integer = targetFileNameList.Length
             With mMsg.ProgressBarStack
                 mMsg.Clear($"プログレスバー{.Peek}")
                 mMsg.SetMax($"プログレスバー{.Peek}", recCount)
             End With
 
-            Dim targetFileNameList() As String = ParseMacro(mCurrent.Thread("txtConvertPdfTargetFile").DataValue("Text")).Split("|")
             Dim copyFrom As String = ""
             ' As in LoopGroupFiles, this local list receives the TIFF pages from ConvertImage
             ' while Me.inputFileList receives the source paths.
@@ -687,7 +688,7 @@ Public Class AppConvertPdfClass
                     ConvertImage(convertFileName, fileNo, inputFileList, workFolder.Path, aConvertPdfToFolder)
                     With mMsg.ProgressBarStack
                         mMsg.SetMax($"プログレスバー{.Peek}", recCount)
-                        mMsg.SetValue($"プログレスバー{.Peek}", fileNo)
+                        mMsg.SetValue($"プログレスバー{.Peek}", fileNo - 1)
                         mMsg.CountUp($"プログレスバー{.Peek}", 1)
                     End With
                     fileNo += 1
