@@ -472,11 +472,14 @@ Public Class AppDataManagerClass
                         .Commit()
                         .Disconnect()
                     End With
-                ElseIf .Exists("SvReader") Then
+                End If
+                If .Exists("SvReader") Then
                     CType(.DataReference("SvReader"), System.IO.StreamReader).Close()
-                ElseIf .Exists("StreamWriter") Then
+                End If
+                If .Exists("StreamWriter") Then
                     CType(.DataReference("StreamWriter"), System.IO.StreamWriter).Close()
-                ElseIf .Exists("PdfOpenKey") Then
+                End If
+                If .Exists("PdfOpenKey") Then
                 ElseIf .Exists("ExcelOpenKey") Then
                 End If
             End With
