@@ -85,6 +85,7 @@ Public Class AppDbConnectClass
         System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(aDbFilePath))
         Dim lDb As SQLiteClass = New SQLiteClass(aDbFilePath)
         mMsg.MessageOut(FormatMessage(String.Format("DB接続 : データベースファイルが存在しないため新規作成します。({0})", aDbFilePath)), "正常", "")
+        Try
         With aDbSetting.Thread("livDatabaseDbTableSql").Thread("ListViewItem")
             ' Statements run in key order. A failing one stops the rest and leaves a partly built
             ' file, which later runs will find and not recreate.
@@ -93,6 +94,9 @@ Public Class AppDbConnectClass
                 mMsg.MessageOut(FormatMessage(String.Format("DB接続 : {0}を作成しました。", lKey)), "正常", "")
             Next
         End With
+        Finally
+            lDb.Dispose()
+        End Try
     End Sub
 #End Region
 
