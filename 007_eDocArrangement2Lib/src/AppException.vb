@@ -86,22 +86,22 @@ Public Class AppException
 		parts(1) = Message
 		result = Trim(Join(parts, " "))
 		parts(0) = result
-		If mMacroName <> "" Then
-			mMacroName = "マクロ[" & mMacroName & "]"
-		End If
 		parts(1) = mMacroName
+		If mMacroName <> "" Then
+			parts(1) = "マクロ[" & mMacroName & "]"
+		End If
 		result = Trim(Join(parts, " "))
 		parts(0) = result
-		If mProcName <> "" Then
-			mProcName = "処理名[" & mProcName & "]"
-		End If
 		parts(1) = mProcName
+		If mProcName <> "" Then
+			parts(1) = "処理名[" & mProcName & "]"
+		End If
 		result = Trim(Join(parts, " "))
 		parts(0) = result
-		If mDwApi <> "" Then
-			mDwApi = "DocuWorksAPIのエラーメッセージ[" & mDwApi & "]"
-		End If
 		parts(1) = mDwApi
+		If mDwApi <> "" Then
+			parts(1) = "DocuWorksAPIのエラーメッセージ[" & mDwApi & "]"
+		End If
 		result = Trim(Join(parts, " "))
 		parts(0) = result
 		parts(1) = "発生場所[" & mCallerClassName & "." & mCallerMethodName & "]"
