@@ -337,10 +337,6 @@ Public Class AppExecClass
                 If lLogOut Then
                     mMsg.MessageOut(mCurrent.DataValue("Text") & ":終了 処理時間:" & lStopWatch.Elapsed.ToString, "正常", "")
                 End If
-                ' Closed after the end message so that message still reaches the log files.
-                LogClose()
-                ' Inside the Try, so this is reached only when the cleanup steps above succeeded.
-                mIsRunning = False
             Catch ex As Exception
                 Try
                     Dim lMessage As String = GetErrorMessage(ex)
@@ -349,6 +345,12 @@ Public Class AppExecClass
                     Dim lMessage As String = GetErrorMessage(ex2)
                     mMsg.MessageOut(lMessage, "エラー画面のみ", "")
                 End Try
+            Finally
+                ' Reached whether or not the cleanup steps above succeeded.
+                mIsRunning = False
+                ' Closed after the end message so that message still reaches the log files.
+                LogClose()
+                If Not mFileList Is Nothing Then mFileList.DisConnect()
             End Try
         End Try
 
