@@ -175,8 +175,8 @@ Public Sub RemoveFileAll(ByVal vProcName As String)
     mSQL.ExecuteNonQuery(.CreateDelete)
   End With
 
-  ' No numbering restarts from 0 for later inserts.
-  Me.mFileCount = 0
+  ' No numbering restarts from 0 for later inserts once no job has queued files.
+  If GetFileListRecordCount() = 0 Then Me.mFileCount = 0
 End Sub
 
 
@@ -489,7 +489,7 @@ stp_ReadFileList:
       '　2）取得したサイズが初回と異なるファイルを報知：sizeCheckMessageError(保存フォルダへのフルパス, "differentSize")
       Dim sizeCheckTimeMax As Long = progressTimer.ElapsedMilliseconds + sizeCheckTime * 1000  '開始からsizeCheckTime[秒]以内に処理を完了
       Dim sizeCheckErrorNumbers As Integer
-      Dim sizeList As New List(Of List(Of Long))
+      Dim sizeList As New Dictionary(Of String, List(Of Long))
       Dim lockedFile As New List(Of Dictionary(Of String, String))
       Dim alreadyError As New Dictionary(Of String, Boolean)
       Dim timeCheckLoop As Integer = 0
@@ -524,12 +524,12 @@ stp_ReadFileList:
                        End If
 
                        '一覧作成
-                       Do Until sizeList.Count > sizeCheckErrorNumbers  'sizeと一覧の整合性担保
-                         sizeList.Add(New List(Of Long))
-                       Loop
+                       If Not sizeList.ContainsKey(filePath) Then  'sizeと一覧の整合性担保
+                         sizeList.Add(filePath, New List(Of Long))
+                       End If
 
                        Try
-                         sizeList(sizeCheckErrorNumbers).Add(New IO.FileInfo(filePath).Length)
+                         sizeList(filePath).Add(New IO.FileInfo(filePath).Length)
                        Catch ex As Exception
                          ' A missing file is reported and removed only once, although later
                          ' passes may read it again. A read error on a file that still exists
@@ -566,8 +566,8 @@ stp_ReadFileList:
                      ' Files already reported missing are skipped here and are not reported a
                      ' second time as changed.
                      If Not alreadyError.ContainsKey(filePath) Then
-                       If sizeCheckErrorNumbers < sizeList.Count Then
-                         Dim items = sizeList(sizeCheckErrorNumbers)
+                       If sizeList.ContainsKey(filePath) Then
+                         Dim items = sizeList(filePath)
 
                          If items IsNot Nothing AndAlso 0 < items.Count Then
                            Dim isSame As Boolean = True
