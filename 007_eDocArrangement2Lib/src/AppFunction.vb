@@ -209,7 +209,7 @@ Public Class AppOcrClass
             For Each k In keys
                 Dim s As TreeDBClass = lvAreaRects.Thread(k).Thread("SubItem")
                 Dim r = New XDW_RECT
-                r.Left.JA = ParseMacro(s.DataValue(k))
+                r.Left.JA = ParseMacro(s.DataValue("X"))
                 r.Top.JA = ParseMacro(s.DataValue("Y"))
                 r.Width.JA = ParseMacro(s.DataValue("Width"))
                 r.Height.JA = ParseMacro(s.DataValue("Height"))
