@@ -153,6 +153,7 @@ Public Class AppLoopTextClass
             End If
         Catch ex As Exception
             WkReader.Close()
+            Throw New Exception("「" & TextCurrentName & "」で指定された分割数チェックが正しくありません。" & ex.Message)
         End Try
         Try
             SeparateCount = ParseMacro(TextCurrent.Thread("txtReadTextSeparateCount").DataValue("Text"))
