@@ -343,6 +343,7 @@ Public Class AppMacroClass
         {
             "GET",
             "GET_LOCAL_DATA",
+            "GET_L",
             "GET_FOLDER_DATA",
             "GET_F",
             "GET_RECORD",
@@ -2042,8 +2043,12 @@ Public Class AppMacroClass
                             If (lUntilExpression.Length > 0) Then
                                 ' 中断条件の判定
                                 PushFileLoopContext(lTargetFilePath, lLoopCount, lCntFileQuery)
-                                Dim lIsUntilExpressionSatisfied As Boolean = (ParseMacro(lUntilExpression).ToLower() = "true")
-                                PopFileLoopContext()
+                                Dim lIsUntilExpressionSatisfied As Boolean
+                                Try
+                                    lIsUntilExpressionSatisfied = (ParseMacro(lUntilExpression).ToLower() = "true")
+                                Finally
+                                    PopFileLoopContext()
+                                End Try
 
                                 If (lIsUntilExpressionSatisfied) Then
                                     mMsg.MessageOut(lMsg("繰り返しの中断条件を満たしたため中断しました。"), "正常", "")
@@ -2062,17 +2067,20 @@ Public Class AppMacroClass
                                 Case "なし(ファイル)"
 
                                     PushFileLoopContext(lTargetFilePath, lLoopCount, lCntFileQuery)
-                                    mMsg.MessageOut(lMsg(lTargetFilePath & "を処理します。"), "正常", "")
-                                    Dim lResult As String = bodyExecutor.Invoke(lLoopCount)
-                                    lLoopFileResolutionSucceeded = True
-                                    ' Nothing marks that no result exists yet. This keeps "no body
-                                    ' ran" apart from a body that returned "".
-                                    If (lResultString Is Nothing) Then
-                                        lResultString = lResult
-                                    Else
-                                        lResultString &= lResult
-                                    End If
-                                    PopFileLoopContext()
+                                    Try
+                                        mMsg.MessageOut(lMsg(lTargetFilePath & "を処理します。"), "正常", "")
+                                        Dim lResult As String = bodyExecutor.Invoke(lLoopCount)
+                                        lLoopFileResolutionSucceeded = True
+                                        ' Nothing marks that no result exists yet. This keeps "no body
+                                        ' ran" apart from a body that returned "".
+                                        If (lResultString Is Nothing) Then
+                                            lResultString = lResult
+                                        Else
+                                            lResultString &= lResult
+                                        End If
+                                    Finally
+                                        PopFileLoopContext()
+                                    End Try
 
                                     ' ファイルごとにプログレスバーをカウントアップ
                                     With mMsg.ProgressBarStack
