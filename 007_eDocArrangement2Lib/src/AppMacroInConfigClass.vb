@@ -102,6 +102,9 @@ Public Class MacroMethod_GetGlobalDataForConfig
 
   Private mMacroClass As AppMacroInConfigClass
 
+  ' Keys whose values are currently being expanded on this thread.
+  <ThreadStatic> Private Shared mExpandingKeys As HashSet(Of String)
+
   Public Sub New(aMacroClass As AppMacroInConfigClass, aMacroName As String)
     MyBase.New(aMacroName)
     mMacroClass = aMacroClass
@@ -117,7 +120,15 @@ Public Class MacroMethod_GetGlobalDataForConfig
     With gConfig.Thread("Home").Thread("HomeType").Thread("livGlobalDataList").Thread("ListViewItem")
       If .Exists(tKey) Then
         ' The stored value is parsed again, so global data may itself contain macros.
-        Return mMacroClass.ParseMacro(.Thread(tKey).Thread("SubItem").DataValue("String"))
+        If mExpandingKeys Is Nothing Then mExpandingKeys = New HashSet(Of String)
+        If Not mExpandingKeys.Add(tKey) Then
+          Throw New AppException(String.Format("{0}マクロのキー「{1}」が循環参照しています。", mMacroName, tKey))
+        End If
+        Try
+          Return mMacroClass.ParseMacro(.Thread(tKey).Thread("SubItem").DataValue("String"))
+        Finally
+          mExpandingKeys.Remove(tKey)
+        End Try
       End If
     End With
 
