@@ -262,7 +262,7 @@ Public Class AppMacroMenuClass : Inherits BaseContextMenuClass
     Private Function GetMacroStringOfGetQrResult() As String
         Dim vStrBuilder As New StringBuilder
         Const REPLACE_STRING As String = "QRコード読み取り1"
-        Const MACRO_FROMAT As String = "{%GET_U({0},1,{1})}"
+        Const MACRO_FROMAT As String = "{{%GET_U({0},1,{1})}}"
         vStrBuilder.AppendLine(String.Format(MACRO_FROMAT, REPLACE_STRING, "Data"))
         vStrBuilder.AppendLine(String.Format(MACRO_FROMAT, REPLACE_STRING, "DegreeForRotatePage"))
         vStrBuilder.AppendLine(String.Format(MACRO_FROMAT, REPLACE_STRING, "Dgree"))
