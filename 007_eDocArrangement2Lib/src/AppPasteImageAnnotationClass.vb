@@ -47,7 +47,7 @@ Public Class AppPasteImageAnnotationClass
                                 If .Exists("txtPasteAnnoImageDpi") Then
                                     If .DataType("txtPasteAnnoImageDpi") = TreeDBClass.eDataType.Thread Then
                                         Dim lDpi As String
-                                        lDpi = .Thread("txtPasteAnnoImageDpi").DataValue("Text")
+                                        lDpi = ParseMacro(.Thread("txtPasteAnnoImageDpi").DataValue("Text"))
                                         If Not String.IsNullOrWhiteSpace(lDpi) Then
                                             lInitialData.ImageDpi.Any = lDpi
                                         End If
