@@ -216,10 +216,12 @@ Public Class AppToolReplaceFormCommonClass
           form.SearchString = CStr(GridToolReplaceSearchResult.SelectedRows(0).Cells(3).Value)
           form.ReplaceString = CStr(GridToolReplaceSearchResult.SelectedRows(0).Cells(4).Value)
           form.ShowDialog()
+          form.Dispose()
       End Select
       MenuEnabled(sender, True)
     Catch ex As System.Exception
       ErrorMessage(ex)
+      MenuEnabled(sender, True)
     End Try
   End Sub
 
