@@ -6,7 +6,7 @@ Public MustInherit Class BaseContextMenuClass
 
     Delegate Sub dClick(sender As Object, e As EventArgs) '(sender As Object, e As EventArgs)は必須。
 
-    Dim mClick As dClick
+    Dim mClicks As New System.Collections.Generic.Dictionary(Of ToolStripItem, dClick)
     Protected mForm As Form
     Protected WithEvents mContextMenuStrip As ContextMenuStrip
     Protected WithEvents mAllSelect As ToolStripMenuItem
@@ -62,6 +62,7 @@ Public MustInherit Class BaseContextMenuClass
                 ' Detaches the custom-click route. Removing a handler that was never attached does
                 ' nothing, so default items pass through this safely.
                 RemoveHandler CType(mContextMenuStrip.Items.Item(ii), ToolStripMenuItem).Click, AddressOf mCustom01_Click
+                mClicks.Remove(mContextMenuStrip.Items.Item(ii))
                 CType(mContextMenuStrip.Items.Item(ii), ToolStripMenuItem).Dispose()
 
             ElseIf TypeOf mContextMenuStrip.Items.Item(ii) Is ToolStripSeparator Then
@@ -151,8 +152,8 @@ Public MustInherit Class BaseContextMenuClass
     End Function
 
     ''' <summary>
-    ''' Adds a custom item whose Click is routed through mCustom01_Click to the delegate stored in
-    ''' mClick.
+    ''' Adds a custom item whose Click is routed through mCustom01_Click to the delegate stored for
+    ''' that item in mClicks.
     ''' </summary>
     Protected Function AddMenu(ByVal vClick As dClick,
                                ByVal vItems As ToolStripItemCollection, ByVal vName As String,
@@ -173,7 +174,7 @@ Public MustInherit Class BaseContextMenuClass
             .Enabled = vEnabled
         End With
 
-        mClick = vClick
+        mClicks(mItem) = vClick
         AddHandler mItem.Click, AddressOf mCustom01_Click
         AddMenu = mItem
 
@@ -202,7 +203,8 @@ Public MustInherit Class BaseContextMenuClass
     End Function
 
     Private Sub mCustom01_Click(sender As Object, e As EventArgs)
-        mClick.Invoke(sender, e)
+        Dim vClick As dClick = Nothing
+        If mClicks.TryGetValue(DirectCast(sender, ToolStripItem), vClick) Then vClick.Invoke(sender, e)
     End Sub
     ''' <summary>
     ''' Focuses the right-clicked control so that mForm.ActiveControl points at it when an item
