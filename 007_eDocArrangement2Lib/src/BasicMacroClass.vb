@@ -653,13 +653,12 @@ Public Class BasicMacroClass
             ' unit letter, nothing else. "M" means months and "m" means minutes. Inputs such
             ' as "3d", "+3D", "+1y2M" or " +3d" fail the match, and the date is then formatted
             ' unshifted with no error.
-            Dim grMatch As Match = Regex.Match(aDateAdd, "^([+-])(\d+)([qyMdwhms])$")
+            Dim grMatch As Match = Regex.Match(aDateAdd, "^([+-])([0-9０-９]+)([qyMdwhms])$")
             If grMatch.Success Then
                 Dim sign As Integer = 1
-                ' \d in .NET also matches non-ASCII decimal digits, such as full-width ones,
-                ' and Integer.Parse rejects those with a FormatException. A digit run too long
-                ' for Integer raises an OverflowException.
-                Dim n As Integer = Integer.Parse(grMatch.Groups(2).Value)
+                ' ASCII and full-width digits match; the full-width ones are made ASCII for
+                ' Integer.Parse. A digit run too long for Integer raises an OverflowException.
+                Dim n As Integer = Integer.Parse(grMatch.Groups(2).Value.Normalize(System.Text.NormalizationForm.FormKC))
                 Dim type As String = grMatch.Groups(3).Value
                 If grMatch.Groups(1).Value = "-" Then
                     ' sign stays 1 for "+" and becomes -1 for "-", so "-5d" gives n = 5, sign
