@@ -185,7 +185,7 @@ Namespace Global.BelvoRo.InOut
             End If
             bufferSize *= 1024
 
-            Dim readByte = New Byte(bufferSize) {}
+            Dim readByte = New Byte(bufferSize - 1) {}
             ' New Byte(4) gives 5 bytes, enough for the 4-byte BOM checks. preReadSize is the
             ' number actually read, so a short file skips the longer checks.
             Dim preReadByteField = New Byte(4) {}
@@ -216,6 +216,7 @@ Namespace Global.BelvoRo.InOut
                         ' of each code unit.
                         offset = 0
                         lineFeedOffset = 4
+                        readStream.Seek(4, SeekOrigin.Begin)
                     ElseIf Not (offset >= 0) AndAlso
                        preReadByteField(0) = &H0 AndAlso
                        preReadByteField(1) = &H0 AndAlso
@@ -223,6 +224,7 @@ Namespace Global.BelvoRo.InOut
                        preReadByteField(3) = &HFF Then
                         offset = 3
                         lineFeedOffset = 4
+                        readStream.Seek(4, SeekOrigin.Begin)
                     End If
                 End If
                 If Not (offset >= 0) AndAlso
@@ -232,6 +234,7 @@ Namespace Global.BelvoRo.InOut
                    preReadByteField(2) = &HBF Then
                     offset = 0
                     lineFeedOffset = 1
+                    readStream.Seek(3, SeekOrigin.Begin)
                 End If
                 If Not (offset >= 0) AndAlso
                    1 < preReadSize Then
@@ -242,11 +245,13 @@ Namespace Global.BelvoRo.InOut
                         ' and byte 1 for big-endian, again the low-order byte.
                         offset = 0
                         lineFeedOffset = 2
+                        readStream.Seek(2, SeekOrigin.Begin)
                     ElseIf Not (offset >= 0) AndAlso
                        preReadByteField(0) = &HFE AndAlso
                        preReadByteField(1) = &HFF Then
                         offset = 1
                         lineFeedOffset = 2
+                        readStream.Seek(2, SeekOrigin.Begin)
                     End If
                 End If
                 ' Without a BOM the pre-read bytes are ordinary text, so the stream goes back to
