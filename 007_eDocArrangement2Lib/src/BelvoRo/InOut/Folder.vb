@@ -260,7 +260,7 @@ Public Class Folder
 																		 ' inherited and explicit rules count. An exception
 																		 ' for a single rule is swallowed, and that rule is
 																		 ' skipped.
-																		 If CType(item.IdentityReference, System.Security.Principal.NTAccount).Value.ToLower() = userOrGroup.ToLower() Then
+																		 If item.AccessControlType = System.Security.AccessControl.AccessControlType.Allow AndAlso CType(item.IdentityReference, System.Security.Principal.NTAccount).Value.ToLower() = userOrGroup.ToLower() Then
 																			 ' 指定されたフォルダーには今のグループが存在し
 																			 directoryHasSomeRights = True
 
