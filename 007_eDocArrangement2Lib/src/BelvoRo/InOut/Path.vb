@@ -200,7 +200,7 @@ Namespace Global.BelvoRo.InOut
         ''' of the name. For example, "a.tar.gz" gives ".gz", ".profile" gives "" and "name." gives
         ''' ".".
         ''' </summary>
-        Private Shared ReadOnly mReExtension As Regex = New Regex("(?<!(?:^|[\\/])\.*)\.[^\.]*$")
+        Private Shared ReadOnly mReExtension As Regex = New Regex("(?<!(?:^|[\\/])\.*)\.[^\.\\/]*$")
 
         ''' <summary>
         ''' Matches a whole "." or ".." segment between backslashes or at either end. "a\..\b" and
