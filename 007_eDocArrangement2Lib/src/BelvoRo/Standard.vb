@@ -357,7 +357,7 @@ Public Class Standard
             result(elms(0)) = elms.Skip(1).Select(
                 Function(elem_ As String) As String
                     ' A NUL character already present in a value comes out as '\'.
-                    Dim v As String = elem_.Replace("\\", vbNullChar).Replace("\\n", vbLf).Replace("\\r", vbCr).Replace("\\t", vbTab).Replace(vbNullChar, "\")
+                    Dim v As String = elem_.Replace("\\", vbNullChar).Replace("\n", vbLf).Replace("\r", vbCr).Replace("\t", vbTab).Replace(vbNullChar, "\")
                     Return v
                 End Function).ToList
         Next
@@ -378,7 +378,7 @@ Public Class Standard
                           Function(elem_ As String) As String
                               ' Backslashes are escaped first so the backslashes added for tab, CR
                               ' and LF are not doubled again.
-                              Return elem_.Replace("\", "\\").Replace(vbTab, "\\t").Replace(vbCr, "\\r").Replace(vbLf, "\\n")
+                              Return elem_.Replace("\", "\\").Replace(vbTab, "\t").Replace(vbCr, "\r").Replace(vbLf, "\n")
                           End Function))
             lst.Add(String.Join(vbTab, sset))
         Next
