@@ -21,8 +21,9 @@ Public Class ColorDialogEx
             Dim y As Integer = CInt((mParentForm.Height - cdHeight) / 2)
             Dim X0 As Integer = mParentForm.Left + x
             Dim Y0 As Integer = mParentForm.Top + y
-            Dim wk As Integer = Screen.PrimaryScreen.WorkingArea.Width
-            Dim hk As Integer = Screen.PrimaryScreen.WorkingArea.Height
+            Dim wa As System.Drawing.Rectangle = Screen.FromControl(mParentForm).WorkingArea
+            Dim wk As Integer = wa.Right
+            Dim hk As Integer = wa.Bottom
             If wk < X0 + cdWidth Then
                 X0 = wk - cdWidth
             End If
@@ -30,11 +31,11 @@ Public Class ColorDialogEx
                 Y0 = hk - cdHeight
             End If
 
-            If X0 < 0 Then
-                X0 = 0
+            If X0 < wa.Left Then
+                X0 = wa.Left
             End If
-            If Y0 < 0 Then
-                Y0 = 0
+            If Y0 < wa.Top Then
+                Y0 = wa.Top
             End If
             MoveWindow(hWnd, X0, Y0, cdWidth, cdHeight, True)
             Return IntPtr.Zero
