@@ -48,9 +48,9 @@ Public Class SvCommon
                 If fld.IndexOf(Delimiter) > -1 Then
                     doEnclose = True
                 End If
-                ' Only the CR LF pair forces enclosure here. The reader rejoins continued
-                ' lines with the same pair.
-                If fld.IndexOf(ControlChars.CrLf) > -1 Then
+                ' Any CR or LF forces enclosure here, because the reader splits lines on either.
+                ' The reader rejoins continued lines with the CR LF pair.
+                If fld.IndexOf(ControlChars.Cr) > -1 OrElse fld.IndexOf(ControlChars.Lf) > -1 Then
                     doEnclose = True
                 End If
             End If
@@ -310,7 +310,7 @@ Public Class SvReader
                         ' kept as ordinary text.
                         If lenEncloserBegin = 1 AndAlso currentChar = firstEncloserBegin AndAlso sbuf.Length = 0 Then
                             statusParse = eStatusParseSv.STRING_ENCLOSER
-                        ElseIf lenEncloserBegin > 1 AndAlso walkChar > lenEncloserBegin - 1 AndAlso line.Substring(walkChar - lenEncloserBegin, lenEncloserBegin) = mEncloserBegin AndAlso sbuf.Length = 0 Then
+                        ElseIf lenEncloserBegin > 1 AndAlso walkChar > lenEncloserBegin - 1 AndAlso line.Substring(walkChar - lenEncloserBegin, lenEncloserBegin) = mEncloserBegin AndAlso sbuf.Length = lenEncloserBegin - 1 Then
                             statusParse = eStatusParseSv.STRING_ENCLOSER
                             sbuf.Remove(sbuf.Length - (lenEncloserBegin - 1), lenEncloserBegin - 1)
                         ElseIf lenDelimiter = 1 AndAlso currentChar = firstDelimiter Then
@@ -700,7 +700,11 @@ Public Class TreeViewSaveLoadClass
                             ' insertion shifts vTreeNode's index, so order is kept: with
                             ' vTreeNode at index 2, A goes to 2, then B goes to 3, giving A,
                             ' B, vTreeNode.
-                            cNode = vTreeNode.Parent.Nodes.Insert(vTreeNode.Index, vKey, .Thread(vKey).DataValue("Text"))
+                            If vTreeNode.Parent Is Nothing Then
+                                cNode = mTreeView.Nodes.Insert(vTreeNode.Index, vKey, .Thread(vKey).DataValue("Text"))
+                            Else
+                                cNode = vTreeNode.Parent.Nodes.Insert(vTreeNode.Index, vKey, .Thread(vKey).DataValue("Text"))
+                            End If
                         End If
                         SetNodeProperty(cNode, .Thread(vKey))
                     End If
@@ -745,6 +749,7 @@ Public Class TreeViewSaveLoadClass
                     Else
                         c = c.Nodes.Item(.DataValue(vKey))
                     End If
+                    If c Is Nothing Then Return Nothing
                 End If
             Next
         End With
@@ -807,11 +812,11 @@ Public Class TreeViewSaveLoadClass
             SaveSub(vNode, TreeData)
         Next
         If Not mTreeView.SelectedNode Is Nothing Then
-            mTreeData.AddData(GetFullPathOfKey(mTreeView.SelectedNode), "SelectedNode")
+            TreeData.AddData(GetFullPathOfKey(mTreeView.SelectedNode), "SelectedNode")
         ElseIf mTreeView.Nodes.Count = 0 Then
-            mTreeData.AddData("", "SelectedNode")
+            TreeData.AddData("", "SelectedNode")
         Else
-            mTreeData.AddData(GetFullPathOfKey(mTreeView.Nodes(0)), "SelectedNode")
+            TreeData.AddData(GetFullPathOfKey(mTreeView.Nodes(0)), "SelectedNode")
         End If
     End Sub
     ''' <summary>
@@ -840,8 +845,8 @@ Public Class TreeViewSaveLoadClass
             .AddData(vNode.StateImageKey, "StateImageKey")
             .AddData(CStr(vNode.IsExpanded), "IsExpanded")
             ' A Tag of Nothing writes no "Tag" entry. Any other Tag is stored in its CStr
-            ' form.
-            If Not vNode.Tag Is Nothing Then .AddData(CStr(vNode.Tag), "Tag")
+            ' form, or its ToString form when CStr cannot convert it.
+            If Not vNode.Tag Is Nothing Then .AddData(If(TypeOf vNode.Tag Is IConvertible OrElse TypeOf vNode.Tag Is Char(), CStr(vNode.Tag), vNode.Tag.ToString()), "Tag")
         End With
         Return vTreeDataNode
     End Function
