@@ -1770,7 +1770,13 @@ Public Class ConfigManagerClass
                 End If
 
                 '  インポート先の親ノードを決定
-                Dim vParentNode As TreeDBClass = ResolveImportParent(vBatchList, vAllRemoveResult, vParentFolderName)
+                Dim vParentNode As TreeDBClass = Nothing
+                Try
+                    vParentNode = ResolveImportParent(vBatchList, vAllRemoveResult, vParentFolderName)
+                Catch ex As InvalidOperationException
+                    mConfig.Rollback()
+                    Throw
+                End Try
 
                 '  再帰的にインポート
                 ImportNodeRecursive(vParentNode, vNodeJsonVal)
@@ -2471,9 +2477,8 @@ Public Class ConfigManagerClass
     ''' </summary>
     Public Sub ImportAll(ByVal vJsonString As String, ByVal vForce As Boolean)
         ' Home and each section commit separately, so a failure in a later section leaves earlier
-        ' sections imported. Batches go through ImportAllSection, which finds existing entries by
-        ' BatchType only. Replacements there are appended to the list, not moved back to their old
-        ' position.
+        ' sections imported. Batches go through ImportAllBatches, which finds existing batches and
+        ' folders by name and puts replacements back at their old position.
         If mSchemaData Is Nothing Then
             Throw New InvalidOperationException("schema.jsonが読み込まれていません。Import実行にはschema.jsonが必要です。")
         End If
@@ -2535,7 +2540,9 @@ Public Class ConfigManagerClass
         ImportAllSection(vRootData, "databases", "DatabaseList", "DatabaseType", vForce, "データベース")
         ImportAllSection(vRootData, "mailservers", "MailServerList", "MailServerType", vForce, "メールサーバー")
         ImportAllSection(vRootData, "seqnos", "SequentialNumberList", "SequentialNumberType", vForce, "連番")
-        ImportAllSection(vRootData, "batches", "BatchList", "BatchType", vForce, "バッチ")
+        If JArrProp(vRootData, "batches") IsNot Nothing Then
+            ImportAllBatches(vJsonString, vForce)
+        End If
     End Sub
 
     ''' <summary>
