@@ -46,15 +46,21 @@ Public Class DataSaveLoadClass
     Public Shared Sub BinarySave(ByVal vData As DataClass, ByVal vFileName As String)
         Dim binFmt As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
         Dim f As New System.IO.FileStream(vFileName, FileMode.Create)
-        binFmt.Serialize(f, vData)
-        f.Close()
+        Try
+            binFmt.Serialize(f, vData)
+        Finally
+            f.Close()
+        End Try
     End Sub
 
     Public Shared Sub BinaryLoad(ByVal vData As DataClass, ByVal vFileName As String)
         Dim binFmt As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
         Dim f As New System.IO.FileStream(vFileName, FileMode.Open, FileAccess.Read, FileShare.Read)
-        vData = binFmt.Deserialize(f)
-        f.Close()
+        Try
+            vData = binFmt.Deserialize(f)
+        Finally
+            f.Close()
+        End Try
     End Sub
 
     Public Sub Save(ByVal vData As DataClass, Optional ByVal vFileName As String = "", Optional ByVal vLabel As String = "")
@@ -151,7 +157,7 @@ Public Class DataSaveLoadClass
         mpSaveXml = AddressOf SaveXmlSub
         mFs = New FileStreamClass(vFileName, False, vEncoding, "")
 
-        mFs.WriteLineNow("<?xml version=" & Chr(34) & "1.0" & Chr(34) & " encoding=" & Chr(34) & "UTF-8" & Chr(34) & "?>")
+        mFs.WriteLineNow("<?xml version=" & Chr(34) & "1.0" & Chr(34) & " encoding=" & Chr(34) & vEncoding.WebName & Chr(34) & "?>")
         mFs.WriteLineNow("<" & vRootName & ">")
         vData.Accept(mpSaveXml)
         mFs.WriteLineNow("</" & vRootName & ">")
@@ -288,7 +294,7 @@ Public Class DataSaveLoadClass
                             Exit For
                         End If
                     Next
-                    If lSubscript <> UBound(lArray) OrElse lArray(lSubscript) <> "" Then
+                    If lSubscript <= UBound(lArray) AndAlso lArray(lSubscript) <> "" Then
                         If Left(lArray(lSubscript), 4) <> "[!#]" Then
                             If mLoadOptionOfThreadKey.Count > 0 Then
                                 If lReadFlag = False Then
@@ -344,6 +350,7 @@ _READ_START:
                                                     lno += 1
                                                 Loop
                                                 lp = .InsertThread(lpModify, lObjKey & lno)
+                                                lp.Name = Decode(lArray(lSubscript + 2))
                                             Else
                                                 lp = .InsertThread(lpModify, lObjKey)
                                                 lp.Name = Decode(lArray(lSubscript + 2))
@@ -385,6 +392,7 @@ _READ_START:
         Dim lLevel As New Stack
         Dim lReadFlag As Boolean = False
 
+        Try
         Do While lReader.Read()
             Select Case lReader.NodeType
 
@@ -421,7 +429,9 @@ _READ_START:
             End Select
         Loop
 
-        lReader.Close()
+        Finally
+            lReader.Close()
+        End Try
     End Sub
 
     Private Sub ReadFile(ByVal vStartNo As Integer, ByVal vEndNo As Integer)
@@ -497,7 +507,7 @@ _READ_START:
     End Sub
 
     Private Sub ReadStringOfLabelMode(ByVal vString As String, ByVal vLabel As String)
-        Dim lLine As Short = 0
+        Dim lLine As Integer = 0
 
         mReadBuffer.Clear()
         If Not vString Is Nothing Then
@@ -621,13 +631,13 @@ _READ_START:
             ToText = ""
         Else
             Dim lBuilder As New StringBuilder(vString)
-            lBuilder.Replace("&amp;", "&")
             lBuilder.Replace("&lt;", "<")
             lBuilder.Replace("&gt;", ">")
             lBuilder.Replace("&quot;", ControlChars.Quote)
             lBuilder.Replace("&#39;", "'")
             lBuilder.Replace("&#xD;", ControlChars.Cr)
             lBuilder.Replace("&#xA;", ControlChars.Lf)
+            lBuilder.Replace("&amp;", "&")
             ToText = lBuilder.ToString
         End If
     End Function
