@@ -105,7 +105,8 @@ Public Class DataSaveLoadForTreeDBClass
 
             '保存バッファのクリア
             mWriteBuffer.Clear()
-            ' Indentation uses mCurrentLevel as the last GetSaveString left it, 0 at first.
+            ' Indentation is relative to vData, as in GetSaveString.
+            mCurrentLevel = vData.LevelNo
             vData.Accept(mpVisit)
 
             ' Existing label: copy the lines before it, write the new block in its place, then
@@ -218,7 +219,7 @@ Public Class DataSaveLoadForTreeDBClass
 
         mFs = New FileStreamClass(vFileName, False, vEncoding, "")
 
-        mFs.WriteLineNow("<?xml version=""1.0"" encoding=""UTF-8""?>")
+        mFs.WriteLineNow("<?xml version=""1.0"" encoding=""" & vEncoding.WebName & """?>")
         mFs.WriteLineNow("<" & vRootName & ">")
         ' The root name is written as given, without escaping.
         vData.Accept(mpSaveXml)
@@ -426,7 +427,7 @@ Public Class DataSaveLoadForTreeDBClass
                 Next
 
                 ' 空白行じゃなかったら
-                If Not (vCount = UBound(vSplit) AndAlso vSplit(vCount) = "") Then
+                If Not (vCount > UBound(vSplit) OrElse (vCount = UBound(vSplit) AndAlso vSplit(vCount) = "")) Then
 
                     ' A field starting with [!#] marks a line that is not loaded.
                     If Left(vSplit(vCount), 4) <> "[!#]" Then
@@ -579,7 +580,7 @@ Public Class DataSaveLoadForTreeDBClass
     Public Sub LoadXml(ByVal vData As TreeDBClass, ByVal vFileName As String, ByVal vRootName As String)
 
         ' The reader decodes entities in attributes, so ToText is not needed.
-        Dim vReader As XmlReader = XmlReader.Create(vFileName)
+        Using vReader As XmlReader = XmlReader.Create(vFileName)
         Dim vCurrentElem As Stack = New Stack
         Dim vFoundRoot = False
 
@@ -628,6 +629,7 @@ Public Class DataSaveLoadForTreeDBClass
 
         End While
         vReader.Close()
+        End Using
 
     End Sub
 
@@ -713,7 +715,7 @@ Public Class DataSaveLoadForTreeDBClass
 
         Dim vReadString As String
         Dim vStartLabelFind As Boolean
-        Dim vReadNo As Short = 0
+        Dim vReadNo As Integer = 0
 
         mReadBuffer.Clear()
 
@@ -738,7 +740,7 @@ Public Class DataSaveLoadForTreeDBClass
                     End If
                 End If
 
-                vReadNo += CShort(1)
+                vReadNo += 1
             Next
 
         End If
@@ -872,13 +874,13 @@ Public Class DataSaveLoadForTreeDBClass
             Return ""
         End If
         Dim vBuffer As New StringBuilder(vString)
-        vBuffer.Replace("&amp;", "&")
         vBuffer.Replace("&lt;", "<")
         vBuffer.Replace("&gt;", ">")
         vBuffer.Replace("&quot;", """")
         vBuffer.Replace("&#39;", "'")
         vBuffer.Replace("&#xD;", vbCr)
         vBuffer.Replace("&#xA;", vbLf)
+        vBuffer.Replace("&amp;", "&")
         Return vBuffer.ToString()
     End Function
 End Class
