@@ -167,6 +167,7 @@ Public Class MacroMethod_DwOpen
         Dim procName As String = aArg(0)
         Dim xdwFilePath As String = aArg(1)
         Dim strOption As String = If(aArg.Count >= 3, aArg(2), "")
+        Dim xdwDocument As DocuWorksDocument = Nothing
 
         Try
             ' A single DocuWorks instance is stored under an empty name and reused by every later
@@ -212,7 +213,7 @@ Public Class MacroMethod_DwOpen
             initial.BinderColor.Ja = value
 
             'DocuWorks文書をオープンする
-            Dim xdwDocument As DocuWorksDocument = document.OpenDocument(xdwFilePath, openMode, initial, procName)
+            xdwDocument = document.OpenDocument(xdwFilePath, openMode, initial, procName)
 
             'ドキュメントファイルまたは元データファイルを展開する
             Dim extractWorkFolder As String = ""
@@ -241,6 +242,11 @@ Public Class MacroMethod_DwOpen
 
             Return ""
         Catch ex As BelvoRo.DocuWorksException
+            ' A failure while closing is swallowed so it cannot hide the error being handled.
+            Try
+                xdwDocument?.Close()
+            Catch
+            End Try
             'このデータは処理したが、エラーになったことを記録する
             mMacroClass.AppMacro.DataManager.AddObjectByName(procName, False, AppDataManagerClass.enumObjectTypeByName.ProcResult)
             ' The specific catches must stay ahead of the general Exception catch, which would
@@ -248,10 +254,18 @@ Public Class MacroMethod_DwOpen
             mMacroClass.DocuWorksExceptionProc(ex, "")
             Return ""
         Catch ex As AppException
+            Try
+                xdwDocument?.Close()
+            Catch
+            End Try
             'このデータは処理したが、エラーになったことを記録する
             mMacroClass.AppMacro.DataManager.AddObjectByName(procName, False, AppDataManagerClass.enumObjectTypeByName.ProcResult)
             Throw ex
         Catch ex As Exception
+            Try
+                xdwDocument?.Close()
+            Catch
+            End Try
             'このデータは処理したが、エラーになったことを記録する
             mMacroClass.AppMacro.DataManager.AddObjectByName(procName, False, AppDataManagerClass.enumObjectTypeByName.ProcResult)
             Throw New AppException(String.Format("{0}マクロでエラーが発生しました。 {1}", mMacroName, ex.Message))
