@@ -173,12 +173,14 @@ Public Class FileStreamClass
         tfp.Delimiters = New String() {","}
         tfp.TrimWhiteSpace = False
 
-        While Not tfp.EndOfData
-            Dim fields() As String = tfp.ReadFields
-            mData.Add(fields)
-        End While
-
-        tfp.Close()
+        Try
+            While Not tfp.EndOfData
+                Dim fields() As String = tfp.ReadFields
+                mData.Add(fields)
+            End While
+        Finally
+            tfp.Close()
+        End Try
 
     End Sub
 
@@ -620,7 +622,7 @@ Public Class FileStreamClass
             bom = False
             ' The encoding returned writes a byte order mark only when the file started with
             ' one.
-            If byts(0) = &HEF And byts(1) = &HBB And byts(2) = &HBF Then bom = True
+            If size >= 3 AndAlso byts(0) = &HEF AndAlso byts(1) = &HBB AndAlso byts(2) = &HBF Then bom = True
             Return New System.Text.UTF8Encoding(bom)
         End If
 
