@@ -801,12 +801,11 @@ Public Class FileSystem2
           If Not rain Then
             '(アクセス権が十分でない場合)与えられたアクセス権を設定
             If fileACL IsNot Nothing Then
-              ' SetAccessRule replaces the account's existing Allow rules with exactly the given
-              ' rights.
-              fileACL.SetAccessRule(fileAccessRule)
+              ' AddAccessRule merges the given rights into the account's existing Allow rules.
+              fileACL.AddAccessRule(fileAccessRule)
             End If
             If directoryACL IsNot Nothing Then
-              directoryACL.SetAccessRule(folderAccessRule)
+              directoryACL.AddAccessRule(folderAccessRule)
             End If
             result = True
           End If
