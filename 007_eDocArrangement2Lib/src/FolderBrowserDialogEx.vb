@@ -20,6 +20,7 @@ Public Class FolderBrowserDialogEx
 
     Private hOwner As IntPtr = IntPtr.Zero
     Private hHook As IntPtr = IntPtr.Zero
+    Private mHookProc As HOOKPROC
     Private mFolderBrowserDialog As New System.Windows.Forms.FolderBrowserDialog
 
     Public Property Description As String
@@ -122,10 +123,13 @@ Public Class FolderBrowserDialogEx
         Dim currentThreadId As IntPtr = GetCurrentThreadId()
         ' The hook must be in place before ShowDialog, because the dialog window is created and
         ' activated inside that modal call on this thread.
-        hHook = SetWindowsHookEx(AddressOf HookProcess, hInst, currentThreadId)
+        mHookProc = AddressOf HookProcess
+        hHook = SetWindowsHookEx(mHookProc, hInst, currentThreadId)
 
         'フォルダ選択ダイアログを表示する
-        Return mFolderBrowserDialog.ShowDialog(owner)
+        Dim result As DialogResult = mFolderBrowserDialog.ShowDialog(owner)
+        GC.KeepAlive(mHookProc)
+        Return result
     End Function
 
 #Region "Win32 constants"
