@@ -178,13 +178,16 @@ Public Class JsonClass
         mSb = New System.Text.StringBuilder
 
         mFs = New FileStreamClass(aFileName, False, mEncoding, "")
-        mCurrentType = New Stack(Of SaveJsonCurrentType)
-        ' Overrides any value set through IndentString.
-        mIndentString = aIndent
-        mData.Accept(mpSaveJson)
-        ' The whole document is built in memory and written in a single call.
-        mFs.WriteNow(mSb.ToString)
-        mFs.CloseWriterHandle()
+        Try
+            mCurrentType = New Stack(Of SaveJsonCurrentType)
+            ' Overrides any value set through IndentString.
+            mIndentString = aIndent
+            mData.Accept(mpSaveJson)
+            ' The whole document is built in memory and written in a single call.
+            mFs.WriteNow(mSb.ToString)
+        Finally
+            mFs.CloseWriterHandle()
+        End Try
     End Sub
 
     ' Json書式化
