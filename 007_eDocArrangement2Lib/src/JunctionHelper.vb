@@ -171,10 +171,12 @@ Friend NotInheritable Class JunctionHelper
         End Try
         For Each dir As String In vSubDirs
             Dim vIsJunction As Boolean = False
+            Dim vIsReparse As Boolean = False
             Try
                 ' Any error while checking one entry only marks it as not a junction, so the scan
                 ' carries on.
-                vIsJunction = IsReparsePoint(dir) AndAlso GetMountPointTag(dir) = IO_REPARSE_TAG_MOUNT_POINT
+                vIsReparse = IsReparsePoint(dir)
+                vIsJunction = vIsReparse AndAlso GetMountPointTag(dir) = IO_REPARSE_TAG_MOUNT_POINT
             Catch
                 vIsJunction = False
             End Try
@@ -182,7 +184,7 @@ Friend NotInheritable Class JunctionHelper
             ' out of loops through a junction that points at an ancestor.
             If vIsJunction Then
                 vResult.Add(dir)
-            ElseIf recursive Then
+            ElseIf recursive AndAlso Not vIsReparse Then
                 ' ジャンクションでない通常フォルダーにのみ再帰
                 EnumerateJunctionsCore(dir, True, vResult)
             End If
