@@ -48,7 +48,7 @@ Public Class LogClass
             mEncoding = vEncoding
         End If
 
-        If My.Computer.FileSystem.DirectoryExists(System.IO.Path.GetDirectoryName(vFileName)) = False Then
+        If String.IsNullOrEmpty(System.IO.Path.GetDirectoryName(vFileName)) = False AndAlso My.Computer.FileSystem.DirectoryExists(System.IO.Path.GetDirectoryName(vFileName)) = False Then
             My.Computer.FileSystem.CreateDirectory(System.IO.Path.GetDirectoryName(vFileName))
         End If
 
