@@ -87,7 +87,10 @@ Public Class MacroMethod_Mid
 		End If
 
 		Dim aSrc As String = aArg(0)
-		Dim aStartPos As Integer = Integer.Parse(aArg(1))
+		Dim aStartPos As Integer
+		If Not Integer.TryParse(aArg(1), aStartPos) Then
+			Throw New AppException(String.Format("{0}マクロの2番目の引数は数字を指定してください。", mMacroName))
+		End If
 		' The start is 1-based. A start past the last character returns "".
 		If (aSrc.Length < aStartPos) Then
 			Return ""
@@ -504,7 +507,7 @@ Public Class MacroMethod_String
 		If aLen < 0 Then
 			Return ""
 		End If
-		If aStr.Length > 1 Then
+		If aStr.Length <> 1 Then
 			Dim sbuf As StringBuilder = New StringBuilder
 			For i As Integer = 1 To (aLen)
 				sbuf.Append(aStr)
