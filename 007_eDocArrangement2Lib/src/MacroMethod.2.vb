@@ -108,6 +108,7 @@ Public Class MacroMethod_Get
                             Return GetCurrentLoopFileList(aArg(1), KeyString, aArg(2))
                         End If
                     Else
+                        If aArg.Count < 2 Then Throw New AppException("GET(" & KeyString & ")マクロの引数で区切り文字を指定してください。")
                         Return GetCurrentLoopFileList(aArg(1), KeyString)
                     End If
                 End If
@@ -123,6 +124,7 @@ Public Class MacroMethod_Get
                             Return GetCurrentLoopFileList(aArg(1), KeyString, aArg(2))
                         End If
                     Else
+                        If aArg.Count < 2 Then Throw New AppException("GET(" & KeyString & ")マクロの引数で区切り文字を指定してください。")
                         Return GetCurrentLoopFileList(aArg(1), KeyString)
                     End If
                 End If
