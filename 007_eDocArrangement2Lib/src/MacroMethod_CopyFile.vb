@@ -119,7 +119,7 @@ Public Class MacroMethod_MultiCopyFile
             Throw New AppException(
                 String.Format("{0}マクロの引数は3個指定してください。", mMacroName))
         End If
-        If Not IsNumeric(aArg(2)) Then
+        If Not IsNumeric(aArg(2)) OrElse Not Integer.TryParse(aArg(2), Nothing) Then
             Throw New AppException(
                 String.Format("{0}マクロの3番目の引数は数字を指定してください。", mMacroName))
         End If
