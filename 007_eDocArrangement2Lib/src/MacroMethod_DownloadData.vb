@@ -69,6 +69,8 @@ Public Class MacroMethod_DownloadData
 			' same Data value and returns "-1" instead of throwing.
 			mMacroClass.UserDataMacro.UserData.CreateThread(aOutKey_arg).AddData(ex.Message, "Data")
 			Return "-1"
+		Finally
+			aClient.Dispose()
 		End Try
 	End Function
 
