@@ -27,8 +27,8 @@ Public Class MacroMethod_ExcelCloseBook
 		End If
 
 		Dim resultCode As Integer = 0
-		' Every exception inside this block, including result-code failures, is caught and not
-		' rethrown, so the macro always returns an empty string.
+		' Every exception inside this block, including result-code failures, is caught and
+		' rethrown as an AppException, so the macro returns an empty string only on success.
 		Try
 			Dim bookKey As String
 			If (aArg.Count = 0) OrElse String.IsNullOrWhiteSpace(aArg(0)) Then
@@ -60,6 +60,7 @@ Public Class MacroMethod_ExcelCloseBook
 			' Reached only when the close returned result code zero.
 			mMacroClass.OutputMessage($"Excelファイルをクローズしました。 キー: {bookKey}")
 		Catch ex As Exception
+			Throw New AppException(ex.Message)
 		End Try
 		Return String.Empty
 	End Function
