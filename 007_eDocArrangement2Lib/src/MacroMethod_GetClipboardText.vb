@@ -5,6 +5,7 @@ Public Class MacroMethod_GetClipboardText
 
 	Private mMacroClass As BasicMacroClass
 	Private mClipboardText As String
+	Private mClipboardError As Exception
 
 	Public Sub New(aMacroClass As BasicMacroClass, aMacroName As String)
 		MyBase.New(aMacroName)
@@ -33,11 +34,20 @@ Public Class MacroMethod_GetClipboardText
 		lThread.Start()
 		lThread.Join()
 
+		If (mClipboardError IsNot Nothing) Then
+			Throw New AppException(String.Format("{0}マクロでクリップボードを読み取れませんでした。{1}", mMacroName, mClipboardError.Message))
+		End If
+
 		Return mClipboardText
 	End Function
 
 	Private Sub GetClipboardText()
-		mClipboardText = System.Windows.Forms.Clipboard.GetText()
+		mClipboardError = Nothing
+		Try
+			mClipboardText = System.Windows.Forms.Clipboard.GetText()
+		Catch ex As Exception
+			mClipboardError = ex
+		End Try
 	End Sub
 
 End Class
