@@ -82,7 +82,7 @@ Public Class MacroMethod_GetProcessInfo
 				Case "WorkingSet"
 					Return aProcData.WorkingSet64.ToString
 				Case Else
-					Throw New AppException(String.Format("{0}マクロの引数で指定されたメッセージ名が正しくありません。メッセージ名=""{1}""", mMacroName, aProcName_arg))
+					Throw New AppException(String.Format("{0}マクロの引数で指定されたメッセージ名が正しくありません。メッセージ名=""{1}""", mMacroName, aParam_arg))
 			End Select
 		Catch ex As Exception
 			Throw New AppException(mMacroName & "マクロでエラーが発生しました。 プロセス名=" & aProcessName & " 処理名=" & aProcName_arg & " 項目名=" & aParam_arg & " " & ex.Message)
