@@ -149,10 +149,7 @@ Public Class MacroMethod_GetSeqNoAndCountUp
                 Dim sharedSeqNumber As TreeDBClass = sharedSeqNumbers.CreateThread("連番").CreateThread(seqNoName)
                 sharedSeqNumber.AddData(noText, "番号")
                 sharedSeqNumber.AddData(lastResetDay, "最終リセット日")
-                sharedSeqNumbers.Commit()
             End If
-
-            sequenceSettings.Commit()
 
             'ゼロパディングの指定があった場合は、この時点で前に0を埋める
             If seqNoSetType.Thread("chkSeqNumberZeroPadding").DataValue("Checked") = "True" Then
@@ -167,6 +164,9 @@ Public Class MacroMethod_GetSeqNoAndCountUp
 
             ' Stored under the setting name so GET_LAST_SEQ_NO returns this same padded value.
             Me.mMacroClass.DataManager.AddStringByName(seqNoName, ret, AppDataManagerClass.enumObjectTypeByName.SequentialNumber)
+
+            sharedSeqNumbers?.Commit()
+            sequenceSettings.Commit()
         Catch ex As Exception
             sequenceSettings.Rollback()
             sharedSeqNumbers?.Rollback()
@@ -301,7 +301,7 @@ Public Class MacroMethod_GetSeqNoAndCountUp
             '最終リセット日に今日を記録
             seqNoSetType.Thread("txtSeqNumberLastResetDay").AddData(currentTime, "Text")
             '次に値をとる番号を初期値に戻す
-            seqNoSetType.Thread("txtSeqNumber").AddData(seqNoSetType.Thread("txtSeqNumberInit").DataValue("Text"), "Text")
+            seqNoSetType.Thread("txtSeqNumber").AddData(Me.mMacroClass.ParseMacro(seqNoSetType.Thread("txtSeqNumberInit").DataValue("Text")), "Text")
             Me.mMacroClass.OutputMessage(aCurrent.DataValue("Text") & "をリセットしました。")
         End If
         seqNoSetType = Nothing
