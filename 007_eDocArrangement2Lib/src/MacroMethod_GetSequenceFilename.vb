@@ -21,8 +21,8 @@ Public Class MacroMethod_GetSequenceFilename
 			Return lFilePath
 		End If
 
-		Dim lChangedFilePath As String = System.IO.Path.GetDirectoryName(lFilePath) _
-			& "\" & System.IO.Path.GetFileNameWithoutExtension(lFilePath)
+		Dim lChangedFilePath As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(lFilePath), _
+			System.IO.Path.GetFileNameWithoutExtension(lFilePath))
 		Dim lExtension As String = System.IO.Path.GetExtension(lFilePath)
 		' Tries name_0001 through name_9999 and keeps the extension, e.g. C:\a\doc.pdf becomes
 		' C:\a\doc_0001.pdf. Only files are checked, not folders.
