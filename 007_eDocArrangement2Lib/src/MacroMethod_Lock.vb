@@ -55,7 +55,7 @@ Public Class MacroMethod_Lock
 				' Create the parent folder so that OpenOrCreate can create the lock file inside
 				' it.
 				Dim aDir As String = IO.Path.GetDirectoryName(aLockFilePath_arg)
-				If IO.Directory.Exists(aDir) = False Then
+				If String.IsNullOrEmpty(aDir) = False AndAlso IO.Directory.Exists(aDir) = False Then
 					IO.Directory.CreateDirectory(aDir)
 				End If
 			End If
