@@ -134,9 +134,9 @@ Public Class MacroMethod_PrintDocument
                 Catch ex As Exception
                     ' 例外が発生した場合もジョブクリア
                     BelvoRo.Printing.PrinterInfo.ClearAllPrintJobs(lPrinterName)
-                    ' The exception is not rethrown; after this one-second pause execution
-                    ' continues to the completion message.
+                    ' After this one-second pause the exception is rethrown to the caller.
                     Threading.Thread.Sleep(1000)
+                    Throw
                 End Try
 
                 mMacroClass.OutputMessage($"印刷しました。 {lFilePath}")
