@@ -62,9 +62,9 @@ Public Class MacroMethod_RoundUp
                 String.Format("{0}マクロの第2引数は数値を指定してください。", mMacroName))
         End If
 
-        ' Digits from 0 to 9 keep 10 ^ digits within Integer range. With digits 2 the base is
-        ' 100.
-        Dim baseValue = CInt(10 ^ digits)
+        ' The base is kept as a Decimal, so negative digits round up to tens, hundreds and so
+        ' on. With digits 2 the base is 100.
+        Dim baseValue As Decimal = CDec(10 ^ digits)
 
         ' Ceiling moves toward positive infinity. 3.14159 with digits 2 gives Ceiling(314.159)
         ' = 315, then 3.15; -3.14159 gives -3.14. The product is taken in Decimal, so 0.07 * 100 is
