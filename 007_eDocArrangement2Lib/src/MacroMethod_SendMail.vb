@@ -218,7 +218,7 @@ Public Class MacroMethod_SendMail
 				Try
 					aSmtp.Send(aMail)
 				Catch ex As Exception
-					mMacroClass.UserDataMacro.UserData.CreateThread(errorOutKey_arg).AddData(String.Format("{0}マクロでエラー。" & ex.Message, mMacroName), "Message")
+					mMacroClass.UserDataMacro.UserData.CreateThread(errorOutKey_arg).AddData(String.Format("{0}マクロでエラー。{1}", mMacroName, ex.Message), "Message")
 					Return "False"
 				End Try
 			Else
