@@ -234,7 +234,7 @@ Public Class VirtualListViewMessage
     Public Sub SetSubItemMessage(ByVal vSubItemName As String, ByVal vText As String)
         With mSubItemMessage
             If mSubItem0Name = vSubItemName Then
-                .Item(0) = vText
+                .Item(vSubItemName) = vText
             Else
                 If .ContainsKey(vSubItemName) Then
                     .Item(vSubItemName) = vText
@@ -249,7 +249,7 @@ Public Class VirtualListViewMessage
     Public Sub SetSubItemDateFormat(ByVal vSubItemName As String, ByVal vDateFormat As String)
         With mSubItemDateMessage
             If mSubItem0Name = vSubItemName Then
-                .Item(0) = vDateFormat
+                .Item(vSubItemName) = vDateFormat
             Else
                 If .ContainsKey(vSubItemName) Then
                     .Item(vSubItemName) = vDateFormat
@@ -552,7 +552,7 @@ Public Class ListViewMessage
     Public Sub SetSubItemMessage(ByVal vSubItemName As String, ByVal vText As String)
         With mSubItemMessage
             If mSubItem0Name = vSubItemName Then
-                .Item(0) = vText
+                .Item(vSubItemName) = vText
             Else
                 If .ContainsKey(vSubItemName) Then
                     .Item(vSubItemName) = vText
@@ -567,7 +567,7 @@ Public Class ListViewMessage
     Public Sub SetSubItemDateFormat(ByVal vSubItemName As String, ByVal vDateFormat As String)
         With mSubItemDateMessage
             If mSubItem0Name = vSubItemName Then
-                .Item(0) = vDateFormat
+                .Item(vSubItemName) = vDateFormat
             Else
                 If .ContainsKey(vSubItemName) Then
                     .Item(vSubItemName) = vDateFormat
@@ -855,7 +855,7 @@ Public Class ProgressBarMessage
 
     Public Function IsFull() As Boolean Implements CounterBehavior.IsFull
         Dim reFlag As Boolean
-        If mProgressBar.Maximum >= mProgressBar.Value Then
+        If mProgressBar.Value >= mProgressBar.Maximum Then
             reFlag = True
         Else
             reFlag = False
