@@ -40,9 +40,10 @@ Public Class SplitClass
 	'   "～"以外の区切り文字は文字として判定
 	Public Function SplitDQ(vText As String, Optional vDelimiter As String = ",") As DataClass
 		mData.Clear()
-		' vDelimiter goes into the pattern as is, so it is read as regex syntax, both inside the
+		' vDelimiter is escaped before it goes into the pattern, both inside the
 		' character class and after it.
-		Dim pattern As Regex = New Regex("(""[^""]*(?:""""[^""]*)*""|[^" & vDelimiter & "]*)" & vDelimiter)
+		Dim wDelim As String = Regex.Escape(vDelimiter)
+		Dim pattern As Regex = New Regex("(""[^""]*(?:""""[^""]*)*""|[^" & wDelim & "]*)" & wDelim)
 		' A delimiter is added at the end so the last field is also followed by one and can match.
 		Dim wMatch As Match = pattern.Match(vText & vDelimiter)
 		Do While wMatch.Success
@@ -52,10 +53,12 @@ Public Class SplitClass
 				If wMatch1.Success Then
 					Dim wGroups As GroupCollection = wMatch1.Groups
 					If wGroups.Count >= 2 Then
-						' Any run of two or more quotes becomes one quote, so a""b gives a"b.
-						mData.AddData(Regex.Replace(wGroups(1).Value, """{2,}", """"), "")
+						' Each pair of quotes becomes one quote, so a""b gives a"b.
+						mData.AddData(Regex.Replace(wGroups(1).Value, """""", """"), "")
 					End If
 					wGroups = Nothing
+				Else
+					mData.AddData(mGroups(1).Value, "")
 				End If
 				wMatch1 = Nothing
 			End If
