@@ -182,10 +182,12 @@ Public Class SqlCreateClass
 
     Public Sub ClearItem()
         mItem.Clear()
+        mIndex.Clear()
     End Sub
 
     Public Sub ClearItemAndValue()
         mItem.Clear()
+        mIndex.Clear()
         mValue.Clear()
     End Sub
 
