@@ -186,6 +186,10 @@ Public Class StringTokenizerOfCalc
 		ElseIf mChar = vbNullChar Then
 			wToken.def = TokenDef.eEOF
 			Return wToken
+		Else
+			wToken.str += CStr(mChar)
+			wToken.def = TokenDef.eOTHER
+			Return wToken
 		End If
 
 		Return wToken
