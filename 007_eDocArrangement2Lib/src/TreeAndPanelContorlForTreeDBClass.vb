@@ -413,7 +413,7 @@ Public Class TreeAndPanelContorlForTreeDBClass
     Public Sub RemoveNodeAndPanelWithOutTargetNode(ByVal vData As TreeDBClass, ByVal vFullPathKey As String)
 
         RemovePanelWithOutTargetNode(vData, vFullPathKey)
-        For Each aNode As TreeNode In GetNode(vFullPathKey).Nodes
+        For Each aNode As TreeNode In New ArrayList(GetNode(vFullPathKey).Nodes)
             aNode.Remove()
         Next
 
@@ -888,17 +888,17 @@ Public Class TreeAndPanelContorlForTreeDBClass
         '移動させるノードが移動される先のノードより下の場合
         If vTreeNode1.Index > vTreeNode2.Index Then
             ''移動される長さノードを削除
-            vTreeNode2.Parent.Nodes.Remove(vTreeNode2)
+            GetNodes(vTreeNode2).Remove(vTreeNode2)
             ''移動元(情報が上書きされている)から移動先へ移動
-            vTreeNode1.Parent.Nodes.Insert(vTreeNode1.Index + 1, aNode)
+            GetNodes(vTreeNode1).Insert(vTreeNode1.Index + 1, aNode)
             If aExpanded = True Then
                 aNode.Expand()
             End If
         Else
             ''移動される長さノードを削除
-            vTreeNode2.Parent.Nodes.Remove(vTreeNode2)
+            GetNodes(vTreeNode2).Remove(vTreeNode2)
             ''移動元(情報が上書きされている)から移動先へ移動
-            vTreeNode1.Parent.Nodes.Insert(vTreeNode1.Index, aNode)
+            GetNodes(vTreeNode1).Insert(vTreeNode1.Index, aNode)
             If aExpanded = True Then
                 aNode.Expand()
             End If
@@ -942,6 +942,7 @@ Public Class TreeAndPanelContorlForTreeDBClass
                     Else
                         aNode = aNode.Nodes.Item(.DataValue(aName))
                     End If
+                    If aNode Is Nothing Then Return (Nothing)
                 Next
             End SyncLock
         End With
