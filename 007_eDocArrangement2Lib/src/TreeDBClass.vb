@@ -182,7 +182,7 @@ Public Class TreeDBClass
                 With Me
                     Dim key As String() = SplitPathAndKey(aPath)
                     Dim path = Left(mCurrentPath, Len(mCurrentPath) - 1)
-                    Dim val As Cache.Element = .mCacheNode(key(1))
+                    Dim val As Cache.Element = If(key(0) = "\" OrElse key(0) = "", .mCacheNode(key(1)), Nothing)
                     If val?.Value IsNot Nothing Then
                         Return val.Value
                     End If
@@ -196,7 +196,7 @@ Public Class TreeDBClass
                                         Dim nkey = UnEscapeKey(.GetString("itemkey"))
                                         Dim nvalue = .GetString("itemvalue")
                                         val_c = nvalue
-                                        mCacheNode(nkey) = New Cache.Element() With {.Type = type, .Value = nvalue}
+                                        If key(0) = "\" OrElse key(0) = "" Then mCacheNode(nkey) = New Cache.Element() With {.Type = type, .Value = nvalue}
                                     End With
                                 End Sub,
                                 New Object() {path + key(0), key(1)}, Nothing)
@@ -540,6 +540,7 @@ Public Class TreeDBClass
                           ByVal aData As String,
                           Optional ByVal aKey As String = "")
         Try
+            If aKey = "" Then aKey = GetMaxSortOrder(EscapeString(mCurrentPath))
             AddData(aData, aKey)
             MoveData(aKey, aIndex)
         Catch e As System.Exception
@@ -616,7 +617,7 @@ Public Class TreeDBClass
         Try
             'キーの存在確認と、ついでに値をキャッシュする
             Exists(aKey)
-            Dim type As Cache.Element = mCacheNode(aKey)
+            Dim type As Cache.Element = If(mCacheNode(aKey), New Cache.Element() With {.Type = DataType(aKey)})
             If 0 < type.Type Then
                 With Me
                     Dim link_e As String = EscapeKey(aKey)
@@ -723,6 +724,7 @@ Public Class TreeDBClass
                                     New Object() {seq2, .mCurrentPath, key1_e})
                     End Sub)
                 .mCache.RootNode.Clear()
+                .mCacheNode.ClearIndex()
             End With
         Catch e1 As ArgumentException
             Throw e1
@@ -1005,6 +1007,7 @@ Public Class TreeDBClass
                     .CreateVirtualTableView(aSortExArguments, sqlKeys, sqlOrder, sqlItemNames, sqlJoins)
                 Else
                     sqlOrder.Add("sortorder asc")
+                    aSortExArguments = New List(Of SortExArgument)
                 End If
                 .CreateVirtualTableViewWhere(aItemList, sqlKeys, sqlItemNames, sqlJoins)
                 Dim sqlBase As String = String.Format("(select td1.*" + If(sqlKeys.Count = 0, "", ",{0}") + " from TreeData td1 " +
@@ -1041,7 +1044,7 @@ Public Class TreeDBClass
                     Next
                     where.Append(")")
                 Next
-                where.Append(" or (")
+                where.Append(If(where.Length > 0, " or (", ""))
                 Dim k As Integer = 1
                 For Each sae In aSortExArguments
                     If k <> 1 Then
@@ -1052,7 +1055,7 @@ Public Class TreeDBClass
                     where.Append(CastReal("T2." + QuoteIdentifier(sae.Key), sae.CompareType))
                     k = k + 1
                 Next
-                where.Append(" and T1.sortorder < T2.sortorder")
+                where.Append(If(k > 1, " and ", "") + "T1.sortorder < T2.sortorder")
                 where.Append(")")
                 where.Append(") as 順位 from ").Append(sqlBase).Append(" as T2 ")
                 where.Append(" where T2.itemkey = ").Append(EscapeString(aSearchItemKey))
@@ -1232,7 +1235,7 @@ Public Class TreeDBClass
                                     Dim nowItemPath = .GetString("itempath")
                                     Dim itemkey = .GetString("itemkey")
                                     Dim value = .GetString("itemvalue")
-                                    Dim newItemPath = nowItemPath.Replace(aFromPath, aToPath)
+                                    Dim newItemPath = parentPath + aToPath + nowItemPath.Substring(parentPath.Length + aFromPath.Length)
                                     mSqlite.ReadOncePrepared("select count(itempath) as record_count from TreeData where itempath = ? and itemkey = ?",
                                         Sub(countargs)
                                             With countargs.Field
@@ -1457,7 +1460,7 @@ Public Class TreeDBClass
     End Sub
 
     Public Function GetPathOfKey() As String
-        Return Regex.Replace(mCurrentPath, "^\\root\\", "\\")
+        Return Regex.Replace(mCurrentPath, "^\\root\\", "\")
     End Function
 
     Public Delegate Sub DelegateVisit(ByVal vObj As TreeDBClass)
@@ -1691,7 +1694,7 @@ Public Class TreeDBClass
             End Sub
             Public Sub ClearDataCount()
                 mCacheDataCount = -1
-                ClearCount()
+                mCacheCount = -1
             End Sub
             Public Sub Clear()
                 If 0 >= mCacheDataMaxCount Then
