@@ -140,7 +140,7 @@ Public Class TreeViewSaveLoadForTreeDBClass
                          Optional ByVal vTargetName As String = "")
         With vData
             ' With vLoadTopNode, vData itself becomes a node and its children load beneath it.
-            ' When vTreeNode is given, Exit Sub skips the loop below.
+            ' In either case, Exit Sub skips the loop below.
             If vLoadTopNode = True Then
                 If .Exists("ThreadType") AndAlso
                         .DataValue("ThreadType") = "Node" Then
@@ -150,6 +150,8 @@ Public Class TreeViewSaveLoadForTreeDBClass
                         '
                         Dim ItemAdd As System.Windows.Forms.TreeNode = mTreeView.Nodes.Add(.Name, .DataValue("Text"))
                         SetNodeProperty(ItemAdd, vData)
+                        LoadSub2(ItemAdd, vData, eCreateMode.Add)
+                        Exit Sub
                     Else
                         Dim ItemAdd As System.Windows.Forms.TreeNode
                         If vCreateMode = eCreateMode.Add Then
@@ -204,12 +206,12 @@ Public Class TreeViewSaveLoadForTreeDBClass
                                 '
                                 ' ノード挿入
                                 '
-                                ItemAdd1 = vTreeNode.Parent.Nodes.Insert(vTreeNode.Index, s, .Thread(s).DataValue("Text"))
+                                ItemAdd1 = If(vTreeNode.Parent Is Nothing, mTreeView.Nodes, vTreeNode.Parent.Nodes).Insert(vTreeNode.Index, s, .Thread(s).DataValue("Text"))
                             Else
                                 '
                                 ' ノード追加
                                 '
-                                ItemAdd1 = vTreeNode.Parent.Nodes.Insert(vTreeNode.Index + 1, s, .Thread(s).DataValue("Text"))
+                                ItemAdd1 = If(vTreeNode.Parent Is Nothing, mTreeView.Nodes, vTreeNode.Parent.Nodes).Insert(vTreeNode.Index + 1, s, .Thread(s).DataValue("Text"))
                             End If
                             SetNodeProperty(ItemAdd1, .Thread(s))
                         End If
@@ -255,6 +257,7 @@ Public Class TreeViewSaveLoadForTreeDBClass
                     Else
                         wTreeNode = wTreeNode.Nodes.Item(.DataValue(s1))
                     End If
+                    If wTreeNode Is Nothing Then Return Nothing
                 End If
             Next
         End With
