@@ -126,6 +126,7 @@ Public Class MacroMethod_SetSeqNoSettingFile
                 Dim SeqNoSettingData = New TreeDBClass(SeqNoSettingFileName, 65536)
                 '連番共有ファイルでないことの確認
                 If SeqNoSettingData.Exists("連番") Then
+                    SeqNoSettingData.CloseTemporarily()
                     Throw New AppException(String.Format("{0}マクロの引数に指定された連番設定ファイル {1} は連番共有ファイルです。連番共有ファイルは連番設定ファイルとして使用できません。", mMacroName, SeqNoSettingFileName))
                 End If
                 Dim SeqNoSettingListThread = SeqNoSettingData.CreateThread("Home").CreateThread("SequentialNumberList")
@@ -145,6 +146,7 @@ Public Class MacroMethod_SetSeqNoSettingFile
                             ' This is a case-insensitive text comparison only; a relative path
                             ' and an absolute path to the same file are not treated as equal.
                             If String.Compare(SeqNoSettingFileName, SeqNoShareFileName, True) = 0 Then
+                                SeqNoSettingData.CloseTemporarily()
                                 Throw New AppException(String.Format("{0}マクロの引数に指定された連番設定ファイル {1} に登録されている連番共有ファイルが連番設定ファイルと同じファイルです。連番共有ファイルと連番設定ファイルは別のファイルを指定してください。", mMacroName, SeqNoSettingFileName))
                             End If
                         End If
@@ -152,6 +154,9 @@ Public Class MacroMethod_SetSeqNoSettingFile
                 Next
                 ' The globals change only after every check has passed, so a rejected file
                 ' leaves the previous setting in place.
+                If Not gSeqNoSetting Is Nothing Then
+                    gSeqNoSetting.CloseTemporarily()
+                End If
                 gSeqNoSettingFileName = SeqNoSettingFileName
                 gSeqNoSetting = SeqNoSettingData
                 mMacroClass.Msg.MessageOut(String.Format("連番設定ファイル「{0}」を設定しました。", SeqNoSettingFileName), "正常", "")
