@@ -36,7 +36,7 @@ namespace Library.IO
                 ["Title"] = true,
                 ["Author"] = true,
                 ["Subject"] = true,
-                ["Keyword"] = true,
+                ["Keywords"] = true,
                 ["Creator"] = true,
                 ["Producer"] = true,
                 ["CreationDate"] = true,
