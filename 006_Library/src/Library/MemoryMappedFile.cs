@@ -407,22 +407,22 @@ namespace Library
 			{
 				// Replies are read starting just after this request. Until another process appends
 				// a record and stamps its own GUID, Read returns nothing.
-				var writePosition = Write(message);
+				var writePosition = Write(new string[] { message }, timeout);
 
 				var sw = Stopwatch.StartNew();
-				var result = Read(writePosition, false, TimeoutMillisecond).ToArray();
+				var result = Read(writePosition, false, timeout).ToArray();
 				while (0 == result.Length)
 				{
 					if (0 < timeout && timeout < sw.ElapsedMilliseconds)
 						throw new TimeoutException("タイムアウトが発生しました。");
 
 					FluctuatingDelayForMutex();
-					result = Read(writePosition, false, TimeoutMillisecond).ToArray();
+					result = Read(writePosition, false, timeout).ToArray();
 				}
 
 				// After the reply arrives, the channel is rewound to 20 for the next exchange.
 				// Only the first reply record is returned.
-				ForceInitialization(TimeoutMillisecond);
+				ForceInitialization(timeout);
 
 				return result[0];
 			}
@@ -451,7 +451,7 @@ namespace Library
 				// Reads from the start without clearing, so the request stays in place and the
 				// reply is appended after it. Only the first record is passed to
 				// readAndWriteMethod.
-				var result = Read(WritePositionInitialValue, false, TimeoutMillisecond).ToArray();
+				var result = Read(WritePositionInitialValue, false, timeout).ToArray();
 				while (0 == result.Length)
 				{
 					if (0 < timeout && timeout < sw.ElapsedMilliseconds)
@@ -462,12 +462,12 @@ namespace Library
 					if (cancelMethod())
 						throw new CanceledException("キャンセルされました。");
 
-					result = Read(WritePositionInitialValue, false, TimeoutMillisecond).ToArray();
+					result = Read(WritePositionInitialValue, false, timeout).ToArray();
 				}
 
 				var message = readAndWriteMethod(result[0]);
 
-				return Write(message);
+				return Write(new string[] { message }, timeout);
 			}
 
 			#region IDisposable Support
