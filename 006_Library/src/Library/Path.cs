@@ -16,7 +16,7 @@ namespace Library
 			/// dots. For example, "a.tar.gz" gives ".gz", "a." gives ".", and ".profile" and "..."
 			/// give none.
 			/// </summary>
-			private static readonly Regex mReExtension = new Regex(@"(?<!(?:^|[\\/])\.*)\.[^\.]*$");
+			private static readonly Regex mReExtension = new Regex(@"(?<!(?:^|[\\/])\.*)\.[^\.\\/]*$");
 			/// <summary>
 			/// Matches a whole "." or ".." segment between backslashes or at either end. For
 			/// example, "a\..\b" matches but "..a" does not. Forward slashes are not treated as
