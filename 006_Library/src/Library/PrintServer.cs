@@ -109,6 +109,9 @@ namespace Library
 
 				if (mPrintQueue == null)
 				{
+					mLocalPrintServer?.Dispose();
+					mLocalPrintServer = null;
+
 					LastException = new PrintException("指定されたプリンターが見つかりません。 '" + mPrinterName + "'");
 					throw LastException;
 				}
@@ -153,6 +156,22 @@ namespace Library
 					{
 						// A queue that can no longer be refreshed is treated as stale. The server
 						// and queue are fetched again, and this throws if the printer is gone.
+						try
+						{
+							mPrintQueue?.Dispose();
+						}
+						catch
+						{
+						}
+
+						try
+						{
+							mLocalPrintServer?.Dispose();
+						}
+						catch
+						{
+						}
+
 						mLocalPrintServer = null;
 
 						GetPrintQueue();
