@@ -44,7 +44,7 @@ namespace Library
 
 					if (string.IsNullOrWhiteSpace(letter)) // ドライブレターの指定なし…ネットワーク共有
 					{
-						if (!GetDiskFreeSpaceEx(networkPath, out var available, out var total, out var free))
+						if (!GetDiskFreeSpaceEx(networkPath + "\\", out var available, out var total, out var free))
 							throw new Exception("共有フォルダー情報の取得に失敗しました。 " + networkPath);
 
 						Name = networkPath;
