@@ -605,7 +605,7 @@ namespace createDocumentFromAppFile
 						// -sraf) and a failure folder are both required.
 						if (appParam.SuccessApplicationFolder.Length == 0 && !appParam.SuccessRemoveApplicationFile)
 						{
-							ResultWithWriteLog(10, @"文書変換成功時のアプリケーションファイル移動フォルダー、文書変換成功時にアプリケーションファイルを削除、何れも指定されていません。");
+							ResultWithWriteLog(11, @"文書変換成功時のアプリケーションファイル移動フォルダー、文書変換成功時にアプリケーションファイルを削除、何れも指定されていません。");
 							return;
 						}
 
@@ -1300,6 +1300,7 @@ namespace createDocumentFromAppFile
 				// 入力アプリケーションファイルをジョブフォルダーに移動する
 				if (jobParam.ContainsKey(SWITCH_MOVE_APP_FILE_TO_WORK_FOLDER) && jobParam.ContainsKey(SWITCH_INPUT_APP_FILENAME) && 0 < jobParam[SWITCH_INPUT_APP_FILENAME].Count)
 				{
+					var previousResultFileName = mAppInfo.ResultFileName;
 					if (jobParam.ContainsKey(SWITCH_RESULT_FILENAME) && 0 < jobParam[SWITCH_RESULT_FILENAME].Count && !string.IsNullOrWhiteSpace(jobParam[SWITCH_RESULT_FILENAME][0]))
 					{
 						// This points the result file at the job's own result file, so a failed
@@ -1326,6 +1327,7 @@ namespace createDocumentFromAppFile
 							ResultWithWriteLog(exitCode, @"入力アプリケーションファイルを作業フォルダーへ移動する際にエラーが発生しました。 '" + inputApplicationFileName + @"' '" + jobInputFileFolderName + @"'");
 						}
 						catch { }
+						mAppInfo.ResultFileName = previousResultFileName;
 
 						// 同期プロセスへ完了通知する
 						if (0 < entryProcessId && jobMessageMemoryMappedFiles.ContainsKey(entryProcessId))
@@ -1347,6 +1349,7 @@ namespace createDocumentFromAppFile
 						return null;
 					}
 
+					mAppInfo.ResultFileName = previousResultFileName;
 					WriteLog(0, @"アプリケーションファイルを作業フォルダーに移動しました。 '" + inputApplicationFileName + @"' '" + result.DestinationFileName + @"'", true);
 					// From here the job refers to the copy in the job's "in" folder, and the
 					// original path no longer exists.
