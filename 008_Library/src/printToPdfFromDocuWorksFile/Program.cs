@@ -1021,6 +1021,7 @@ namespace printToPdfFromDocuWorksFile
 					return null;
 				}
 				var arguments = Standard.ConvertSimpleArgumetsFormatToParameter (simpleArgumets);
+				mAppInfo.ResultFileName = string.Empty;
 				int jobEntryProcessId = 0;
 				if (arguments.ContainsKey (SWITCH_JOB_ENTRY_PROCESS_ID)
 					&& 0 < arguments [SWITCH_JOB_ENTRY_PROCESS_ID].Count)
@@ -1314,7 +1315,14 @@ namespace printToPdfFromDocuWorksFile
 						// "failed" it returns false and there is nothing left to delete.
 						if (RescueInputDocumentFiles (runnerProcessLogFolderName, runnerProcessFailureDocumentFolder, jobBaseFolderName))
 						{
-							Directory.Delete (runnerProcessLogFolderName, true);
+							try
+							{
+								Directory.Delete (runnerProcessLogFolderName, true);
+							}
+							catch
+							{
+								WriteLog (1, "ジョブフォルダーの削除に失敗しました。 '" + runnerProcessLogFolderName + "'", true);
+							}
 						}
 						// A sync caller waiting on this job receives the runner's exit code here,
 						// and its message channel is closed and dropped so the idle-exit check can
@@ -2419,11 +2427,14 @@ namespace printToPdfFromDocuWorksFile
 						{
 							ResultWithWriteLog (34, ReplaceLineFeedToSpace ($"{appParam.PrintServer.LastException.InnerException}"));
 						}
-						if (!string.IsNullOrEmpty (exitMessage))
+						else if (!string.IsNullOrEmpty (exitMessage))
 						{
 							ResultWithWriteLog (34, exitMessage);
 						}
-						ResultWithWriteLog (34, appParam.PrintServer.LastException != null ? appParam.PrintServer.LastException.Message : "プリンター情報の取得に失敗しました。");
+						else
+						{
+							ResultWithWriteLog (34, appParam.PrintServer.LastException != null ? appParam.PrintServer.LastException.Message : "プリンター情報の取得に失敗しました。");
+						}
 					}
 					else if (printQueueActionCenterIsRunning)
 					{
@@ -2440,6 +2451,10 @@ namespace printToPdfFromDocuWorksFile
 					else if (!printingFinished)
 					{
 						ResultWithWriteLog (25, "プリンター " + appParam.PrinterName + " の" + printType + "にタイムアウトが発生しました。 '" + appParam.InputDocumentFileName + "'");
+					}
+					else if (success && !successCopyDocumentFile)
+					{
+						// The copy step has already written its result.
 					}
 					else if (successCopyDocumentFile)
 					{
