@@ -112,8 +112,16 @@ namespace BelvoRo.Ocr {
 				// options that every Run() shares.
 				mRun.AddRunConfigEntry("memory.enable_memory_arena_shrinkage", "cpu:0");
 			}
-			mDet = new InferenceSession(Path.Combine(ModelDir, DetFile), opts);
-			mRec = new InferenceSession(Path.Combine(ModelDir, RecFile), opts);
+			try {
+				mDet = new InferenceSession(Path.Combine(ModelDir, DetFile), opts);
+				mRec = new InferenceSession(Path.Combine(ModelDir, RecFile), opts);
+			} catch {
+				if (mDet != null) mDet.Dispose();
+				mRun.Dispose();
+				throw;
+			} finally {
+				opts.Dispose();
+			}
 			mDetIn  = mDet.InputMetadata.Keys.First();  mDetOut = mDet.OutputMetadata.Keys.First();
 			mRecIn  = mRec.InputMetadata.Keys.First();  mRecOut = mRec.OutputMetadata.Keys.First();
 			// Index 0 is reserved for the CTC blank, so dictionary line k maps to class k + 1.
