@@ -57,11 +57,12 @@ namespace BelvoRo.Ocr
 				{
 					// While a request is being answered the idle clock is not checked, so a long
 					// OCR never counts as idle time.
-					if (Volatile.Read(ref mBusy) != 0) return;
+					if (Interlocked.CompareExchange(ref mBusy, 1, 0) != 0) return;
 					// Idle is measured from the last finished reply; the timer fires every 15
 					// seconds, so exit may come up to 15 seconds after the limit.
 					if ((DateTime.UtcNow.Ticks - Interlocked.Read(ref mLastTicks)) / TimeSpan.TicksPerSecond >= idle)
 						Environment.Exit(0);
+					Interlocked.Exchange(ref mBusy, 0);
 				}, null, 15000, 15000)
 				: null;
 			using (var stdin = new StreamReader(Console.OpenStandardInput(), utf8))
@@ -71,7 +72,7 @@ namespace BelvoRo.Ocr
 				while ((line = stdin.ReadLine()) != null)
 				{
 					if (line.Trim().Length == 0) continue;
-					Interlocked.Exchange(ref mBusy, 1);
+					while (Interlocked.CompareExchange(ref mBusy, 1, 0) != 0) Thread.Yield();
 					Dictionary<string, object> reply;
 					try { reply = Answer(line); }
 					finally { Interlocked.Exchange(ref mLastTicks, DateTime.UtcNow.Ticks); Interlocked.Exchange(ref mBusy, 0); }
@@ -154,10 +155,10 @@ namespace BelvoRo.Ocr
 			{
 				int rx = Math.Max(0, region[0]);
 				int ry = Math.Max(0, region[1]);
-				// The region is clipped to the image; a negative x or y is moved to 0 without
-				// shrinking the width or height.
-				int rw = Math.Min(img.Width - rx, region[2]);
-				int rh = Math.Min(img.Height - ry, region[3]);
+				// The region is clipped to the image; a negative x or y is moved to 0 and the
+				// width or height shrinks by the same amount.
+				int rw = Math.Min(img.Width - rx, region[2] + Math.Min(0, region[0]));
+				int rh = Math.Min(img.Height - ry, region[3] + Math.Min(0, region[1]));
 				// A region wholly outside the image gives an ok reply with no lines and no timings
 				// rather than an error.
 				if (rw <= 0 || rh <= 0)
