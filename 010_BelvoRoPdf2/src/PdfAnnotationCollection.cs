@@ -479,6 +479,7 @@ public sealed class PdfAnnotationCollection : IReadOnlyList<PdfAnnotation>
                 {
                     if (!(value.Kind.ToString() == Json.String(json, "kind")))
                     {
+                        value.Detach();
                         value = Make(json);
                         mById[num] = value;
                     }
