@@ -49,9 +49,9 @@ namespace BelvoRo.Pdf2
             // surrounding spaces all return false.
             if (text == null || text.Length != 7 || text[0] != '#')
                 return false;
-            // HexNumber allows no sign or prefix, so "-" or "0x" fail; six hex digits never go
-            // above 0xFFFFFF, so the int cannot overflow.
-            if (!int.TryParse(text.Substring(1), NumberStyles.HexNumber, CultureInfo.InvariantCulture, out var value))
+            // AllowHexSpecifier allows no sign, prefix or white space, so "-", "0x" or " " fail;
+            // six hex digits never go above 0xFFFFFF, so the int cannot overflow.
+            if (!int.TryParse(text.Substring(1), NumberStyles.AllowHexSpecifier, CultureInfo.InvariantCulture, out var value))
                 return false;
             // "#FF8000" gives value 0xFF8000, and from it R=255, G=128, B=0.
             color = new PdfColor((value >> 16) & 0xFF, (value >> 8) & 0xFF, value & 0xFF);
