@@ -129,7 +129,8 @@ namespace BelvoRo.TextRecognition
                   }
                   // An unparsable or non-object answer still becomes an empty dictionary, not
                   // null.
-                  return JsonValue.Parse( lOut );
+                  try { return JsonValue.Parse( lOut ); }
+                  catch ( ArgumentException ) { return new Dictionary<string, object>(); }
                }
                catch ( Exception lEx ) when ( lEx is IOException || lEx is InvalidOperationException
                                            || lEx is AggregateException || lEx is ObjectDisposedException )
