@@ -32,7 +32,7 @@ namespace BelvoRo.IO
 			// The old list is cleared in place before it is replaced, so any other reference to it
 			// sees it emptied.
 			set {
-				if (mData != null) {
+				if (mData != null && !ReferenceEquals(mData, value)) {
 					mData.Clear();
 				}
 				mData = value;
@@ -540,7 +540,8 @@ namespace BelvoRo.IO
 
 		~FileStreamClass()
 		{
-			Dispose();
+			// The writer and its stream are managed objects that may already be finalized, so
+			// they are not touched here.
 		}
 	}
 }
