@@ -226,6 +226,7 @@ namespace Library.IO
                 {
                     index = 0;
                     step = 1;
+                    fileStream.Seek(3, System.IO.SeekOrigin.Begin);
                 }
                 if ((index < 0) && (1 < size))
                 {
@@ -233,6 +234,7 @@ namespace Library.IO
                     {
                         index = 0;
                         step = 2;
+                        fileStream.Seek(2, System.IO.SeekOrigin.Begin);
                     }
                     else if (head[0] == 0xFE && head[1] == 0xFF)
                     {
@@ -240,6 +242,7 @@ namespace Library.IO
                         // offset 1.
                         index = 1;
                         step = 2;
+                        fileStream.Seek(2, System.IO.SeekOrigin.Begin);
                     }
                 }
 
@@ -1284,9 +1287,9 @@ namespace Library.IO
                 {
                     if (!same)
                     {
-                        // SetAccessRule replaces the account's Allow rules with this rule, so
-                        // rights not in it can be removed.
-                        setting?.SetAccessRule(fileAccessRule);
+                        // AddAccessRule merges this rule into the account's Allow rules, so
+                        // rights already granted are kept.
+                        setting?.AddAccessRule(fileAccessRule);
                         isChange = true;
                     }
                 }
