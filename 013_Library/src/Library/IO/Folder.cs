@@ -466,14 +466,14 @@ namespace Library.IO {
 				}
 				var existanceOfUserOrGroup = false;
 				var existanceOfFullControl = false;
-				// Account names are compared ignoring case. The loop stops at the first rule for
+				// Account names are compared ignoring case. The loop stops at the first allow rule for
 				// the account that already holds every requested right bit. A rule whose identity
 				// cannot be read as an NTAccount is skipped.
 				foreach (global::System.Security.AccessControl.FileSystemAccessRule rule in sec.GetAccessRules(true, true, typeof(global::System.Security.Principal.NTAccount))) {
 					try {
 						if (((global::System.Security.Principal.NTAccount)rule.IdentityReference).Value.ToLower() == userOrGroup.ToLower()) {
 							existanceOfUserOrGroup = true;
-							if ((rule.FileSystemRights & rights) == rights) {
+							if (rule.AccessControlType == global::System.Security.AccessControl.AccessControlType.Allow && (rule.FileSystemRights & rights) == rights) {
 								existanceOfFullControl = true;
 								break;
 							}
@@ -573,6 +573,9 @@ namespace Library.IO {
 					targetIsFile = true;
 				}
 
+				if (string.IsNullOrWhiteSpace(searchPattern)) {
+					searchPattern = "*";
+				}
 				var	patterns = new System.Collections.Generic.List<System.Text.RegularExpressions.Regex>();
 				if (enableMultiSearchPatterns) {
 					// The pattern is split on ";" with the blanks around it removed, and empty
