@@ -102,6 +102,30 @@ Public Class CommandTests
         Assert.Equal(-5, Run("-db " & mDb & " -p Copy1 -r -g ( -f " & Path.Combine(inFolder, "*.txt")))
     End Sub
 
+    ''' <summary>-scheduledb だけ別ファイルの batch 書き込みは共有の設定ファイルに書くので、スケジュール実行中（watching.db のロック中）は -93</summary>
+    <Fact>
+    Public Sub ConfigBatchImport_WithOwnScheduleDbWhileWatching_IsRefused()
+        CreateSettings(Path.Combine(mHome, ".config", "BelvoRo", "eDocArrangement2", "eDocArrangement2.db"))
+        Dim json As String = Path.Combine(mHome, "b.json")
+        File.WriteAllText(json, BatchJson("Copy", "FileCopyType", "/tmp/out"))
+        Using watching As New LockDbClass(Path.Combine(AppCommonClass.CreateTempFolderInAllusers(AppCommonClass.TempFolderName.CommonData), "watching.db"))
+            Assert.True(watching.DoLock())
+            Assert.Equal(-93, Run("-scheduledb " & CreateSettings(Path.Combine(mHome, "schedule.db")) & " -config batch import -json " & json))
+        End Using
+    End Sub
+
+    ''' <summary>-db で別ファイルを指定した schedule の書き込みは、インストールされた設定ファイルにバージョンを書かない</summary>
+    <Fact>
+    Public Sub ConfigScheduleImport_WithOwnDb_LeavesTheInstalledSettingsAlone()
+        Dim installed As String = CreateSettings(Path.Combine(mHome, ".config", "BelvoRo", "eDocArrangement2", "eDocArrangement2.db"))
+        Dim json As String = Path.Combine(mHome, "s.json")
+        File.WriteAllText(json, "{""version"":""1.0"",""type"":""eDocArrangement2ScheduleConfig"",""tree"":{""text"":""S"",""tag"":""ScheduleType"",""controls"":{""txtIntervalSecond"":""1""}}}")
+        Assert.Equal(0, Run("-db " & CreateSettings(mDb) & " -config schedule import -json " & json))
+        Dim tree As New TreeDBClass(installed, 65536)
+        Assert.False(tree.Exists("BasicState") AndAlso tree.Thread("BasicState").Exists("Version"))
+        tree.Disconnect()
+    End Sub
+
     ''' <summary>-config の書き込みは、README のとおり mono で起動した eDocArrangement2 の間は -94、Scheduler の間は schedule で -93</summary>
     <Theory>
     <InlineData("eDocArrangement2.exe", "batch", -94)>
