@@ -543,8 +543,7 @@ Partial Public Class FormConfig
             sourceList.Add(New KeyValuePair(Of String, String)(Item, Item))
         Next
 
-        ' When no names are found, the combo box is not touched and keeps whatever list and
-        ' selection it already had.
+        ' When no names are found, the combo box's list and selection are cleared.
         If sourceList.Count > 0 Then
             With cboWriteTextOpenReference
                 .DataSource = sourceList
@@ -556,6 +555,8 @@ Partial Public Class FormConfig
                 ' list holds at least one item.
                 .SelectedIndex = 0
             End With
+        Else
+            cboWriteTextOpenReference.DataSource = Nothing
         End If
 
         ' The output text is cleared on every call, whether or not any names were found.
