@@ -113,8 +113,9 @@ Partial Public Class FormConfig
             End Using
             Exit Sub
         Catch ex As Exception
-            ' Any failure ends the paste with no message. The temp file is still deleted, and a
-            ' failed delete is ignored.
+            ' Any failure ends the paste with an error message. The temp file is still deleted,
+            ' and a failed delete is ignored.
+            Call ErrorMessage(ex)
             Exit Sub
         Finally
             Try
