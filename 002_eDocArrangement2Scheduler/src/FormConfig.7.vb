@@ -32,6 +32,13 @@ Partial Public Class FormConfig
 #End Region
 
 #Region "ツール"
+    Private Sub gridToolReplaceSearchResult_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles gridToolReplaceSearchResult.CellContentClick
+        ' チェックを変更した後は、プレビューをやり直すまで実行不可とする
+        If e.ColumnIndex = 0 Then
+            btnToolReplaceReplace.Enabled = False
+        End If
+    End Sub
+
     Private Sub btnToolReplaceReplace_Click(sender As Object, e As EventArgs) Handles btnToolReplaceReplace.Click
         Try
             btnToolReplaceReplace.Enabled = False
