@@ -65,7 +65,7 @@ Partial Public Class FormConfig
             ' クリックした位置のノードを選択する
             TreeView1.SelectedNode = TreeView1.GetNodeAt(e.X, e.Y)
 
-            If e.Button = Windows.Forms.MouseButtons.Right Then
+            If e.Button = Windows.Forms.MouseButtons.Right AndAlso TreeView1.SelectedNode IsNot Nothing Then
                 '右クリックの位置でコンテキストメニューの表示
                 If mContextMenu Is Nothing Or (mContextMenu IsNot Nothing AndAlso mContextMenu.IsShowing = False) Then
                     ' コンテキストメニュー形成
