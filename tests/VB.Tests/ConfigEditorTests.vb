@@ -42,7 +42,8 @@ Public Class ConfigEditorTests
     Private Sub Menu(ByVal nodeTag As String, ByVal menuTag As String)
         mTree.SelectedNode = Nodes(mTree.Nodes).First(Function(n) CStr(n.Tag) = nodeTag)
         Dim items = mTree.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem)
-        items.Concat(items.SelectMany(Function(i) i.DropDownItems.OfType(Of ToolStripMenuItem))).First(Function(i) CStr(i.Tag) = menuTag).PerformClick()
+        Dim down = Function(l As IEnumerable(Of ToolStripMenuItem)) l.SelectMany(Function(i) i.DropDownItems.OfType(Of ToolStripMenuItem))
+        items.Concat(down(items)).Concat(down(down(items))).First(Function(i) CStr(i.Tag) = menuTag).PerformClick()
     End Sub
 
     Private Shared Function S(ByVal tag As String, ByVal ParamArray children() As String) As String
@@ -113,6 +114,23 @@ Public Class ConfigEditorTests
         Assert.DoesNotContain("FileMoveType", batch)
         Assert.Contains("""text"": ""FileCopyType1""", batch)
         Assert.Contains("""text"": ""del""", batch)
+    End Sub
+
+    <Fact>
+    Public Sub AddPrintXdw_BatchWithMoveAndDelete_GoesBeforeTheMove()
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(mHome, ".config"))
+        AppCommonClass.SetIniFile(False, True)
+        AppCommonClass.SetScheduleIniFile(False)
+        RunConfig(Sub()
+                  End Sub)
+        Dim manager As New ConfigManagerClass(ModuleMain.gConfig)
+        manager.ImportBatch("{""version"":""1.0"",""tree"":" & N.Node("FolderType", "f", "", N.Node("BatchType", "b", "", S("CommentType"), S("FileMoveType"), S("DeleteFileType"))) & "}", False)
+
+        ' コピーが無ければ、再DocuWorks化は移動の前（削除より移動が強い）に入る
+        RunConfig(Sub() Menu("BatchType", "AddPrintXdw"))
+        Assert.Equal("", String.Join(vbLf & vbLf, mMessages))
+        Dim batch As String = manager.ExportBatch("b")
+        Assert.InRange(batch.IndexOf("""tag"": ""PrintXdw"), 0, batch.IndexOf("""tag"": ""FileMoveType"""))
     End Sub
 
     <Fact>
