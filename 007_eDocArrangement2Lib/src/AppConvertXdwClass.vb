@@ -211,7 +211,7 @@ Public Class AppConvertXdwClass
                                   ' a file, so the max and position are restored here before
                                   ' counting up.
                                   mMsg.SetMax("プログレスバー" & .Peek, aMaxCount)
-                                  mMsg.SetValue("プログレスバー" & .Peek, aSeq)
+                                  mMsg.SetValue("プログレスバー" & .Peek, aSeq - 1)
                                 End With
                                 With mMsg.ProgressBarStack
                                   mMsg.CountUp("プログレスバー" & .Peek, 1)
@@ -246,16 +246,15 @@ Public Class AppConvertXdwClass
         End With
       End If
 
-      Dim aMaxCount As Integer = GetFileListGroupRecordCount(GetTreeLevel(mCurrent.Parent.Parent.GetPathOfKey))
+      ' Targets are "|"-separated after macro expansion. An empty text yields one empty entry,
+      ' which ConvertXdw rejects by its missing extension.
+      Dim aInputFiles As String() = ParseMacro(mCurrent.Thread("txtConvertXdwTargetFile").DataValue("Text")).Split("|"c)
+      Dim aMaxCount As Integer = aInputFiles.Length
       With mMsg.ProgressBarStack
         '1個のプログレスバーを初期化
         mMsg.Clear("プログレスバー" & .Peek)
         mMsg.SetMax("プログレスバー" & .Peek, aMaxCount)
       End With
-
-      ' Targets are "|"-separated after macro expansion. An empty text yields one empty entry,
-      ' which ConvertXdw rejects by its missing extension.
-      Dim aInputFiles As String() = ParseMacro(mCurrent.Thread("txtConvertXdwTargetFile").DataValue("Text")).Split("|"c)
 
       Dim aOutFileName As String = ""
       Dim aConvertFileList As New List(Of String)
@@ -273,7 +272,7 @@ Public Class AppConvertXdwClass
 
         With mMsg.ProgressBarStack
           mMsg.SetMax("プログレスバー" & .Peek, aMaxCount)
-          mMsg.SetValue("プログレスバー" & .Peek, seq)
+          mMsg.SetValue("プログレスバー" & .Peek, seq - 1)
         End With
         With mMsg.ProgressBarStack
           mMsg.CountUp("プログレスバー" & .Peek, 1)
