@@ -34,4 +34,21 @@ Public Class FileListTests
         Assert.Equal({"held.txt locked"}, locked)
     End Sub
 
+    <Fact>
+    Public Sub SizeCheck_KeepsUnchangedFilesListedAfterAMissingOne()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "vbtests_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(Path.Combine(dir, "a.txt"), "a")
+        File.WriteAllText(Path.Combine(dir, "c.txt"), "cc")
+        File.WriteAllText(Path.Combine(dir, "d.txt"), "ddd")
+        Dim reported As New List(Of String)
+        Dim fileList As New AppFileListClass(Path.Combine(dir, "x_FileList.db"))
+        For Each name As String In {"a.txt", "b.txt", "c.txt", "d.txt"}
+            fileList.AddFileList("search", dir, name, Nothing)
+        Next
+        fileList.OpenCheckAndSizeCheck("search", False, 1, Nothing, Nothing, True, 1, Nothing, Sub(file, situation) reported.Add(Path.GetFileName(file) & " " & situation))
+        fileList.DisConnect()
+        Assert.Equal({"b.txt notExists"}, reported)
+    End Sub
+
 End Class
