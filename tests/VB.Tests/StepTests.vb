@@ -114,6 +114,16 @@ Public Class StepTests
     End Sub
 
     <Fact>
+    Public Sub CommandStep_EnvironmentVariableOverridesAnInheritedOne()
+        Directory.CreateDirectory(mHome)
+        Dim out As String = Path.Combine(mHome, "env.txt")
+        Dim errors = Run(Node("CommandType", "cmd", "'txtCommandExeFile':'/bin/sh','txtCommandParameter':'-c env>" & out & "'," &
+                              "'livCommandEnvVar':[{'Name':'HOME','Value':'/edoc-home'}]"))
+        Assert.Empty(errors)
+        Assert.Contains("HOME=/edoc-home", File.ReadAllLines(out))
+    End Sub
+
+    <Fact>
     Public Sub TextSteps_ShiftJisCsvIsWrittenBackAsUtf8_AndMissingInputFails()
         Directory.CreateDirectory(mHome)
         Dim csv As String = Path.Combine(mHome, "in.csv")
