@@ -62,9 +62,9 @@ Public Class MacroMethod_RoundDown
                 String.Format("{0}マクロの第2引数は数値を指定してください。", mMacroName))
         End If
 
-        ' Digits from 0 to 9 keep 10 ^ digits within Integer range. With digits 2 the base is
-        ' 100.
-        Dim baseValue = CInt(10 ^ digits)
+        ' The base is kept as a Decimal, so negative digits round down to tens, hundreds and so
+        ' on. With digits 2 the base is 100.
+        Dim baseValue As Decimal = CDec(10 ^ digits)
 
         ' Floor moves toward negative infinity. 3.14159 with digits 2 gives Floor(314.159) =
         ' 314, then 3.14; -3.14159 gives -3.15.
