@@ -28,6 +28,15 @@ Public Class LibSettingTests
     End Sub
 
     <Fact>
+    Public Sub TreeDBClass_MoveThread_KeepsADescendantOfTheSameName()
+        Dim tree As New TreeDBClass(TempDb(), 65536)
+        tree.CreateThread("a").CreateThread("x").CreateThread("a").AddData("v", "k")
+        tree.MoveThread("\a\", "\b\")
+        Assert.Equal("v", tree.ThreadOfPath("\b\x\a\").DataValue("k"))
+        tree.Disconnect()
+    End Sub
+
+    <Fact>
     Public Sub TreeDBClass_ThreadOfPath_KeysStartingOrEndingWithBackslash()
         Dim tree As New TreeDBClass(TempDb(), 65536)
         For Each key As String In {"\tmp\x\in", "tmp\x\in\"}

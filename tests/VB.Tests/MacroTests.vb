@@ -44,6 +44,7 @@ Public Class MacroTests
         Assert.Equal("a dog", Parse("{%SET_USER_DATA(map,cat,dog)}{%STR_CONV_BY_USER_DATA(a cat,map)}"))
         Assert.Equal("い  ab", Parse("{%MIDB(あいう,3,3)} {%MIDB(aあ,2,1)} {%LEFTB(abあ,3)}"))
         Assert.Equal("0.07 0.57 2.01 1.15", Parse("{%ROUND_UP(0.07,2)} {%ROUND_DOWN(0.57,2)} {%ROUND_DOWN(2.01,2)} {%ROUND_DOWN(1.15,2)}"))
+        Assert.Equal("0.5 0.5", Parse("{%ROUND_UP(0.5,10)} {%ROUND_DOWN(0.5,10)}"))
         Assert.Contains("エンコーディングに使用できない値", Assert.ThrowsAny(Of Exception)(Function() Parse("{%LOAD_MACRO(" & GetType(MacroTests).Assembly.Location & ",BOGUS)}")).Message)
     End Sub
 
