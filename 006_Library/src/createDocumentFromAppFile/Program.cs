@@ -1216,7 +1216,14 @@ namespace createDocumentFromAppFile
 						if (RescueInputApplicationFiles(currentJobFolderName, currentFailureApplicationFolder, jobBaseFolderName))
 						{
 							// 入力ファイルがないか、移動できた場合はジョブフォルダーを削除する
-							Directory.Delete(currentJobFolderName, true);
+							try
+							{
+								Directory.Delete(currentJobFolderName, true);
+							}
+							catch
+							{
+								WriteLog(1, @"ジョブフォルダーの削除に失敗しました。 '" + currentJobFolderName + @"'", true);
+							}
 						}
 
 						//--------------------------------------------------------------------------------
