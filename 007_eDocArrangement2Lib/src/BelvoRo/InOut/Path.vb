@@ -35,7 +35,7 @@ Namespace Global.BelvoRo.InOut
                 If String.IsNullOrWhiteSpace(aDrive) Then
                     Dim aFreeBytesAvailable As ULong, aTotalNumberOfBytes As ULong, aTotalNumberOfFreeBytes As ULong
 
-                    If Not GetDiskFreeSpaceEx(aPath, aFreeBytesAvailable, aTotalNumberOfBytes, aTotalNumberOfFreeBytes) Then
+                    If Not GetDiskFreeSpaceEx(aPath & "\", aFreeBytesAvailable, aTotalNumberOfBytes, aTotalNumberOfFreeBytes) Then
                         Throw New Exception(String.Format("共有フォルダー情報の取得に失敗しました。 {0}", aPath))
                     End If
 
