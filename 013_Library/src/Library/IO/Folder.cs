@@ -483,11 +483,12 @@ namespace Library.IO {
 					}
 				}
 				var processing = false;
-				// If the account has rules lacking some bits, SetAccessRule replaces its allow
-				// rules with this one. If it has no rules, AddAccessRule adds one.
+				// If the account has rules lacking some bits, AddAccessRule merges this rule into
+				// its allow rules, so rights already granted are kept. If it has no rules,
+				// AddAccessRule adds one.
 				if (existanceOfUserOrGroup) {
 					if (existanceOfFullControl == false) {
-						sec?.SetAccessRule(folderAccessRule);
+						sec?.AddAccessRule(folderAccessRule);
 						processing = true;
 					}
 				}
