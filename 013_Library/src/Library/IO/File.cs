@@ -1268,9 +1268,9 @@ namespace Library.IO
                         if (((System.Security.Principal.NTAccount)access.IdentityReference).Value.ToLower() == userOrGroup.ToLower())
                         {
                             exists = true;
-                            // An existing rule counts as enough only if it already includes every
+                            // An existing allow rule counts as enough only if it already includes every
                             // requested right. Extra rights are allowed.
-                            if ((access.FileSystemRights & rights) == rights)
+                            if (access.AccessControlType == System.Security.AccessControl.AccessControlType.Allow && (access.FileSystemRights & rights) == rights)
                             {
                                 same = true;
                                 break;
