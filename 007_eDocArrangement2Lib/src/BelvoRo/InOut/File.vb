@@ -1291,16 +1291,16 @@ Namespace Global.BelvoRo.InOut
                     Next
 
                     Dim modified As Boolean = False
-                    ' If the account already has entries but lacks the rights, SetAccessRule
-                    ' replaces its explicit Allow entries with this rule rather than adding to
-                    ' them.
+                    ' If the account already has entries but lacks the rights, AddAccessRule
+                    ' merges this rule into its explicit Allow entries, so rights already
+                    ' granted are kept.
                     If hasKey Then
                         If Not (hasRights) Then
                             If fileSecurity IsNot Nothing Then
-                                fileSecurity.SetAccessRule(fileAccessRule)
+                                fileSecurity.AddAccessRule(fileAccessRule)
                             End If
                             If dirSecurity IsNot Nothing Then
-                                dirSecurity.SetAccessRule(dirAccessRule)
+                                dirSecurity.AddAccessRule(dirAccessRule)
                             End If
                             modified = True
                         End If
