@@ -289,11 +289,10 @@ Public Class Folder
 
 																		 ' 権限を追加する
 																		 If directorySecurity IsNot Nothing Then
-																			 ' SetAccessRule replaces the account's existing
-																			 ' Allow rules with this one, while AddAccessRule
-																			 ' below merges with them. The choice depends on
-																			 ' whether any rule for the account was found.
-																			 directorySecurity.SetAccessRule(accessRule)
+																			 ' AddAccessRule merges this rule into the
+																			 ' account's existing Allow rules, so rights
+																			 ' already granted are kept.
+																			 directorySecurity.AddAccessRule(accessRule)
 																		 End If
 
 																		 hasChangeDirectoryRights = True
