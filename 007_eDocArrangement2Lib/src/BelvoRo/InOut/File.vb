@@ -1281,7 +1281,7 @@ Namespace Global.BelvoRo.InOut
                                 hasKey = True
                                 ' One rule must hold every requested bit. Rights split across
                                 ' several rules for the account do not count as present.
-                                If (accessRule.FileSystemRights And targetRights) = targetRights Then
+                                If accessRule.AccessControlType = AccessControlType.Allow AndAlso (accessRule.FileSystemRights And targetRights) = targetRights Then
                                     hasRights = True
                                     Exit For
                                 End If
