@@ -44,9 +44,8 @@ Public Class FileStreamClass
         End Get
         Set(ByVal vData As ArrayList)
             ' The old list is cleared before it is replaced, so a list a caller got earlier
-            ' from this property is emptied too, and assigning Data its own value leaves it
-            ' empty.
-            If mData IsNot Nothing Then
+            ' from this property is emptied too; assigning Data its own value keeps it.
+            If mData IsNot Nothing AndAlso mData IsNot vData Then
                 mData.Clear()
             End If
             mData = vData
