@@ -60,6 +60,22 @@ namespace CSharp.Tests
 			Assert.Equal(@"C:\a\b", Library.IO.Path.Combine(@"C:\", @"\a\", "b"));
 			Assert.Equal(".gz", Library.IO.Path.GetExtension("a.tar.gz"));
 			Assert.Equal("", Library.IO.Path.GetExtension(".profile"));
+			Assert.Equal("", Library.IO.Path.GetExtension(@"C:\a.b\c"));
+		}
+
+		[Fact]
+		public void File_DetectLineFeedCode_ReadsTheTextRightAfterTheByteOrderMark()
+		{
+			var file = Path.GetTempFileName();
+			File.WriteAllText(file, "\r\nline\r\n", new System.Text.UTF8Encoding(true));
+			try
+			{
+				Assert.Equal("\r\n", Library.IO.File.DetectLineFeedCode(file));
+			}
+			finally
+			{
+				File.Delete(file);
+			}
 		}
 
 		[Fact]

@@ -86,6 +86,15 @@ namespace CSharp.Tests
 		}
 
 		[Fact]
+		public void CreateDocumentFromAppFile_MoveToWorkFolderWithoutSuccessRule_FailsWithCode11()
+		{
+			var folder = NewFolder();
+			var image = Path.Combine(folder, "a.png");
+			File.WriteAllText(image, "");
+			Assert.Equal(11, Run("createDocumentFromAppFile.exe", $"-i \"{image}\" -o \"{Path.Combine(folder, "a.xdw")}\" -wf \"{folder}\" -matw"));
+		}
+
+		[Fact]
 		public void PrintToPdfFromDocuWorksFile_PrintsDocumentToOnePagePdf()
 		{
 			var folder = NewFolder();
