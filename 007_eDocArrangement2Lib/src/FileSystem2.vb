@@ -780,7 +780,7 @@ Public Class FileSystem2
           Try
             ' Names are compared case-insensitively in the translated DOMAIN\name form, so the
             ' account must be given in that form to be recognised.
-            If DirectCast(accessRule.IdentityReference, System.Security.Principal.NTAccount).Value.ToLower() = account.ToLower() Then
+            If accessRule.AccessControlType = AccessControlType.Allow AndAlso DirectCast(accessRule.IdentityReference, System.Security.Principal.NTAccount).Value.ToLower() = account.ToLower() Then
               exists = True
               ' Only a single rule holding every requested bit counts as sufficient. Bits spread
               ' over several rules do not.
