@@ -79,6 +79,18 @@ Public Class CommandTests
     End Sub
 
     <Fact>
+    Public Sub ConfigAll_ImportOverAnExistingFolder_IsRefusedWithoutForce()
+        CreateSettings(mDb)
+        Dim batch As String = BatchJson("Copy", "FileCopyType", "/tmp/out")
+        Dim folder As String = "{""text"":""f"",""tag"":""FolderType"",""children"":[" & batch.Substring(24, batch.Length - 25) & "]}"
+        Dim json As String = Path.Combine(mHome, "f.json")
+        File.WriteAllText(json, "{""version"":""1.0"",""tree"":" & folder & "}")
+        Assert.Equal(0, Run("-db " & mDb & " -config batch import -json " & json))
+        File.WriteAllText(json, "{""type"":""eDocArrangement2AllConfig"",""batches"":[" & folder & "]}")
+        Assert.Equal(-14, Run("-db " & mDb & " -config all import -json " & json))
+    End Sub
+
+    <Fact>
     Public Sub BatchRun_EachPSeesTheFiles()
         Dim settings As New TreeDBClass(CreateSettings(mDb), 65536)
         Dim manager As New ConfigManagerClass(settings)
