@@ -64,6 +64,10 @@ Public Class MacroTests
                                      "{%READ_CSV_FILE(" & file & ",u,UTF-8,0,1,0,番号)}{%GET_USER_DATA(u,1,2)}")
         Assert.Equal({"a,""b,c"""}, IO.File.ReadAllLines(file))
         Assert.EndsWith("b,c", result)
+        ' 改行だけを含む値も囲まれ、読み戻しで 1 レコードのまま
+        Dim lf As String = Parse("{%SET_USER_DATA(t,1,1,a" & vbLf & "b)}{%SET_USER_DATA(t,1,2,c)}{%WRITE_CSV_FILE(" & file & ",t,UTF-8)}" &
+                                 "{%READ_CSV_FILE(" & file & ",w,UTF-8,0,1,0,番号)}{%GET_USER_DATA(w,1,1)}:{%GET_USER_DATA(w,1,2)}")
+        Assert.EndsWith(":c", lf)
     End Sub
 
     <Fact>
