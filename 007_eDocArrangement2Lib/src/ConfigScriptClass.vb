@@ -6,7 +6,7 @@ Imports Jint
 Imports Jint.Native
 
 ''' <summary>
-''' eDoc2 文書構成定義スクリプト (user-script.js) をエンジン上で実行し、JSON を解析して返す (ドキュメント設定フェーズ3 / Issue #49)。
+''' eDoc2 文書構成定義スクリプト (user-script.js) をエンジン上で実行し、JSON を解析して返す。
 ''' </summary>
 ''' <remarks>
 ''' エンジンは Jint (素の .NET 上で実行する)。
@@ -52,7 +52,7 @@ Public Class ConfigScriptClass
         Me.mMetaJson = "{""product"":" & JsonString(Me.mProductVersion) & "}"
         Me.mApiCode = ReadSource("api.js")
 
-        ' 検査用エンジンを常設し、参照資料（フェーズ4 / Issue #50）と
+        ' 検査用エンジンを常設し、参照資料と
         ' マクロ一覧を組み込み定義から求める。
         Me.mCore = NewModuleEngine(CORE_MODULES, False)
         ' The BOM is removed first because JSON.parse rejects a leading U+FEFF.
@@ -231,7 +231,7 @@ Public Class ConfigScriptClass
         Next
     End Sub
 
-    ''' <summary>既存の構成から設定スクリプトを書き出す（書き出し用経路 / Issue #52）。</summary>
+    ''' <summary>既存の構成から設定スクリプトを書き出す（書き出し用経路）。</summary>
     ''' <remarks>
     ''' 書き出し実行用エンジンで整形済みスクリプト本文と集計を求め、
     ''' 書き出し前の検査結果を添えて返す。
@@ -290,7 +290,7 @@ Public Class ConfigScriptClass
         End Try
     End Function
 
-    ''' <summary>API 文脈を生成し、ID で本実行に渡す（Issue #52）。</summary>
+    ''' <summary>API 文脈を生成し、ID で本実行に渡す。</summary>
     Private Function NewProbe() As Integer
         Dim vId As Integer = Me.mNextProbe
         Me.mNextProbe += 1
@@ -298,7 +298,7 @@ Public Class ConfigScriptClass
         Return vId
     End Function
 
-    ''' <summary>保持している文脈の上でコードを評価する（Issue #52）。</summary>
+    ''' <summary>保持している文脈の上でコードを評価する。</summary>
     Private Function EvalProbe(vId As Double, vCode As String) As String
         ' JavaScript numbers arrive as Double. CInt turns 3.0 into 3, and an ID that was never
         ' issued or was already cleared raises KeyNotFoundException.
@@ -360,7 +360,7 @@ Public Class ConfigScriptClass
     End Function
 
     ''' <summary>
-    ''' 参照資料に示すマクロ名を組み込み定義から求める（ドキュメント設定フェーズ4 / Issue #50）。
+    ''' 参照資料に示すマクロ名を組み込み定義から求める。
     ''' 一覧のため手作業の管理を求めない: 各マクロクラスが予約語の辞書フィールドを持つため、
     ''' そのキーから求める。
     ''' </summary>

@@ -7,7 +7,7 @@ using Xunit;
 
 namespace CSharp.Tests
 {
-	// stubs/DocuWorks, the DocuWorks host stand-in, used as the VB steps call it (issue 4).
+	// stubs/DocuWorks, the DocuWorks host stand-in, used as the VB steps call it.
 	public class DocuWorksStandInTests
 	{
 		[Fact]
@@ -85,7 +85,7 @@ namespace CSharp.Tests
 			Directory.Delete(dir, true);
 		}
 
-		// ConvertXdw hands image PDFs ("convert PDF to image first" off) and TIFFs to CreateDocumentFromImageFile (issue 20.4 a, c).
+		// ConvertXdw hands image PDFs ("convert PDF to image first" off) and TIFFs to CreateDocumentFromImageFile.
 		[Fact]
 		public void CreateDocumentFromImageFile_TakesPdfPages_AndTiffResolutionInCentimetres()
 		{
@@ -114,7 +114,7 @@ namespace CSharp.Tests
 			Directory.Delete(dir, true);
 		}
 
-		// A text annotation's background 65793 (0x010101, the "無し" of the step settings) is no fill (issue 20.4 b).
+		// A text annotation's background 65793 (0x010101, the "無し" of the step settings) is no fill.
 		[Fact]
 		public void TextAnnotation_BackgroundNone_IsDrawnWithoutBox()
 		{
