@@ -280,11 +280,11 @@ public sealed class PdfAnnotationCollection : IReadOnlyList<PdfAnnotation>
         lock (mOpLock)
         {
             string arrayJson = "[" + string.Join(",", list.Select((PdfAnnotation a) => a.Id.ToString(CultureInfo.InvariantCulture))) + "]";
-            Dictionary<string, object> dictionary = mPage.Document.CallDoc("annot_group", new JsonArgs().Add("page", mPage.Id).AddRaw("annots", arrayJson));
+            Dictionary<string, object> reply = mPage.Document.CallDoc("annot_group", new JsonArgs().Add("page", mPage.Id).AddRaw("annots", arrayJson));
             // Grouping can change several annotations at once, so the whole list returned by the
             // engine replaces the cache.
-            ApplyList(Json.List(dictionary, "annotations"));
-            mPage.Document.SetModified(Json.Bool(dictionary, "modified"));
+            ApplyList(Json.List(reply, "annotations"));
+            mPage.Document.SetModified(Json.Bool(reply, "modified"));
         }
         // The group is identified by the first annotation's id, in the caller's order.
         return new PdfAnnotationGroup(this, list[0].Id);
@@ -308,21 +308,21 @@ public sealed class PdfAnnotationCollection : IReadOnlyList<PdfAnnotation>
             annotation.ThrowIfUnusable();
             // Read before the engine call and Detach, while the group id still reflects the
             // annotation's state.
-            bool num = annotation.GroupIdRaw.HasValue;
-            Dictionary<string, object> dictionary = CallAnnot("annot_remove", annotation, new JsonArgs());
+            bool wasGrouped = annotation.GroupIdRaw.HasValue;
+            Dictionary<string, object> reply = CallAnnot("annot_remove", annotation, new JsonArgs());
             lock (mSync)
             {
                 mList.Remove(annotation);
                 mById.Remove(annotation.Id);
             }
             annotation.Detach();
-            if (num)
+            if (wasGrouped)
             {
                 // Removing a grouped member may affect the other members, so the list is reloaded
                 // from the engine on the next read instead of being patched here.
                 mStale = true;
             }
-            mPage.Document.SetModified(Json.Bool(dictionary, "modified"));
+            mPage.Document.SetModified(Json.Bool(reply, "modified"));
         }
     }
 
@@ -336,9 +336,9 @@ public sealed class PdfAnnotationCollection : IReadOnlyList<PdfAnnotation>
         mPage.ThrowIfUnusable();
         lock (mOpLock)
         {
-            Dictionary<string, object> dictionary = mPage.Document.CallDoc("annot_clear", new JsonArgs().Add("page", mPage.Id));
-            ApplyList(Json.List(dictionary, "annotations"));
-            mPage.Document.SetModified(Json.Bool(dictionary, "modified"));
+            Dictionary<string, object> reply = mPage.Document.CallDoc("annot_clear", new JsonArgs().Add("page", mPage.Id));
+            ApplyList(Json.List(reply, "annotations"));
+            mPage.Document.SetModified(Json.Bool(reply, "modified"));
         }
     }
 
@@ -445,12 +445,12 @@ public sealed class PdfAnnotationCollection : IReadOnlyList<PdfAnnotation>
 
     private PdfAnnotation Make(Dictionary<string, object> json)
     {
-        long num = Json.Long(json, "id");
+        long id = Json.Long(json, "id");
         // If the engine reports an unknown kind, TryParse leaves the enum's default value and the
         // annotation is built as that kind.
-        Enum.TryParse<PdfAnnotationKind>(Json.String(json, "kind"), out var result);
-        PdfAnnotation pdfAnnotation = PdfAnnotation.New(result);
-        pdfAnnotation.Attach(this, num, result);
+        Enum.TryParse<PdfAnnotationKind>(Json.String(json, "kind"), out var kind);
+        PdfAnnotation pdfAnnotation = PdfAnnotation.New(kind);
+        pdfAnnotation.Attach(this, id, kind);
         pdfAnnotation.Load(json);
         return pdfAnnotation;
     }
@@ -464,7 +464,7 @@ public sealed class PdfAnnotationCollection : IReadOnlyList<PdfAnnotation>
     private void ApplyList(List<object> items)
     {
         List<PdfAnnotation> list = new(items.Count);
-        HashSet<long> hashSet = new();
+        HashSet<long> ids = new();
         lock (mSync)
         {
             foreach (object item in items)
@@ -473,15 +473,15 @@ public sealed class PdfAnnotationCollection : IReadOnlyList<PdfAnnotation>
                 {
                     continue;
                 }
-                long num = Json.Long(json, "id");
+                long id = Json.Long(json, "id");
                 // Reusing the object keeps references held by callers valid across reloads.
-                if (mById.TryGetValue(num, out var value))
+                if (mById.TryGetValue(id, out var value))
                 {
                     if (!(value.Kind.ToString() == Json.String(json, "kind")))
                     {
                         value.Detach();
                         value = Make(json);
-                        mById[num] = value;
+                        mById[id] = value;
                     }
                     else
                     {
@@ -491,16 +491,16 @@ public sealed class PdfAnnotationCollection : IReadOnlyList<PdfAnnotation>
                 else
                 {
                     value = Make(json);
-                    mById[num] = value;
+                    mById[id] = value;
                 }
                 list.Add(value);
-                hashSet.Add(num);
+                ids.Add(id);
             }
             // This walks the old list, so an object replaced because its kind changed is not
             // detached here.
             foreach (PdfAnnotation mListItem in mList)
             {
-                if (!hashSet.Contains(mListItem.Id))
+                if (!ids.Contains(mListItem.Id))
                 {
                     mListItem.Detach();
                     mById.Remove(mListItem.Id);
@@ -533,8 +533,8 @@ public sealed class PdfAnnotationCollection : IReadOnlyList<PdfAnnotation>
             {
                 return;
             }
-            Dictionary<string, object> dictionary = mPage.Document.CallDoc("annot_list", new JsonArgs().Add("page", mPage.Id));
-            ApplyList(Json.List(dictionary, "annotations"));
+            Dictionary<string, object> reply = mPage.Document.CallDoc("annot_list", new JsonArgs().Add("page", mPage.Id));
+            ApplyList(Json.List(reply, "annotations"));
         }
     }
 
@@ -571,9 +571,9 @@ public sealed class PdfAnnotationCollection : IReadOnlyList<PdfAnnotation>
         lock (mOpLock)
         {
             primary.ThrowIfUnusable();
-            Dictionary<string, object> dictionary = CallAnnot(command, primary, args);
-            ApplyList(Json.List(dictionary, "annotations"));
-            mPage.Document.SetModified(Json.Bool(dictionary, "modified"));
+            Dictionary<string, object> reply = CallAnnot(command, primary, args);
+            ApplyList(Json.List(reply, "annotations"));
+            mPage.Document.SetModified(Json.Bool(reply, "modified"));
         }
     }
 
@@ -587,14 +587,14 @@ public sealed class PdfAnnotationCollection : IReadOnlyList<PdfAnnotation>
         lock (mOpLock)
         {
             a.ThrowIfUnusable();
-            Dictionary<string, object> dictionary = CallAnnot(command, a, args);
-            Dictionary<string, object> dictionary2 = Json.Dict(dictionary, "annotation");
-            if (dictionary2 != null)
+            Dictionary<string, object> reply = CallAnnot(command, a, args);
+            Dictionary<string, object> annotationJson = Json.Dict(reply, "annotation");
+            if (annotationJson != null)
             {
-                a.Load(dictionary2);
+                a.Load(annotationJson);
             }
-            mPage.Document.SetModified(Json.Bool(dictionary, "modified"));
-            mPage.Document.AddWarnings(PdfWarning.FromReply(dictionary));
+            mPage.Document.SetModified(Json.Bool(reply, "modified"));
+            mPage.Document.AddWarnings(PdfWarning.FromReply(reply));
         }
     }
 
@@ -603,58 +603,58 @@ public sealed class PdfAnnotationCollection : IReadOnlyList<PdfAnnotation>
         lock (mOpLock)
         {
             a.ThrowIfUnusable();
-            int num;
+            int count;
             // The count is read under mSync only to interpret int.MaxValue and to build the error
             // message. The engine checks the upper bound.
             lock (mSync)
             {
-                num = mList.Count;
+                count = mList.Count;
             }
             // int.MaxValue means move to the last position. With an empty list this becomes 0.
             if (index == int.MaxValue)
             {
-                index = Math.Max(0, num - 1);
+                index = Math.Max(0, count - 1);
             }
             if (index < 0)
             {
-                throw PdfException.Create(PdfErrorCode.IndexOutOfRange, string.Format("（アノテーションは {0} 個）指定された値 [{1}]", num, index), mPage.Document.FileName);
+                throw PdfException.Create(PdfErrorCode.IndexOutOfRange, string.Format("（アノテーションは {0} 個）指定された値 [{1}]", count, index), mPage.Document.FileName);
             }
-            Dictionary<string, object> dictionary = CallAnnot("annot_reorder", a, new JsonArgs().Add("to", index));
-            ApplyList(Json.List(dictionary, "annotations"));
-            mPage.Document.SetModified(Json.Bool(dictionary, "modified"));
+            Dictionary<string, object> reply = CallAnnot("annot_reorder", a, new JsonArgs().Add("to", index));
+            ApplyList(Json.List(reply, "annotations"));
+            mPage.Document.SetModified(Json.Bool(reply, "modified"));
         }
     }
 
     internal PdfAnnotation CopyFrom(PdfAnnotation source)
     {
         mPage.ThrowIfUnusable();
-        PdfDocument document = source.Page.Document;
-        PdfDocument document2 = mPage.Document;
+        PdfDocument sourceDocument = source.Page.Document;
+        PdfDocument document = mPage.Document;
         lock (mOpLock)
         {
             EnsureFresh();
-            Dictionary<string, object> dictionary;
+            Dictionary<string, object> reply;
             // Documents that share an engine core copy directly. Otherwise the annotation goes
             // through a temporary file.
-            if (document == document2 || document2.SharesCoreWith(document))
+            if (sourceDocument == document || document.SharesCoreWith(sourceDocument))
             {
                 JsonArgs jsonArgs = new JsonArgs().Add("page", mPage.Id).Add("source_page", source.Page.Id).Add("annot", source.Id);
                 // The source document id is needed only when the source is a different document on
                 // the same core.
-                if (document != document2)
+                if (sourceDocument != document)
                 {
-                    jsonArgs.Add("source", document.DocId);
+                    jsonArgs.Add("source", sourceDocument.DocId);
                 }
-                dictionary = document2.CallDoc("annot_copy", jsonArgs);
+                reply = document.CallDoc("annot_copy", jsonArgs);
             }
             else
             {
                 // A unique name in the document's temp folder, or the system temp path when none
                 // is set, keeps concurrent copies from clashing.
-                string text = Path.Combine(document2.TempFolder ?? Path.GetTempPath(), "pdf2_annot_" + Guid.NewGuid().ToString("N") + ".pdf");
+                string tempFile = Path.Combine(document.TempFolder ?? Path.GetTempPath(), "pdf2_annot_" + Guid.NewGuid().ToString("N") + ".pdf");
                 try
                 {
-                    document.CallDoc("annot_export", new JsonArgs().Add("page", source.Page.Id).Add("annot", source.Id).Add("path", text));
+                    sourceDocument.CallDoc("annot_export", new JsonArgs().Add("page", source.Page.Id).Add("annot", source.Id).Add("path", tempFile));
                 }
                 catch
                 {
@@ -662,7 +662,7 @@ public sealed class PdfAnnotationCollection : IReadOnlyList<PdfAnnotation>
                     // export, cleanup is left to the import, which is told the file is temporary.
                     try
                     {
-                        File.Delete(text);
+                        File.Delete(tempFile);
                     }
                     catch (IOException)
                     {
@@ -674,7 +674,7 @@ public sealed class PdfAnnotationCollection : IReadOnlyList<PdfAnnotation>
                     // ignored so it does not hide that exception.
                     throw;
                 }
-                dictionary = document2.CallDoc("annot_import_file", new JsonArgs().Add("page", mPage.Id).Add("path", text).Add("temp", true));
+                reply = document.CallDoc("annot_import_file", new JsonArgs().Add("page", mPage.Id).Add("path", tempFile).Add("temp", true));
             }
             // When copying within this same page, the cache is brought up to date before the copy
             // is appended.
@@ -682,7 +682,7 @@ public sealed class PdfAnnotationCollection : IReadOnlyList<PdfAnnotation>
             {
                 source.Owner.EnsureFresh();
             }
-            return Appended(dictionary);
+            return Appended(reply);
         }
     }
 }
