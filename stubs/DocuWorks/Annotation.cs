@@ -502,15 +502,15 @@ namespace BelvoRo
             }
             string want = Value ?? "";
             double x, y;
-            bool num = double.TryParse(actual, NumberStyles.Float, CultureInfo.InvariantCulture, out x) & double.TryParse(want, NumberStyles.Float, CultureInfo.InvariantCulture, out y);
+            bool bothNumbers = double.TryParse(actual, NumberStyles.Float, CultureInfo.InvariantCulture, out x) & double.TryParse(want, NumberStyles.Float, CultureInfo.InvariantCulture, out y);
             switch (Sign)
             {
-                case "=": return num ? x == y : actual == want;
-                case "!=": return num ? x != y : actual != want;
-                case "<": return num && x < y;
-                case ">": return num && x > y;
-                case "<=": return num && x <= y;
-                case ">=": return num && x >= y;
+                case "=": return bothNumbers ? x == y : actual == want;
+                case "!=": return bothNumbers ? x != y : actual != want;
+                case "<": return bothNumbers && x < y;
+                case ">": return bothNumbers && x > y;
+                case "<=": return bothNumbers && x <= y;
+                case ">=": return bothNumbers && x >= y;
                 case "Regexp": case "正規表現": return Regex.IsMatch(actual, want);
                 case "RegexpGM": case "正規表現(GM)": return Regex.IsMatch(actual, want, RegexOptions.Multiline);
                 default: throw Err.Make("XDW_E_INVALIDARG", string.Format("比較式が正しくありません。 {0}", Sign));
