@@ -579,7 +579,7 @@ Public Class AppLoopFileClass
                 ' The text level is converted back to a number before subtracting, so level "3"
                 ' reads level 2. The parent's FileListGroup holds only the group it is currently
                 ' running.
-                .AddOperator("Level", "=", CStr(CStr(GetTreeLevel(mCurrent.GetPathOfKey)) - 1), SqlCreateClass.enumDataType.T_STRING, "")
+                .AddOperator("Level", "=", CStr(GetTreeLevel(mCurrent.GetPathOfKey) - 1), SqlCreateClass.enumDataType.T_STRING, "")
                 .AddOperator("ProcNo", "=", mProcNo, SqlCreateClass.enumDataType.T_NUMERIC, "")
             End With
             .Where = .Block("条件", "SqlBlockClassNullString", "").CreateWhere()

@@ -184,7 +184,7 @@ namespace BelvoRo.Ocr
 			gaps.Sort();
 			// The median neighbour gap is the line thickness; with no neighbours, 0.25 mm is
 			// assumed, at least 2 px.
-			double thickness = ((gaps.Count > 0) ? ((double)gaps[gaps.Count / 2]) : ((double)Math.Max(2, ToPx(0.25, dpi))));
+			double thickness = ((gaps.Count > 0) ? gaps[gaps.Count / 2] : Math.Max(2, ToPx(0.25, dpi)));
 			result.LineThicknessPx = thickness;
 			Dictionary<int, List<Cell>> groups = new Dictionary<int, List<Cell>>();
 			for (int n = 0; n < cells.Count; n++)
@@ -707,8 +707,8 @@ namespace BelvoRo.Ocr
 						below++;
 					}
 				}
-				double aboveFrac = ((columns == 0) ? 0.0 : ((double)above / (double)columns));
-				double belowFrac = ((columns == 0) ? 0.0 : ((double)below / (double)columns));
+				double aboveFrac = ((columns == 0) ? 0.0 : ((double)above / columns));
+				double belowFrac = ((columns == 0) ? 0.0 : ((double)below / columns));
 				bool drop = Math.Min(aboveFrac, belowFrac) > maxSide;
 				// Only components whose weaker side exceeds 0.15 are logged, dropped or not.
 				if (debug != null && Math.Min(aboveFrac, belowFrac) > 0.15)
@@ -859,8 +859,8 @@ namespace BelvoRo.Ocr
 						}
 					}
 				}
-				double brightness = (double)sum / (double)pixels.Count;
-				double crossBrightness = ((crossPixels == 0L) ? brightness : ((double)crossSum / (double)crossPixels));
+				double brightness = (double)sum / pixels.Count;
+				double crossBrightness = ((crossPixels == 0L) ? brightness : ((double)crossSum / crossPixels));
 				bool broken = crossCount >= 2 && connected * 2 < crossCount;
 				bool faint = faintDelta > 0 && crossCount >= 2 && brightness - crossBrightness >= (double)faintDelta;
 				bool drop = broken || faint;
@@ -921,7 +921,7 @@ namespace BelvoRo.Ocr
 						}
 					}
 				}
-				segments.Add(new KeyValuePair<List<int>, double>(pixels, (double)sum / (double)pixels.Count));
+				segments.Add(new KeyValuePair<List<int>, double>(pixels, (double)sum / pixels.Count));
 			}
 			for (int l = 0; l < m.Length; l++)
 			{
@@ -1307,7 +1307,7 @@ namespace BelvoRo.Ocr
 			}
 			if (total != 0)
 			{
-				return (double)hit / (double)total;
+				return (double)hit / total;
 			}
 			return 0.0;
 		}
@@ -1473,7 +1473,7 @@ namespace BelvoRo.Ocr
 					}
 				}
 			}
-			touch = ((total == 0) ? 0.0 : ((double)touching / (double)total));
+			touch = ((total == 0) ? 0.0 : ((double)touching / total));
 			return total;
 		}
 
