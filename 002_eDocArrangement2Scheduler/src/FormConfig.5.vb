@@ -362,9 +362,9 @@ Partial Public Class FormConfig
 
             Dim bChkChecked As Boolean = False
             If mSetting.ExistsOfPath(chkCommonReplaceYenPath) Then
-                Dim aCheckd As TreeDBClass = mSetting.ThreadOfPath(chkCommonReplaceYenPath)
-                If aCheckd.Exists("Checked") Then
-                    If aCheckd.DataType("Checked") = TreeDBClass.eDataType.StringData AndAlso aCheckd.DataValue("Checked") = "True" Then
+                Dim aChecked As TreeDBClass = mSetting.ThreadOfPath(chkCommonReplaceYenPath)
+                If aChecked.Exists("Checked") Then
+                    If aChecked.DataType("Checked") = TreeDBClass.eDataType.StringData AndAlso aChecked.DataValue("Checked") = "True" Then
                         bChkChecked = True
                     End If
                 End If

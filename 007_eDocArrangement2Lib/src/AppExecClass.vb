@@ -874,8 +874,8 @@ Public Class AppExecClass
             ' An empty expanded path registers nothing.
             If lFile.Length > 0 Then
                 If .Thread("rdo" & vThreadName & "LogAppend").DataValue("Checked") = "True" Then
-                    Dim lZzeikan As String = .Thread("cbo" & vThreadName & "LogAppendType").DataValue("SelectedValue")
-                    Select Case lZzeikan
+                    Dim lAppendType As String = .Thread("cbo" & vThreadName & "LogAppendType").DataValue("SelectedValue")
+                    Select Case lAppendType
                         Case "Day"
                             ' mLog is keyed by the expanded path. When the error and normal
                             ' settings name the same file, the first registration creates the

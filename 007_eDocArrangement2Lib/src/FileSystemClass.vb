@@ -272,8 +272,8 @@ Public Class FileSystemClass
                                     SetOptionOfDate(vFolder, jFolder)
 
                                     If (mFindOption And eFindOption.FileSize) = eFindOption.FileSize Then
-                                        Dim legthFi As New IO.FileInfo(IO.Path.Combine(vFolder, jFolder))
-                                        mSize = legthFi.Length
+                                        Dim lengthFi As New IO.FileInfo(IO.Path.Combine(vFolder, jFolder))
+                                        mSize = lengthFi.Length
                                     End If
 
                                     RaiseEvent eFindFile(jFolder, vFolder)
@@ -393,8 +393,8 @@ Public Class FileSystemClass
                     SetOptionOfDate2(jThread, jPath)
 
                     If (mFindOption And eFindOption.FileSize) = eFindOption.FileSize Then
-                        Dim legthFi As New IO.FileInfo(jPath)
-                        .AddData(legthFi.Length, eProperty.FileSize)
+                        Dim lengthFi As New IO.FileInfo(jPath)
+                        .AddData(lengthFi.Length, eProperty.FileSize)
                     End If
 
                     If (mFindOption And eFindOption.Attribute) = eFindOption.Attribute Then

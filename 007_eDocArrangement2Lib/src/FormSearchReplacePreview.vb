@@ -53,15 +53,15 @@ Public Class FormSearchReplacePreview
     ''' </summary>
     Private Sub SaveFormSetting()
         'コントロールの設定処理の宣言
-        Dim crtlSaveLoad As New CtrlSaveLoadForTreeDBClass(Me)
+        Dim ctrlSaveLoad As New CtrlSaveLoadForTreeDBClass(Me)
         Dim ctrlSaveLoadGroup As CtrlSaveLoadGroupClass
 
-        ctrlSaveLoadGroup = crtlSaveLoad.Group("FormSearchReplacePreview")
+        ctrlSaveLoadGroup = ctrlSaveLoad.Group("FormSearchReplacePreview")
         ctrlSaveLoadGroup.AddControlName(Me.Name)
         ctrlSaveLoadGroup.AddControlName(SplitContainer1.Name)
 
         gConfigInfo.BeginTransaction()
-        crtlSaveLoad.Save(gConfigInfo, "FormSearchReplacePreview", Controls)
+        ctrlSaveLoad.Save(gConfigInfo, "FormSearchReplacePreview", Controls)
         gConfigInfo.Commit()
     End Sub
 #End Region 'フォームの設定値を保存
@@ -71,17 +71,17 @@ Public Class FormSearchReplacePreview
     ''' フォームの設定値を読み込む処理
     ''' </summary>
     Private Sub LoadFormSetting()
-        Dim crtlSaveLoad As New CtrlSaveLoadForTreeDBClass(Me)
+        Dim ctrlSaveLoad As New CtrlSaveLoadForTreeDBClass(Me)
         ' The form name is registered as a saved control name in both load and save, so it is
         ' fixed here first.
         Me.Name = "FormSearchReplacePreview"
         Dim ctrlSaveLoadGroup As CtrlSaveLoadGroupClass
 
-        ctrlSaveLoadGroup = crtlSaveLoad.Group("FormSearchReplacePreview")
+        ctrlSaveLoadGroup = ctrlSaveLoad.Group("FormSearchReplacePreview")
         ctrlSaveLoadGroup.AddControlName(Me.Name)
         ctrlSaveLoadGroup.AddControlName(SplitContainer1.Name)
 
-        crtlSaveLoad.Load(gConfigInfo, "FormSearchReplacePreview", Me.Controls)
+        ctrlSaveLoad.Load(gConfigInfo, "FormSearchReplacePreview", Me.Controls)
     End Sub
 
     ''' <summary>

@@ -220,7 +220,7 @@ Public Class JsonClass
 
     Private Sub StringifyProc(aData As DataClass)
 
-        Dim vCommma As String = ""
+        Dim vComma As String = ""
 
         For Each vKey As String In aData.Key
             If aData.DataType(vKey) = DataClass.eDataType.None Then
@@ -243,13 +243,13 @@ Public Class JsonClass
                         ' Otherwise the comma is left out when the grandparent's Count equals Item
                         ' for the parent's name.
                         If vData.Parent.Parent Is Nothing Then
-                            vCommma = "}"
+                            vComma = "}"
                         Else
                             With vData.Parent.Parent
                                 If .Count = .Item(aData.Thread(vKey).Parent.Name) Then
-                                    vCommma = "}"
+                                    vComma = "}"
                                 Else
-                                    vCommma = "},"
+                                    vComma = "},"
                                 End If
                             End With
                         End If
@@ -262,13 +262,13 @@ Public Class JsonClass
                         AppendWriteSpace(aData.LevelNo + mIndentAdjustment)
                         mSb.Append("[")
                         If vData.Parent.Parent Is Nothing Then
-                            vCommma = "]"
+                            vComma = "]"
                         Else
                             With vData.Parent.Parent
                                 If .Count = .Item(aData.Thread(vKey).Parent.Name) Then
-                                    vCommma = "]"
+                                    vComma = "]"
                                 Else
-                                    vCommma = "],"
+                                    vComma = "],"
                                 End If
                             End With
                         End If
@@ -281,7 +281,7 @@ Public Class JsonClass
                     vData.Accept(mpSaveJson)
 
                     AppendWriteSpace(aData.LevelNo + mIndentAdjustment)
-                    mSb.Append(vCommma)
+                    mSb.Append(vComma)
                     AppendNewLine()
 
                     mIndentAdjustment += 1

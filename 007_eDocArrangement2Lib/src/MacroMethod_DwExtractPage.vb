@@ -111,17 +111,17 @@ Public Class MacroMethod_DwExtractPage
 					Case "mergebottom", "mergetop"
 						If File.Exists(lOutputDocumentFileName) Then
 							' すでに存在する場合、一度開く
-							Using lExsistTargetDoucment As New DocuWorksDocument(lOutputDocumentFileName, Nothing, Nothing)
+							Using lExistTargetDocument As New DocuWorksDocument(lOutputDocumentFileName, Nothing, Nothing)
 								If lBehaviorWhenFileExists.ToLower() = "mergetop" Then
 									' Inserting at position 1 puts the extracted page before
 									' all existing pages.
-									lExsistTargetDoucment.Pages.Insert(1, lOutputDocumentFileNameTemp)
+									lExistTargetDocument.Pages.Insert(1, lOutputDocumentFileNameTemp)
 								Else
-									lExsistTargetDoucment.Pages.Add(lOutputDocumentFileNameTemp)
+									lExistTargetDocument.Pages.Add(lOutputDocumentFileNameTemp)
 								End If
 								'開いた方にページ属性等もコピーセットする
-								lSetAttribute(lExsistTargetDoucment)
-								Dim lRetryCount = lExsistTargetDoucment.Save()
+								lSetAttribute(lExistTargetDocument)
+								Dim lRetryCount = lExistTargetDocument.Save()
 								' Save returns how many retries it needed. A nonzero count is
 								' only reported and is not treated as an error.
 								If 0 < lRetryCount Then

@@ -1949,7 +1949,7 @@ namespace printToPdfFromDocuWorksFile
 						workerMutex.WaitOneBlocking();
 						targetFileName = System.IO.Path.GetFileName (tempFileName);
 						targetFileNameFirst4characters = targetFileName.Substring (0, 4);
-						var isFirstVsibleWindow_ = false;
+						var isFirstVisibleWindow_ = false;
 						docuWorksViewerDisplayedDialogClosed = false;
 						try
 						{
@@ -2145,11 +2145,11 @@ namespace printToPdfFromDocuWorksFile
 											WriteLog (0, string.Join ("\t", "[DEBUG]", $"{parentWindowHandle}", $"{windowHandle}", "IsWindowVisible: " + Library.API.Window.IsWindowVisible (windowHandle).ToString().ToLower(), "Title: " + Library.API.Window.GetWindowTitle (windowHandle), "Class: " + Library.API.Window.GetWindowClass (windowHandle), $"Style: 0x{((long) Library.API.Window.GetWindowLongPtr (windowHandle, Library.API.Window.GWL.STYLE) & 0xFFFFFFFFL):x8}"), true);
 										}
 									}
-									var docuWorksViewerVsibleWindows = windowHandles.Where ((a) => Library.API.Window.IsWindowVisible (a) && ((Library.API.Window.WS) (int) Library.API.Window.GetWindowLongPtr (a, Library.API.Window.GWL.STYLE)).HasFlag (Library.API.Window.WS.POPUPWINDOW)).ToList();
+									var docuWorksViewerVisibleWindows = windowHandles.Where ((a) => Library.API.Window.IsWindowVisible (a) && ((Library.API.Window.WS) (int) Library.API.Window.GetWindowLongPtr (a, Library.API.Window.GWL.STYLE)).HasFlag (Library.API.Window.WS.POPUPWINDOW)).ToList();
 									var closeTargetWindow = new Func <bool> (() =>
 									{
 										var sentWindow = false;
-										foreach (var window in docuWorksViewerVsibleWindows)
+										foreach (var window in docuWorksViewerVisibleWindows)
 										{
 											Library.API.Window.SendMessage (window, Library.API.Window.WM.CLOSE, IntPtr.Zero, IntPtr.Zero);
 											if (!sentWindow)
@@ -2159,7 +2159,7 @@ namespace printToPdfFromDocuWorksFile
 										}
 										if (mAppInfo.Debug)
 										{
-											WriteLog (0, string.Join ("\t", "[DEBUG]", $"DocuWorks Viewerが表示したウィンドウを閉じた: {docuWorksViewerVsibleWindows.Count}"), true);
+											WriteLog (0, string.Join ("\t", "[DEBUG]", $"DocuWorks Viewerが表示したウィンドウを閉じた: {docuWorksViewerVisibleWindows.Count}"), true);
 										}
 										docuWorksViewerDisplayedDialogClosed = true;
 										return sentWindow;
@@ -2169,29 +2169,29 @@ namespace printToPdfFromDocuWorksFile
 									// vanish after TIME_TO_CHECK_IF_WINDOW_IS_HIDDEN (200 ms),
 									// tracking resets so short-lived progress windows are left
 									// alone.
-									if (isFirstVsibleWindow_)
+									if (isFirstVisibleWindow_)
 									{
-										if (TIME_TO_CHECK_IF_WINDOW_IS_HIDDEN < stopWatch.ElapsedMilliseconds && docuWorksViewerVsibleWindows.Count == 0)
+										if (TIME_TO_CHECK_IF_WINDOW_IS_HIDDEN < stopWatch.ElapsedMilliseconds && docuWorksViewerVisibleWindows.Count == 0)
 										{
-											isFirstVsibleWindow_ = false;
+											isFirstVisibleWindow_ = false;
 										}
-										if (TIME_TO_CHECK_IF_WINDOW_IS_VISIBLE < stopWatch.ElapsedMilliseconds && 0 < docuWorksViewerVsibleWindows.Count)
+										if (TIME_TO_CHECK_IF_WINDOW_IS_VISIBLE < stopWatch.ElapsedMilliseconds && 0 < docuWorksViewerVisibleWindows.Count)
 										{
 											closeTargetWindowWithScreenshot (closeTargetWindow);
 										}
 									}
 									else
 									{
-										if (0 < docuWorksViewerVsibleWindows.Count)
+										if (0 < docuWorksViewerVisibleWindows.Count)
 										{
-											isFirstVsibleWindow_ = true;
+											isFirstVisibleWindow_ = true;
 											stopWatch.Restart();
 										}
 									}
 								}
 								else
 								{
-									isFirstVsibleWindow_ = false;
+									isFirstVisibleWindow_ = false;
 								}
 
 								if (!printQueueActionCenterIsRunning)
@@ -2245,7 +2245,7 @@ namespace printToPdfFromDocuWorksFile
 								// Timeout steps also start once a viewer dialog has been tracked
 								// for AFTER_DOCUWORKS_VIEWER_DISPLAYED_DIALOG_TIMEOUT (10000 ms)
 								// without the viewer ending.
-								if (isFirstVsibleWindow_ && AFTER_DOCUWORKS_VIEWER_DISPLAYED_DIALOG_TIMEOUT < stopWatch.ElapsedMilliseconds)
+								if (isFirstVisibleWindow_ && AFTER_DOCUWORKS_VIEWER_DISPLAYED_DIALOG_TIMEOUT < stopWatch.ElapsedMilliseconds)
 								{
 									try
 									{
