@@ -396,16 +396,15 @@ namespace BelvoRo.IO
 			byte code1;
 			byte code2;
 
-			int num1 = 0;
-			int num2 = 0;
-			int num3 = 0;
+			int sjis = 0;
+			int euc = 0;
+			int utf8 = 0;
 			//Unicodeのチェック
-			var num8 = len - 1;
 			// Bytes up to 6, 0x7F and 0xFF mark the data as binary. If at least one of them is a
 			// zero byte, not the last one, that follows a byte up to 0x7F, UTF-16 little-endian is
 			// returned; otherwise null. Example: for "A\0B\0" the zero at index 1 counts, so
 			// Encoding.Unicode is returned.
-			for (i = 0; i <= num8; i++) {
+			for (i = 0; i <= len - 1; i++) {
 				if (byts[i] <= 6 | byts[i] == 0x7F | byts[i] == 0xFF) {
 					bin += 1;
 					if (len - 1 > i && byts[i] == 0 && i > 0 && byts[i - 1] <= 0x7F)
@@ -422,8 +421,7 @@ namespace BelvoRo.IO
 				return null;
 			}
 			//jisのチェック
-			var num9 = len - 2;
-			for (i = 0; i <= num9; i++) {
+			for (i = 0; i <= len - 2; i++) {
 				code1 = byts[i];
 				code2 = byts[i + 1];
 				// An escape byte followed by a byte of 0x80 or above returns ASCII. One followed
@@ -462,16 +460,15 @@ namespace BelvoRo.IO
 			}
 
 			//shiftjisのチェック
-			var num10 = len - 2;
 			// Each scoring loop adds the length of every byte pair or triple that fits its pattern
 			// and then skips past it.
-			for (i = 0; i <= num10; i++) {
+			for (i = 0; i <= len - 2; i++) {
 				code1 = byts[i];
 				code2 = byts[i + 1];
 				if (code1 >= 0x81 && code1 <= 0x9F || code1 >= 0xE0 && code1 <= 0xFC) {
 
 					if (code2 >= 0x40 && code2 <= 0x7E || code2 >= 0x80 && code2 <= 0xFC) {
-						num1 += 2;
+						sjis += 2;
 						i += 1;
 					}
 
@@ -481,45 +478,43 @@ namespace BelvoRo.IO
 			}
 
 			//EUCのチェック
-			var num11 = len - 2;
-			for (i = 0; i <= num11; i++) {
+			for (i = 0; i <= len - 2; i++) {
 				code1 = byts[i];
 				code2 = byts[i + 1];
 				if (code1 >= 0xA1 && code1 <= 0xFE && code2 >= 0xA1 && code2 <= 0xFE || code1 == 0x8E && code2 >= 0xA1 && code2 <= 0xDF) {
-					num2 += 2;
+					euc += 2;
 					i += 1;
 				}
 				else if (len - 2 > i && code1 == 0x8F && code2 >= 0xA1 && code2 <= 0xFE && byts[i + 2] >= 0xA1 && byts[i + 2] <= 0xFE) {
-					num2 += 3;
+					euc += 3;
 					i += 2;
 				}
 
 			}
 
 			//UTF8のチェック
-			var num12 = len - 2;
-			for (i = 0; i <= num12; i++) {
+			for (i = 0; i <= len - 2; i++) {
 				code1 = byts[i];
 				code2 = byts[i + 1];
 				if (code1 >= 0xC0 && code1 <= 0xDF && code2 >= 0x80 && code2 <= 0xBF) {
-					num3 += 2;
+					utf8 += 2;
 					i += 1;
 				}
 				else if (len - 2 > i && code1 >= 0xE0 && code1 <= 0xEF && code2 >= 0x80 && code2 <= 0xBF && byts[i + 2] >= 0x80 && byts[i + 2] <= 0xBF) {
-					num3 += 3;
+					utf8 += 3;
 					i += 2;
 				}
 
 			}
 
 			//結論
-			if (num2 > num1 && num2 > num3) {
+			if (euc > sjis && euc > utf8) {
 				return Encoding.GetEncoding(51932);
 			}
-			if (num1 > num2 && num1 > num3) {
+			if (sjis > euc && sjis > utf8) {
 				return Encoding.GetEncoding(932);
 			}
-			if (num3 > num2 && num3 > num1) {
+			if (utf8 > euc && utf8 > sjis) {
 				//BOM
 				bool utf8BOM = false;
 				// The returned encoding writes a BOM only when the input started with one.
