@@ -317,8 +317,8 @@ Public Class MacroMethod_CalendarJp
             Dim year As Integer = 0
             Dim month As Integer = 0
             Dim day As Integer = 0
-            Dim str1 As String = ""
-            Dim str2 As String = ""
+            Dim eraName As String = ""
+            Dim eraSymbol As String = ""
 
             '和暦のデータを探す。1行目から順に検索。年月日が「以上」なら採用。
             '最新の和暦を先頭に記述することにより、最新の元号を採用。
@@ -354,8 +354,8 @@ Public Class MacroMethod_CalendarJp
                     year = y2
                     month = m2
                     day = d2
-                    str1 = sKengo
-                    str2 = sKigou
+                    eraName = sKengo
+                    eraSymbol = sKigou
                     Exit For
                 End If
             Next
@@ -367,8 +367,8 @@ Public Class MacroMethod_CalendarJp
 
             '結果をデータクラスに記録
             Dim dcResult As DataClass = mMacroClass.UserDataMacro.UserData.CreateThread(datakey)
-            dcResult.AddData(str1, "元号")
-            dcResult.AddData(str2, "元号記号")
+            dcResult.AddData(eraName, "元号")
+            dcResult.AddData(eraSymbol, "元号記号")
             ' The era year counts from 1 in the starting year, for example 2024 in an era starting
             ' 2019 gives 6.
             dcResult.AddData((y - year + 1).ToString(), "年")
