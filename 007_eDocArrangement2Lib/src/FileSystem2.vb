@@ -748,12 +748,10 @@ Public Class FileSystem2
   ''' <param name="fileName">対象ファイル名もしくはフォルダ名</param>
   Public Shared Sub AddRightsToAccessControl(userOrGroup As String, rights As FileSystemRights, fileName As String)
     ' 共通情報。
-    Dim account As String = userOrGroup
-    Dim rightsflag As FileSystemRights = rights
-    Dim fileAccessRule As FileSystemAccessRule = New FileSystemAccessRule(account, rightsflag, InheritanceFlags.None, PropagationFlags.None, AccessControlType.Allow)
+    Dim fileAccessRule As FileSystemAccessRule = New FileSystemAccessRule(userOrGroup, rights, InheritanceFlags.None, PropagationFlags.None, AccessControlType.Allow)
     ' The folder rule is inherited by subfolders and files, while the file rule has no
     ' inheritance. This matches the object each rule is applied to.
-    Dim folderAccessRule As FileSystemAccessRule = New FileSystemAccessRule(account, rightsflag, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow)
+    Dim folderAccessRule As FileSystemAccessRule = New FileSystemAccessRule(userOrGroup, rights, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow)
 
     Dim _addRightsToAccessControl As Action(Of String) =
       Sub(_fileName As String)
@@ -780,11 +778,11 @@ Public Class FileSystem2
           Try
             ' Names are compared case-insensitively in the translated DOMAIN\name form, so the
             ' account must be given in that form to be recognised.
-            If accessRule.AccessControlType = AccessControlType.Allow AndAlso DirectCast(accessRule.IdentityReference, System.Security.Principal.NTAccount).Value.ToLower() = account.ToLower() Then
+            If accessRule.AccessControlType = AccessControlType.Allow AndAlso DirectCast(accessRule.IdentityReference, System.Security.Principal.NTAccount).Value.ToLower() = userOrGroup.ToLower() Then
               exists = True
               ' Only a single rule holding every requested bit counts as sufficient. Bits spread
               ' over several rules do not.
-              If (accessRule.FileSystemRights And rightsflag) = rightsflag Then
+              If (accessRule.FileSystemRights And rights) = rights Then
                 rain = True
                 Exit For
               End If
