@@ -122,8 +122,9 @@ Public Class MacroMethod_PdfClose
 
         Dim resultCode As Integer = 0
         Try
-            ' A blank or whitespace argument falls back to the key of the last successful open.
-            Dim key As String = If(String.IsNullOrWhiteSpace(aArg(0)), mMacroClass.PdfKey, aArg(0))
+            ' No argument, or a blank or whitespace one, falls back to the key of the last
+            ' successful open.
+            Dim key As String = If(aArg.Count = 0 OrElse String.IsNullOrWhiteSpace(aArg(0)), mMacroClass.PdfKey, aArg(0))
 
             Dim pdf As BelvoRo.Pdf.Object = mMacroClass.AppMacro.DataManager.GetPdf
             Dim retData As New BelvoRo.Data.DataClass
