@@ -252,7 +252,9 @@ Public Class ParseOfeDocArrangementClass
                     End If
                 Next
                 macro_arg_array.Add(builder.ToString())
-                vRet = vRet & Me.mMacro.Invoke(name, macro_arg_array)
+                If Me.mIfFalse.Count = 0 Then
+                    vRet = vRet & Me.mMacro.Invoke(name, macro_arg_array)
+                End If
                 Me.mStringTokenizer.EscapeMode = False
             ElseIf 0 < Me.mEscape.Count Then
                 vRet = vRet & "{%" & name & "(" & String.Join("", array) & ")}"

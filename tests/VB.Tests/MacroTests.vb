@@ -27,6 +27,11 @@ Public Class MacroTests
     End Sub
 
     <Fact>
+    Public Sub IfFalseBranch_DoesNotRunAnEscapeMacro()
+        Assert.Equal("[]", Parse("{%IF(a=b,{%TRY_CATCH({%SET_USER_DATA(k,a,x)})},)}[{%GET_USER_DATA(k,a)}]"))
+    End Sub
+
+    <Fact>
     Public Sub TryCatch_RunsCatchTextKeepingEscapedComma()
         Assert.Equal("caught,ok", Parse("{%TRY_CATCH({%RAISE_ERROR(x)},caught|,ok)}"))
         Assert.Equal("12", Parse("{%TRY_CATCH({%LOOP k 2([L_IDX(k)])})}"))
