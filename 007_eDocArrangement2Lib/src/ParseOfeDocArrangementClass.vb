@@ -479,11 +479,9 @@ Public Class ParseOfeDocArrangementClass
     ''' return the current token is the close, left for the caller's XMatch.
     ''' </summary>
     Private Sub SkipStringToNextMacroClose()
-        If Me.Match(StringTokenizerOfeDocArrangementClass.TokenDef.eEOF) = False Then
-            Me.MoveNext()
-        End If
         While True
             If Match(StringTokenizerOfeDocArrangementClass.TokenDef.eMOPEN) Then
+                Me.MoveNext()
                 SkipStringToNextMacroClose()
             ElseIf Match(StringTokenizerOfeDocArrangementClass.TokenDef.eMCLOSE) OrElse
                     Match(StringTokenizerOfeDocArrangementClass.TokenDef.eEOF) Then

@@ -32,6 +32,12 @@ Public Class MacroTests
     End Sub
 
     <Fact>
+    Public Sub LoopOfZero_SkipsAnEmptyBodyOrOneStartingWithAMacro()
+        Assert.Equal("ab2c", Parse("a{%LOOP k 0()}b{%LEN(xy)}c"))
+        Assert.Equal("ab", Parse("a{%LOOP k 0({%LEN(x)}y)}b"))
+    End Sub
+
+    <Fact>
     Public Sub TryCatch_RunsCatchTextKeepingEscapedComma()
         Assert.Equal("caught,ok", Parse("{%TRY_CATCH({%RAISE_ERROR(x)},caught|,ok)}"))
         Assert.Equal("12", Parse("{%TRY_CATCH({%LOOP k 2([L_IDX(k)])})}"))
