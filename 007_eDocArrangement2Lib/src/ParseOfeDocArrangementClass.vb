@@ -350,10 +350,10 @@ Public Class ParseOfeDocArrangementClass
                     Me.SetStatus("EndArg")
                     vRet = vRet & Statlist("")
                 End If
-                ' With a count of zero the body was never parsed, so its tokens are skipped up to
+                ' With a count of zero or below the body was never parsed, so its tokens are skipped up to
                 ' the matching close before the closing XMatch. An empty count was turned into
                 ' zero above.
-                If Me.mIfFalse.Count = 0 AndAlso CInt(ks) = 0 Then
+                If Me.mIfFalse.Count = 0 AndAlso CInt(ks) <= 0 Then
                     Me.SkipStringToNextMacroClose()
                 End If
             End If

@@ -38,6 +38,11 @@ Public Class MacroTests
     End Sub
 
     <Fact>
+    Public Sub LoopOfANegativeCount_SkipsItsBody()
+        Assert.Equal("ab", Parse("a{%LOOP k {%CALC(0-1)}(x)}b"))
+    End Sub
+
+    <Fact>
     Public Sub TryCatch_RunsCatchTextKeepingEscapedComma()
         Assert.Equal("caught,ok", Parse("{%TRY_CATCH({%RAISE_ERROR(x)},caught|,ok)}"))
         Assert.Equal("12", Parse("{%TRY_CATCH({%LOOP k 2([L_IDX(k)])})}"))
