@@ -55,6 +55,7 @@ Public Class DataSaveLoadClass
 
     Public Shared Sub BinaryLoad(ByVal vData As DataClass, ByVal vFileName As String)
         Dim binFmt As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
+        binFmt.Binder = New DataClassBinder
         Dim f As New System.IO.FileStream(vFileName, FileMode.Open, FileAccess.Read, FileShare.Read)
         Try
             vData = binFmt.Deserialize(f)
@@ -62,6 +63,30 @@ Public Class DataSaveLoadClass
             f.Close()
         End Try
     End Sub
+
+    ' 読込める型を BinarySave が書く型（DataClass とその中身の文字列・コレクション）に限る
+    Private Class DataClassBinder
+        Inherits System.Runtime.Serialization.SerializationBinder
+
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            Dim lType As Type = Type.GetType(typeName & ", " & assemblyName)
+            If Not IsDataClassType(lType) Then
+                Throw New System.Runtime.Serialization.SerializationException("読込めない型です。" & typeName)
+            End If
+            Return lType
+        End Function
+
+        Private Shared Function IsDataClassType(ByVal vType As Type) As Boolean
+            If vType Is Nothing Then
+                Return False
+            ElseIf vType Is GetType(String) OrElse vType Is GetType(DataClass) OrElse vType.DeclaringType Is GetType(DataClass) Then
+                Return True
+            ElseIf vType.IsGenericType AndAlso vType.Assembly Is GetType(List(Of )).Assembly AndAlso vType.Namespace = "System.Collections.Generic" Then
+                Return vType.GetGenericArguments.All(AddressOf IsDataClassType)
+            End If
+            Return False
+        End Function
+    End Class
 
     Public Sub Save(ByVal vData As DataClass, Optional ByVal vFileName As String = "", Optional ByVal vLabel As String = "")
         ' データの保存
