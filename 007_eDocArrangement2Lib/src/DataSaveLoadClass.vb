@@ -53,7 +53,7 @@ Public Class DataSaveLoadClass
         End Try
     End Sub
 
-    Public Shared Sub BinaryLoad(ByVal vData As DataClass, ByVal vFileName As String)
+    Public Shared Sub BinaryLoad(ByRef vData As DataClass, ByVal vFileName As String)
         Dim binFmt As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
         binFmt.Binder = New DataClassBinder
         Dim f As New System.IO.FileStream(vFileName, FileMode.Open, FileAccess.Read, FileShare.Read)

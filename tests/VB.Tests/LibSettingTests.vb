@@ -1,7 +1,7 @@
 Imports eDocArrangement2Lib
 
 ''' <summary>
-''' 007 の設定保存（TreeDBClass）、設定の入出力（ConfigManagerClass）、ライセンス確認（AppCommonClass）。
+''' 007 の設定保存（TreeDBClass、DataSaveLoadClass）、設定の入出力（ConfigManagerClass）、ライセンス確認（AppCommonClass）。
 ''' </summary>
 Public Class LibSettingTests
 
@@ -45,6 +45,17 @@ Public Class LibSettingTests
             Assert.Equal(key, tree.ThreadOfPath(row.CurrentPath.Substring("\root".Length)).Thread("SubItem").DataValue("Text"))
         Next
         tree.Disconnect()
+    End Sub
+
+    <Fact>
+    Public Sub DataSaveLoadClass_BinaryLoadReadsWhatBinarySaveWrote()
+        Dim file As String = TempDb()
+        Dim data As New BelvoRo.Data.DataClass
+        data.CreateThread("Home").AddData("共通設定", "Text")
+        DataSaveLoadClass.BinarySave(data, file)
+        Dim loaded As New BelvoRo.Data.DataClass
+        DataSaveLoadClass.BinaryLoad(loaded, file)
+        Assert.Equal("共通設定", loaded.Thread("Home").DataValue("Text"))
     End Sub
 
     <Fact>
