@@ -149,7 +149,7 @@ Public Class SqlCreateClass
 #Region "コンストラクト／デストラクタ"
     ''' <summary>
     ''' mDatabase may be Nothing; then AddTable loads no lists even when checking is asked for, and
-    ''' mItemList stays Nothing for PushItem and AddOrder.
+    ''' PushItem and AddOrder check no names while mItemList stays Nothing.
     ''' </summary>
     Public Sub New(aSqlModule As SqlModuleInterface, vDatabase As BaseDatabase)
         mBlockData = New DataClass
@@ -241,7 +241,7 @@ Public Class SqlCreateClass
     End Sub
 
     Public Sub PushItem(ByVal vItem As String)
-        If mItemCheck Then
+        If mItemCheck AndAlso mItemList IsNot Nothing Then
             If Not mItemList.Exists(vItem) Then
                 Throw New Exception("SqlCreateClass(PushItem):存在しない項目をSQLに指定しました。項目名=""" & vItem & """")
             End If
@@ -264,7 +264,7 @@ Public Class SqlCreateClass
     End Sub
 
     Public Sub PushItemAndValue(ByVal vItem As String, ByVal vValue As String, Optional ByVal vDataType As enumDataType = enumDataType.T_STRING)
-        If mItemCheck Then
+        If mItemCheck AndAlso mItemList IsNot Nothing Then
             If Not mItemList.Exists(vItem) Then
                 Throw New Exception("SqlCreateClass(PushItemAndValue):存在しない項目をSQLに指定しました。項目名=""" & vItem & """")
             End If
@@ -283,7 +283,7 @@ Public Class SqlCreateClass
 
     '並び順の追加
     Public Sub AddOrder(ByVal aName As String, ByVal aOrder As enumOrder)
-        If mItemCheck Then
+        If mItemCheck AndAlso mItemList IsNot Nothing Then
             If Not mItemList.Exists(aName) Then
                 Throw New Exception("SqlCreateClass(AddOrder):存在しない項目をSQLに指定しました。項目名=""" & aName & """")
             End If

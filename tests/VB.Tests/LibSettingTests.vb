@@ -1,7 +1,7 @@
 Imports eDocArrangement2Lib
 
 ''' <summary>
-''' 007 の設定保存（TreeDBClass、DataSaveLoadClass）、設定の入出力（ConfigManagerClass）、ライセンス確認（AppCommonClass）。
+''' 007 の設定保存（TreeDBClass、DataSaveLoadClass）、SQL 文の組み立て（SqlCreateClass）、設定の入出力（ConfigManagerClass）、ライセンス確認（AppCommonClass）。
 ''' </summary>
 Public Class LibSettingTests
 
@@ -56,6 +56,14 @@ Public Class LibSettingTests
         Dim loaded As New BelvoRo.Data.DataClass
         DataSaveLoadClass.BinaryLoad(loaded, file)
         Assert.Equal("共通設定", loaded.Thread("Home").DataValue("Text"))
+    End Sub
+
+    <Fact>
+    Public Sub SqlCreateClass_InsertWithoutDatabase()
+        Dim sql As New SqlCreateClass(New SqlModuleSQLite, Nothing)
+        sql.AddTable("t")
+        sql.PushItemAndValue("a", "x")
+        Assert.Equal("insert into t (a) values ('x')", sql.CreateInsert())
     End Sub
 
     <Fact>
