@@ -832,7 +832,7 @@ Public Class TreeDBClass
     End Function
 
     Public Sub SortEx(aSortExArguments As List(Of SortExArgument), Optional aDestructive As Boolean = True)
-        SortExSub(aSortExArguments, True)
+        SortExSub(aSortExArguments, aDestructive)
     End Sub
 
     Private Function SortExSub(aSortExArguments As List(Of SortExArgument), Optional aDestructive As Boolean = True) As List(Of String)

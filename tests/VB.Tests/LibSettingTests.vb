@@ -48,6 +48,16 @@ Public Class LibSettingTests
     End Sub
 
     <Fact>
+    Public Sub TreeDBClass_SortExNonDestructiveKeepsOrder()
+        Dim tree As New TreeDBClass(TempDb(), 65536)
+        tree.CreateThread("x").AddData("2", "Value")
+        tree.CreateThread("y").AddData("1", "Value")
+        tree.SortEx(New List(Of TreeDBClass.SortExArgument) From {New TreeDBClass.SortExArgument("Value")}, False)
+        Assert.Equal({"x", "y"}, tree.Keys().ToArray())
+        tree.Disconnect()
+    End Sub
+
+    <Fact>
     Public Sub DataSaveLoadClass_BinaryLoadReadsWhatBinarySaveWrote()
         Dim file As String = TempDb()
         Dim data As New BelvoRo.Data.DataClass
