@@ -1,3 +1,4 @@
+using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
@@ -7,7 +8,7 @@ using Xunit;
 
 namespace CSharp.Tests
 {
-	// Library.dll: BelvoRo.Data.DataClass (the settings/user-data tree of the VB parts and 011), Library.IO.Path and Folder glob search.
+	// Library.dll: BelvoRo.Data.DataClass (the settings/user-data tree of the VB parts and 011), Library.IO.Path and Folder glob search, Library.Tasks' resident-thread runners.
 	public class LibraryTests
 	{
 		[Fact]
@@ -95,6 +96,25 @@ namespace CSharp.Tests
 			finally
 			{
 				Directory.Delete(root, true);
+			}
+		}
+
+		[Fact]
+		public void ResidentThread_Invoke_RethrowsTheMethodsCancellation()
+		{
+			using (var runner = new Library.Tasks.RunTaskOneByOneResidentThread())
+			{
+				Assert.Throws<OperationCanceledException>(() => runner.Invoke(cancel => throw new OperationCanceledException()));
+			}
+		}
+
+		[Fact]
+		public void ResidentThread_InvokeAsync_FaultsWithTheMethodsCancellation()
+		{
+			using (var runner = new Library.Tasks.RunTaskOneByOneResidentThread())
+			{
+				var task = runner.InvokeAsync(cancel => throw new OperationCanceledException());
+				Assert.IsType<OperationCanceledException>(Assert.Throws<AggregateException>(() => task.Wait()).InnerException);
 			}
 		}
 	}

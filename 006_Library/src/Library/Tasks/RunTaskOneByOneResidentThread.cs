@@ -238,7 +238,7 @@ namespace Library.Tasks
 						// point.
 						throw result.Ex;
 					}
-				} catch (System.OperationCanceledException) {
+				} catch (System.OperationCanceledException ex) when (ex.CancellationToken == mResidentThreadCancelToken) {
 				}
 			}
 		}
@@ -262,7 +262,7 @@ namespace Library.Tasks
 						if (methodEntry.ResultQueues.TryTake(out result, -1, mResidentThreadCancelToken) && (result.Ex != null)) {
 							throw result.Ex;
 						}
-					} catch (System.OperationCanceledException) {
+					} catch (System.OperationCanceledException ex) when (ex.CancellationToken == mResidentThreadCancelToken) {
 					}
 				}
 			});
