@@ -294,7 +294,7 @@ namespace Library.Tasks
 		//Dispose(bool disposing) executes in two distinct scenarios.
 		//If disposing equals true, the method has been called directly or indirectly by a user's code. Managed and unmanaged resources can be disposed.
 		//If disposing equals false, the method has been called by the runtime from inside the finalizer and you should not reference other objects. Only unmanaged resources can be disposed.
-		private System.Collections.Generic.Dictionary<string, RunTaskOneByOneResidentThread> mRunTaskOneByOne = new System.Collections.Generic.Dictionary<string, RunTaskOneByOneResidentThread>();
+		private ConcurrentDictionary<string, RunTaskOneByOneResidentThread> mRunTaskOneByOne = new ConcurrentDictionary<string, RunTaskOneByOneResidentThread>();
 		private readonly object mLock = new object();
 		private readonly object thisForLock = new object();
 		private bool disposed;
@@ -377,8 +377,8 @@ namespace Library.Tasks
 		}
 		public void CancelAll()
 		{
-			// Enumerates the live dictionary keys, so adding a new name from another thread during
-			// this loop makes the enumeration throw.
+			// Enumerates a snapshot of the keys, so a name added from another thread during this
+			// loop is not cancelled.
 			foreach (string v in mRunTaskOneByOne.Keys) {
 				Cancel(v);
 			}
