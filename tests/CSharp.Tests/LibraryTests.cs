@@ -117,5 +117,17 @@ namespace CSharp.Tests
 				Assert.IsType<OperationCanceledException>(Assert.Throws<AggregateException>(() => task.Wait()).InnerException);
 			}
 		}
+
+		[Fact]
+		public void NamedResidentThread_Clear_EndsTheWorkersThreads()
+		{
+			var named = new Library.Tasks.RunNamedTaskOneByOneResidentThread();
+			named.Invoke("a", cancel => { });
+			var flags = System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic;
+			var workers = (IDictionary<string, Library.Tasks.RunTaskOneByOneResidentThread>)named.GetType().GetField("mRunTaskOneByOne", flags).GetValue(named);
+			var thread = (System.Threading.Thread)typeof(Library.Tasks.RunTaskOneByOneResidentThread).GetField("mResidentThread", flags).GetValue(workers["a"]);
+			named.Clear();
+			Assert.False(thread.IsAlive);
+		}
 	}
 }

@@ -394,8 +394,9 @@ namespace Library.Tasks
 		public void Clear()
 		{
 			CancelAll();
-			// Entries are removed without disposing their workers, so their resident threads keep
-			// running until those objects are finalized.
+			foreach (var v in mRunTaskOneByOne.Values) {
+				v.Dispose();
+			}
 			mRunTaskOneByOne.Clear();
 		}
 		public System.Threading.Tasks.Task ClearAsync()
@@ -403,6 +404,9 @@ namespace Library.Tasks
 			var taskCencelAll = CancelAllAsync();
 			return System.Threading.Tasks.Task.Run(() => {
 				taskCencelAll.Wait();
+				foreach (var v in mRunTaskOneByOne.Values) {
+					v.Dispose();
+				}
 				mRunTaskOneByOne.Clear();
 			});
 		}
