@@ -1966,9 +1966,9 @@ namespace createDocumentFromAppFile
 			catch
 			{
 				WriteLog(1, @"ランナーが入力アプリケーションファイルを移さずに終了し、入力アプリケーションファイルもジョブフォルダーも移せませんでした。 '" + jobFolderName + @"'", true);
-				// Returns true even when nothing could be moved, so the caller deletes the job
-				// folder with its files.
-				return true;
+				// Returns false so the caller keeps the job folder with the files that could not
+				// be moved; it stays in the queue, and the worker runs the job again.
+				return false;
 			}
 		}
 
