@@ -1436,7 +1436,9 @@ namespace printToPdfFromDocuWorksFile
 			catch
 			{
 				WriteLog (1, "ランナーがDocuWorks文書ファイルを移さずに終了し、DocuWorks文書ファイルもジョブフォルダーも移せませんでした。 '" + jobFolderName + "'", true);
-				return true;
+				// The job folder is kept with the files that could not be moved; it stays in the
+				// queue, and the worker runs the job again.
+				return false;
 			}
 		}
 
