@@ -384,7 +384,7 @@ Public Class CtrlSaveLoadForTreeDBClass
         With vThread
             If .Exists(vControl.Name) Then
                 tData = .Thread(vControl.Name)
-                If tData.DataValue("Type") = "ListBox" Then
+                If tData.DataValue("Type") = "ListBox" OrElse (tData.DataValue("Type") = "CheckedListBox" AndAlso tData.Exists("List")) Then
                     ' Items cannot be changed while DataSource is set, so the binding is removed
                     ' before Items.Clear.
                     If TypeOf vControl Is ListBox AndAlso DirectCast(vControl, ListBox).DataSource IsNot Nothing Then
@@ -423,7 +423,12 @@ Public Class CtrlSaveLoadForTreeDBClass
                 Else
                     If tData.Exists("List") Then
                         For Each tKey As String In tData.Thread("List").Keys
-                            vControl.Items.Add(tData.Thread("List").DataValue(tKey))
+                            ' CheckedListBox items are saved as key/value pairs, so they come back as pairs.
+                            If TypeOf vControl Is CheckedListBox Then
+                                vControl.Items.Add(New KeyValuePair(Of String, String)(tKey, tData.Thread("List").DataValue(tKey)))
+                            Else
+                                vControl.Items.Add(tData.Thread("List").DataValue(tKey))
+                            End If
                         Next
                     End If
 
@@ -677,7 +682,7 @@ Public Class CtrlSaveLoadForTreeDBClass
             End If
 
             ' A CheckedListBox also passes the ListBox branch above; writing "CheckedListBox" here
-            ' replaces the "ListBox" type, so Load skips the ListBox-only steps and restores the
+            ' replaces the "ListBox" type, so Load skips the ListBox selection steps and restores the
             ' check states instead.
             If TypeOf vControl Is CheckedListBox Then
                 tData.AddData("CheckedListBox", "Type")

@@ -1,7 +1,8 @@
+Imports System.Windows.Forms
 Imports eDocArrangement2Lib
 
 ''' <summary>
-''' 007 の設定保存（TreeDBClass、DataSaveLoadClass）、SQL 文の組み立て（SqlCreateClass）、設定の入出力（ConfigManagerClass）、ライセンス確認（AppCommonClass）。
+''' 007 の設定保存（TreeDBClass、DataSaveLoadClass、画面の CtrlSaveLoadForTreeDBClass）、SQL 文の組み立て（SqlCreateClass）、設定の入出力（ConfigManagerClass）、ライセンス確認（AppCommonClass）。
 ''' </summary>
 Public Class LibSettingTests
 
@@ -54,6 +55,24 @@ Public Class LibSettingTests
         tree.CreateThread("y").AddData("1", "Value")
         tree.SortEx(New List(Of TreeDBClass.SortExArgument) From {New TreeDBClass.SortExArgument("Value")}, False)
         Assert.Equal({"x", "y"}, tree.Keys().ToArray())
+        tree.Disconnect()
+    End Sub
+
+    <Fact>
+    Public Sub CtrlSaveLoad_CheckedListBoxWithSavedItems_LoadsThemOnce()
+        Dim tree As New TreeDBClass(TempDb(), 65536)
+        Using form As New Form
+            Dim list As New CheckedListBox With {.Name = "chk"}
+            form.Controls.Add(list)
+            list.Items.AddRange({New KeyValuePair(Of String, String)("k1", "a"), New KeyValuePair(Of String, String)("k2", "b")})
+            list.SetItemChecked(1, True)
+            Dim ctrl As New CtrlSaveLoadForTreeDBClass(form)
+            ctrl.AddListBoxOption("chk").SaveListItems = True
+            ctrl.Save(tree)
+            ctrl.Load(tree)
+            Assert.Equal({"a", "b"}, list.Items.Cast(Of KeyValuePair(Of String, String)).Select(Function(p) p.Value))
+            Assert.Equal({1}, list.CheckedIndices.Cast(Of Integer))
+        End Using
         tree.Disconnect()
     End Sub
 
