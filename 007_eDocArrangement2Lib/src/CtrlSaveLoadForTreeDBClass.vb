@@ -760,6 +760,8 @@ Public Class CtrlSaveLoadForTreeDBClass
                 Dim tRowData As TreeDBClass = .CreateThread(vControl.Name).CreateThread("List")
                 tRowData.Clear()
                 For i As Integer = 0 To CType(vControl, DataGridView).RowCount - 1
+                    ' The blank row for adding a new one is not data.
+                    If CType(vControl, DataGridView).Rows.Item(i).IsNewRow Then Continue For
                     Dim tRowsDatas As TreeDBClass = tRowData.CreateThread(CStr(i))
                     ' The ReadOnly state of each row is saved only when a DataGridViewOptionClass
                     ' with SaveRowsReadOnly is registered.

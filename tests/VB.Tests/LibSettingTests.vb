@@ -77,6 +77,23 @@ Public Class LibSettingTests
     End Sub
 
     <Fact>
+    Public Sub CtrlSaveLoad_GridThatLetsUsersAddRows_KeepsItsRows()
+        Dim tree As New TreeDBClass(TempDb(), 65536)
+        Using form As New Form
+            Dim grid As New DataGridView With {.Name = "grid"}
+            form.Controls.Add(grid)
+            grid.Columns.Add("a", "a")
+            grid.Rows.Add("x")
+            Dim ctrl As New CtrlSaveLoadForTreeDBClass(form)
+            ctrl.Save(tree)
+            ctrl.Load(tree)
+            ' "x" and the blank row for adding one
+            Assert.Equal(2, grid.RowCount)
+        End Using
+        tree.Disconnect()
+    End Sub
+
+    <Fact>
     Public Sub DataSaveLoadClass_BinaryLoadReadsWhatBinarySaveWrote()
         Dim file As String = TempDb()
         Dim data As New BelvoRo.Data.DataClass
